@@ -1,0 +1,253 @@
+Imports Microsoft.Win32
+Imports System.Collections.Generic
+
+''' <summary>
+''' Classe per la gestione di registro di sistema per la creazione di server Opc
+''' </summary>
+Friend Class RegistryOPC
+
+    ''' <summary>
+    ''' Key and value names under HKEY_CLASSES_ROOT; adding and removing must use the same names to
+    ''' reach the same keys.
+    ''' </summary>
+    Private Const IMPLEMENTED_CATEGORIES As String = "Implemented Categories"
+    Private Const LOCAL_SERVER_32 As String = "LocalServer32"
+    Private Const PROG_ID As String = "ProgID"
+    Private Const APP_ID As String = "AppID"
+    Private Const CLSID As String = "CLSID"
+    Private Const OPC As String = "OPC"
+    Private Const AUTHENTICATION_LEVEL As String = "AuthenticationLevel"
+    Private Const RUN_AS As String = "RunAs"
+    Private Const INTERACTIVE_USER As String = "Interactive User"
+    Private Const LOCAL_SERVICE As String = "LocalService"
+    ''' <summary>
+    ''' Category identifiers, created as empty subkeys under Implemented Categories of the class
+    ''' key.
+    ''' </summary>
+    Private Const OPC_10 As String = "{63D5F430-CFE4-11D1-B2C8-0060083BA1FB}"
+    Private Const OPC_20 As String = "{63D5F432-CFE4-11D1-B2C8-0060083BA1FB}"
+
+    ''' <summary>
+    ''' The same GUID names the CLSID key, the AppID key and the AppID value, which links the class
+    ''' to its launch settings.
+    ''' </summary>
+    Private mGUID As String
+    Private mOPCName As String
+    Private mName As String
+    Private mPath As String
+    Private mServiceName As String
+
+    ''' <summary>
+    ''' Costruttore
+    ''' </summary>
+    ''' <param name="name">Nome del server</param>
+    ''' <param name="GUID">Guid del server</param>
+    ''' <param name="OPCName">Nome Opc da registrare</param>
+    ''' <param name="path">percorso del programma da registrare</param>
+    ''' <param name="serviceName">Nome del servizio</param>
+    Public Sub New(ByVal name As String, ByVal GUID As String, ByVal OPCName As String, ByVal path As String, ByVal serviceName As String)
+        ' Only stores the values; the registry is touched only by AggiungiRegistrazioni and
+        ' EliminaRegistrazioni, which need the same values to address the same keys.
+        mName = name
+        mGUID = GUID
+        mOPCName = OPCName
+        mPath = path
+        mServiceName = serviceName
+    End Sub
+
+    ''' <summary>
+    ''' Aggiunge al registro le entries per il server Opc
+    ''' </summary>
+    ''' <param name="isService">Se true aggiunge le entries per l'esecuzione in modalita' servizio</param>
+    Public Sub AggiungiRegistrazioni(ByVal isService As Boolean)
+
+        Dim key1 As RegistryKey = Nothing
+        Dim key2 As RegistryKey = Nothing
+        Dim key3 As RegistryKey = Nothing
+        Dim key4 As RegistryKey = Nothing
+
+        '-----------------------------------------------------------------------------------
+        ' Add a CLSID. Requires opening the CLSID key in readwrite mode.
+        '-----------------------------------------------------------------------------------
+        key1 = Registry.ClassesRoot.OpenSubKey(CLSID, True)
+        ' CreateSubKey opens the key if it already exists, so registering again overwrites the
+        ' values instead of failing. The parent can be closed at once because key2 is a separate
+        ' handle.
+        key2 = key1.CreateSubKey(mGUID)
+        key1.Close()
+
+        ' Key Description
+        key2.SetValue(String.Empty, mName, RegistryValueKind.String)
+
+
+        ' AppID Value
+        key2.SetValue(APP_ID, mGUID, RegistryValueKind.String)
+
+        ' "Implemented Categories" Subkey.
+        key3 = key2.CreateSubKey(IMPLEMENTED_CATEGORIES)
+        key4 = key3.CreateSubKey(OPC_10)
+        ' Default Value
+        key4.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
+        key4.Close()
+        key4 = key3.CreateSubKey(OPC_20)
+        ' Default Value
+        key4.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
+        key4.Close()
+        key3.Close()
+
+        ' In service mode no LocalServer32 path is written; the AppID gets LocalService instead,
+        ' so exactly one launch method is registered.
+        If Not isService Then
+            ' "LocalServer32" Subkey.
+            ' Default Value
+            key3 = key2.CreateSubKey(LOCAL_SERVER_32)
+            key3.SetValue(String.Empty, mPath, RegistryValueKind.String)
+            key3.Close()
+        End If
+
+        ' "ProgID" Subkey.
+        key3 = key2.CreateSubKey(PROG_ID)
+
+        ' Default Value
+        key3.SetValue(String.Empty, mOPCName, RegistryValueKind.String)
+
+        key3.Close()
+
+        key2.Close()
+
+        '-----------------------------------------------------------------------------------
+        ' Add a "OPCName" Key
+        '-----------------------------------------------------------------------------------
+        key1 = Registry.ClassesRoot.CreateSubKey(mOPCName)
+
+        ' Description Value
+        key1.SetValue(String.Empty, mName, RegistryValueKind.String)
+
+
+        ' "CLSID" Subkey.
+        key2 = key1.CreateSubKey(CLSID)
+
+        ' Default Value
+        key2.SetValue(String.Empty, mGUID, RegistryValueKind.String)
+
+        key2.Close()
+
+        ' Add an "OPC" Subkey under "OPCName"
+        key2 = key1.CreateSubKey(OPC)
+
+        ' Default Value  - Null String
+        key2.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
+
+        key2.Close()
+
+        key1.Close()
+
+        'ADD AN AppID under root with The Project Name.
+        key1 = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
+        ' A second AppID entry is keyed by the server name and points to the GUID.
+        key2 = key1.CreateSubKey(mName)
+        key1.Close()
+        key2.SetValue(String.Empty, mName, RegistryValueKind.String)
+        key2.SetValue(APP_ID, mGUID, RegistryValueKind.String)
+        key2.Close()
+
+        '-----------------------------------------------------------
+        ' Add a new AppID
+        '-----------------------------------------------------------
+        key1 = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
+        key2 = key1.CreateSubKey(mGUID)
+        key1.Close()
+
+
+        ' Description Value
+        key2.SetValue(String.Empty, mName, RegistryValueKind.String)
+        ' The Authentication Level is set low to avoid an RPC error while
+        ' connecting with DCOM across the network.
+        ' The DWORD value is written from an Int32.
+        key2.SetValue(AUTHENTICATION_LEVEL, 1, RegistryValueKind.DWord)
+
+        'Controlla se va aggiunta o meno la chiave per l'avvio come servizio
+        If isService Then
+            ' Service mode names the service to run under; otherwise the server runs as the
+            ' interactive user.
+            key2.SetValue(LOCAL_SERVICE, mServiceName, RegistryValueKind.String)
+        Else
+            key2.SetValue(RUN_AS, INTERACTIVE_USER, RegistryValueKind.String)
+        End If
+
+        key2.Close()
+
+
+    End Sub
+
+    ''' <summary>
+    ''' Rimuove dal registro di sistema le entries per il server Opc
+    ''' </summary>
+    Public Sub EliminaRegistrazioni()
+
+        '-----------------------------------------------------------------------------------
+        ' Remove the class id
+        '-----------------------------------------------------------------------------------
+        Dim key As RegistryKey = Nothing
+        ' Removal needs no isService flag: deleting the whole CLSID tree takes LocalServer32 with
+        ' it when present.
+        key = Registry.ClassesRoot.OpenSubKey(CLSID, True)
+
+        ' DeleteSubKeyTree throws when the subkey is missing, so each removal is checked first;
+        ' removing entries that were never added does nothing.
+        If containsSubKey(key, mGUID) Then
+            key.DeleteSubKeyTree(mGUID)
+        End If
+        key.Close()
+
+        ' Remove the OPCName Key
+        If containsSubKey(Registry.ClassesRoot, mOPCName) Then
+            Registry.ClassesRoot.DeleteSubKeyTree(mOPCName)
+        End If
+
+        '-----------------------------------------------------------------------------------
+        ' Remove a OPCName AppID
+        '-----------------------------------------------------------------------------------
+
+        key = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
+        If containsSubKey(key, mName) Then
+            key.DeleteSubKeyTree(mName)
+        End If
+        key.Close()
+
+        key = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
+        If containsSubKey(key, mGUID) Then
+            key.DeleteSubKeyTree(mGUID)
+        End If
+        key.Close()
+
+    End Sub
+
+    ''' <summary>
+    ''' Controlla se la chiave di registro esiste
+    ''' </summary>
+    ''' <param name="reg">Chiave di registro</param>
+    ''' <param name="subKeyName">Nome della subkey</param>
+    ''' <returns>True se esiste, false altrimenti</returns>
+    Private Function containsSubKey(ByVal reg As RegistryKey, ByVal subKeyName As String) As Boolean
+        ' List.Contains compares ordinally and case-sensitively, so a subkey whose name differs
+        ' only in case is reported as absent.
+        Dim lista As New List(Of String)
+        lista.AddRange(reg.GetSubKeyNames())
+        Return lista.Contains(subKeyName)
+    End Function
+
+    ''' <summary>
+    ''' Controlla se il valore esiste all'interno della chiave
+    ''' </summary>
+    ''' <param name="reg">Chiave di registro</param>
+    ''' <param name="valueName">Nome del valore</param>
+    ''' <returns>True se esiste, false altrimenti</returns>
+    Private Function containsValue(ByVal reg As RegistryKey, ByVal valueName As String) As Boolean
+        Dim lista As New List(Of String)
+        lista.AddRange(reg.GetValueNames())
+        Return lista.Contains(valueName)
+    End Function
+
+
+End Class
