@@ -26,6 +26,16 @@ Public Class ImpostazioniFinestra
             Return mVarColumnsWidths
         End Get
     End Property
+
+    ''' <summary>
+    ''' Larghezze delle colonne del log del gestore del servizio (parte 002), come LogColumnsWidths.
+    ''' </summary>
+    Private mLoggerColumnsWidths As New List(Of Integer)
+    Public ReadOnly Property LoggerColumnsWidths() As List(Of Integer)
+        Get
+            Return mLoggerColumnsWidths
+        End Get
+    End Property
 #End Region
 
 End Class

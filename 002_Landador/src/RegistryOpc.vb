@@ -230,11 +230,11 @@ Friend Class RegistryOPC
     ''' <param name="subKeyName">Nome della subkey</param>
     ''' <returns>True se esiste, false altrimenti</returns>
     Private Function containsSubKey(ByVal reg As RegistryKey, ByVal subKeyName As String) As Boolean
-        ' List.Contains compares ordinally and case-sensitively, so a subkey whose name differs
-        ' only in case is reported as absent.
+        ' Windows compares key names without case, and Mono's registry hands them back in lower
+        ' case, so the names are compared ignoring case.
         Dim lista As New List(Of String)
         lista.AddRange(reg.GetSubKeyNames())
-        Return lista.Contains(subKeyName)
+        Return lista.Contains(subKeyName, StringComparer.OrdinalIgnoreCase)
     End Function
 
     ''' <summary>

@@ -230,13 +230,17 @@ Friend Class frmMain
     Private Sub getServiceController()
         If Not mServiceController Is Nothing Then mServiceController.Dispose()
         mServiceController = Nothing
-        Dim controllers As ServiceController() = ServiceController.GetServices
-        For Each sc As ServiceController In controllers
-            If sc.ServiceName = "DlmsService" Then
-                mServiceController = sc
-                Return
-            End If
-        Next
+        Try
+            Dim controllers As ServiceController() = ServiceController.GetServices
+            For Each sc As ServiceController In controllers
+                If sc.ServiceName = "DlmsService" Then
+                    mServiceController = sc
+                    Return
+                End If
+            Next
+        Catch ex As NotImplementedException
+            'Mono non gestisce i servizi (ServiceController): nessun servizio trovato, cioè servizio non installato
+        End Try
     End Sub
 
     Private Function srvStatusToString(ByVal s As ServiceControllerStatus) As String
