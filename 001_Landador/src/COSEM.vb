@@ -231,20 +231,20 @@ Friend Class ObjectListSorter
     Public Shared ReadOnly [Default] As New ObjectListSorter
     Private ascending As Boolean = True
     Enum SortColumn
-        LogicalName = 1
-        BaseName = 2
+        LN = 1
+        ID = 2
         Description = 3
-        ClassId = 4
+        ClassName = 4
         DataType = 5
-        Unit = 6
-        AttributeAccessMode = 7
+        View = 6
+        Value = 7
     End Enum
-    Private _sortColumn As SortColumn = SortColumn.LogicalName
+    Private _sortColumn As SortColumn = SortColumn.LN
 
     ''' <summary>
     ''' Choosing the current column again flips the direction. A different column keeps the current
-    ''' direction. For example, with LogicalName ascending, choosing LogicalName gives descending,
-    ''' and then choosing Unit sorts Unit descending.
+    ''' direction. For example, with LN ascending, choosing LN gives descending, and then choosing
+    ''' Value sorts Value descending.
     ''' </summary>
     Public Sub SetSortColumn(ByVal newColumn As SortColumn)
 
@@ -260,23 +260,23 @@ Friend Class ObjectListSorter
 
         Dim result As Integer
         Select Case _sortColumn
-            Case SortColumn.LogicalName
+            Case SortColumn.LN
                 ' Compared by text form, so the order is textual rather than by the parts of the
                 ' name.
                 result = x.LogicalName.ToString.CompareTo(y.LogicalName.ToString)
-            Case SortColumn.BaseName
+            Case SortColumn.ID
                 result = x.BaseName.CompareTo(y.BaseName)
             Case SortColumn.Description
                 result = x.Description.CompareTo(y.Description)
-            Case SortColumn.ClassId
+            Case SortColumn.ClassName
                 ' Compared by text form, not numeric value.
                 result = x.ClassIDToString.CompareTo(y.ClassIDToString)
             Case SortColumn.DataType
                 result = x.DataType.CompareTo(y.DataType)
-            Case SortColumn.Unit
-                result = x.Unit.CompareTo(y.Unit)
-            Case SortColumn.AttributeAccessMode
-                result = x.AttributeAccessMode.CompareTo(y.AttributeAccessMode)
+            Case SortColumn.View
+                result = x.AttributeIDToString.CompareTo(y.AttributeIDToString)
+            Case SortColumn.Value
+                result = x.ValueString.CompareTo(y.ValueString)
         End Select
         If ascending Then Return result
         ' This equals -result, which inverts the order. For example, 3 - 2 * 3 = -3.

@@ -17,9 +17,8 @@ Partial Friend NotInheritable Class DecodeForm
             Dim s As String = InputTextBox.Text.Trim
             Dim MA_SpaceMinus As Char() = {" "c, "-"c}
 
-            ' Tokens are split on space or hyphen. A doubled separator leaves an empty token, and
-            ' CByte then throws into the Catch below.
-            Dim arr As String() = s.Split(MA_SpaceMinus)
+            ' Tokens are split on space or hyphen; a doubled separator leaves no empty token.
+            Dim arr As String() = s.Split(MA_SpaceMinus, StringSplitOptions.RemoveEmptyEntries)
             Dim ByteArray(arr.Length - 1) As Byte
 
             For ix As Integer = 0 To arr.Length - 1
@@ -35,7 +34,7 @@ Partial Friend NotInheritable Class DecodeForm
             End If
             Dim ASCII_Values As String = System.Text.Encoding.ASCII.GetString(ByteArray)
 
-            Dim sX As String = Landador.Driver.Connessione.cvf(ASCII_Values)
+            Dim sX As String = Landador.Driver.Connessione.ControlCharsToText(ASCII_Values)
 
             OutputTextBox.Text = sX
             With My.Computer.Clipboard

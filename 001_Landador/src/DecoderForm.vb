@@ -51,22 +51,22 @@ Friend NotInheritable Partial Class DecoderForm
                 Dim result As String = "解析:" & vbCr & vbLf & pdu.ToString
                 txtOutput.Text = result
 
-                If Not pdu.avd Is Nothing Then
+                If Not pdu.InformationField Is Nothing Then
                     With pdu
                         ' A payload starting 81 80 holds tagged counters from index 3. The loop
-                        ' ends only if aws moves i forward or an unknown tag appears.
-                        If .avd()(0) = &H81 AndAlso .avd()(1) = &H80 Then
+                        ' ends only if ReadParameter moves i forward or an unknown tag appears.
+                        If .InformationField()(0) = &H81 AndAlso .InformationField()(1) = &H80 Then
                             Dim i As Integer = 3
-                            Do While i < .avd.Count
-                                Select Case .avd()(i)
+                            Do While i < .InformationField.Count
+                                Select Case .InformationField()(i)
                                     Case &H5
-                                        result &= vbCr & vbLf & "发送帧序列号为:" & TransportLayer.aws(.avd, i)
+                                        result &= vbCr & vbLf & "发送帧序列号为:" & TransportLayer.ReadParameter(.InformationField, i)
                                     Case &H6
-                                        result &= vbCr & vbLf & "应答帧序列号为:" & TransportLayer.aws(.avd, i)
+                                        result &= vbCr & vbLf & "应答帧序列号为:" & TransportLayer.ReadParameter(.InformationField, i)
                                     Case &H7
-                                        result &= vbCr & vbLf & "电能表总数=" & TransportLayer.aws(.avd, i)
+                                        result &= vbCr & vbLf & "电能表总数=" & TransportLayer.ReadParameter(.InformationField, i)
                                     Case &H8
-                                        result &= vbCr & vbLf & "Cosem的数量=" & TransportLayer.aws(.avd, i)
+                                        result &= vbCr & vbLf & "Cosem的数量=" & TransportLayer.ReadParameter(.InformationField, i)
                                     Case Else
                                         result &= vbCr & vbLf & "非法长度"
                                         Exit Do
@@ -76,9 +76,9 @@ Friend NotInheritable Partial Class DecoderForm
                         Else
 
                             ' Strips three leading bytes and decodes the rest as a COSEM PDU. This
-                            ' changes pdu.avd itself, and fewer than three bytes throws.
-                            .avd.RemoveRange(0, 3)
-                            Dim cosem As Pdu = Pdu.Decode(pdu.avd)
+                            ' changes pdu.InformationField itself, and fewer than three bytes throws.
+                            .InformationField.RemoveRange(0, 3)
+                            Dim cosem As Pdu = Global.Landador.Pdu.Decode(pdu.InformationField)
                             result &= vbCr & vbLf & "解析为Cosem:"
                             If cosem Is Nothing Then
                                 result &= "空白"

@@ -33,6 +33,28 @@ Friend Module AppSettingsModule
 End Module
 
 Friend Module StubModule
+    ''' <summary>
+    ''' Hexadecimal text to bytes (ByteUtils.HexToBytes).
+    ''' </summary>
+    Public Function kc(ByVal text As String) As Byte()
+        Return ByteUtils.HexToBytes(text)
+    End Function
+
+    ''' <summary>
+    ''' The payload of a readout frame: the bytes as they are, Nothing when there are fewer than
+    ''' the two (platform/version and checksum) that ReadoutFrame reads.
+    ''' </summary>
+    Public Function chh(ByVal data As Byte()) As Byte()
+        If data Is Nothing OrElse data.Length < 2 Then Return Nothing
+        Return data
+    End Function
+
+    ''' <summary>
+    ''' Bytes to hexadecimal text (ByteUtils.BytesToHex).
+    ''' </summary>
+    Public Function kb(ByVal data As Byte()) As String
+        Return ByteUtils.BytesToHex(data)
+    End Function
 End Module
 
 Friend NotInheritable Class ResourceDataLoader
@@ -181,7 +203,7 @@ Friend NotInheritable Class AssociationClient
     Public Sub New(ByVal transport As TransportLayer, ByVal cfg As LinkOptions)
         mTransport = transport
         With mTransport
-            .aws(New DataEventHandler(AddressOf DataArrived))
+            .SetDataHandler(New DataEventHandler(AddressOf DataArrived))
         End With
     End Sub
 
@@ -290,7 +312,7 @@ Friend NotInheritable Class AssociationClient
     Public Sub Associate(ByVal referencing As ReferencingType, ByVal conformityBlock As Conformance, ByVal logging As AuthenticationType, ByVal password As String)
         ' The call is ignored without any message unless the client is Idle and the link reports
         ' NRM.
-        If mState <> ClientState.Idle OrElse mTransport.crg() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
+        If mState <> ClientState.Idle OrElse mTransport.GetState() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
         ' The state is set before sending, so the reply is handled by the AssociationOpening
         ' branch of DataArrived.
         mState = ClientState.AssociationOpening
@@ -302,25 +324,25 @@ Friend NotInheritable Class AssociationClient
             ' value and a one-bit string whose first bit is set. Other authentication types send
             ' no password.
             If logging = AuthenticationType.LOW_SECURITY Then
-                .md(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
-                .md(New AuthenticationValue2(password))
-                .md(New SingleBitString)
-                .cih().SetFirstBit(True)
+                .SetAuthenticationIdentifier(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
+                .SetCallingAuthenticationValue(New AuthenticationValue2(password))
+                .SetSenderAcseRequirements(New SingleBitString)
+                .GetSenderAcseRequirements().SetFirstBit(True)
             End If
-            .cij().SetProposedConformance(conformityBlock)
+            .GetInitiateRequest().SetProposedConformance(conformityBlock)
             If referencing = ReferencingType.SN Then
-                .md().Value = BerObjectIdentifier.ObjectIdentifierValue.SN
+                .GetApplicationContextName().Value = BerObjectIdentifier.ObjectIdentifierValue.SN
             Else
-                .md().Value = BerObjectIdentifier.ObjectIdentifierValue.LN
+                .GetApplicationContextName().Value = BerObjectIdentifier.ObjectIdentifierValue.LN
             End If
         End With
         ' The request is logged before it is sent, so the log shows it even if sending throws.
         OnLog(aarq.ToString, True)
-        mTransport.awt(aarq.ToBytes().ToArray)
+        mTransport.SendApdu(aarq.ToBytes().ToArray)
     End Sub
 
     Public Sub Release(ByVal afirmativo As Boolean)
-        If mState <> ClientState.AssociationOpened OrElse mTransport.crg() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
+        If mState <> ClientState.AssociationOpened OrElse mTransport.GetState() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
         ' False ends the association locally: nothing is sent, and the Disconnected handler runs
         ' at once.
         If afirmativo Then
@@ -330,11 +352,11 @@ Friend NotInheritable Class AssociationClient
             mStage = ClientStage.ReleaseRequested
             Dim releaseReq As New ReleaseRequest
             With releaseReq
-                .apz(New ReleaseRequestValues)
-                .apz().aqb(ReleaseRequestValues.ReleaseRequestReasonValues.Normal)
+                .SetReason(New ReleaseRequestValues)
+                .GetReason().SetReasonValue(ReleaseRequestValues.ReleaseRequestReasonValues.Normal)
             End With
             OnLog(releaseReq.ToString, True)
-            mTransport.awt(releaseReq.ToBytes().ToArray)
+            mTransport.SendApdu(releaseReq.ToBytes().ToArray)
         Else
             mStage = ClientStage.Idle
             mState = ClientState.Idle
@@ -349,9 +371,9 @@ Friend NotInheritable Class AssociationClient
         mStage = ClientStage.ReadRequested
         Dim readReq As New ReadRequest
         With readReq
-            .apw().AddRange(accessList)
+            .GetAccessRequests().AddRange(accessList)
             OnLog(.ToString, True)
-            mTransport.awt(.ToBytes().ToArray)
+            mTransport.SendApdu(.ToBytes().ToArray)
         End With
     End Sub
 
@@ -378,8 +400,8 @@ Friend NotInheritable Class AssociationClient
                 ' mNextInvokeId is the index of the descriptor to request next. Every request
                 ' built in this class uses the same InvokeIdAndPriority(1, True, False).
                 mNextInvokeId = 0
-                .aaj(GetTypeEnum.Normal)
-                .aaj(getNormal)
+                .SetRequestType(GetTypeEnum.Normal)
+                .SetSubRequest(getNormal)
             Else
                 Dim getWithList As New GetRequestWithList
                 With getWithList
@@ -389,11 +411,11 @@ Friend NotInheritable Class AssociationClient
                         .GetAttributes().GetEntries().Add(New AttributeAccess(item))
                     Next
                 End With
-                .aaj(GetTypeEnum.WithList)
-                .aaj(getWithList)
+                .SetRequestType(GetTypeEnum.WithList)
+                .SetSubRequest(getWithList)
             End If
             OnLog(.ToString, True)
-            mTransport.awt(.ToBytes().ToArray)
+            mTransport.SendApdu(.ToBytes().ToArray)
         End With
     End Sub
 
@@ -439,7 +461,7 @@ Friend NotInheritable Class AssociationClient
                         Case ClientStage.ReadRequested
                             If TypeOf received Is ReadResponse Then
                                 Dim rq As ReadResponse = CType(received, ReadResponse)
-                                OnDataReceived(rq.apu())
+                                OnDataReceived(rq.GetResultItems())
                             Else
                                 ThrowForiegnException("La primitiva ricevuta non è attesa")
                             End If
@@ -468,44 +490,62 @@ Friend NotInheritable Class AssociationClient
                                                 .SetInvokeId(New InvokeIdAndPriority(1, True, False))
                                                 .SetTargetAttribute(mAttributeDescriptorList(mNextInvokeId))
                                             End With
-                                            .aaj(GetTypeEnum.Normal)
-                                            .aaj(normalNextInvoke)
+                                            .SetRequestType(GetTypeEnum.Normal)
+                                            .SetSubRequest(normalNextInvoke)
                                             mStage = ClientStage.GetRequested
                                             OnLog(.ToString, True)
-                                            mTransport.awt(.ToBytes().ToArray)
+                                            mTransport.SendApdu(.ToBytes().ToArray)
                                         End With
                                     Case GetTypeEnum.WithList
                                         Dim getWithList As GetResponseWithListPdu = CType(gets.GetPayload(), GetResponseWithListPdu)
-                                        OnDataReceived(getWithList.GetPayload().apb())
+                                        OnDataReceived(getWithList.GetPayload().GetEntries())
                                     Case GetTypeEnum.Next
                                         Dim blockResponse As GetResponseDataBlockPdu = CType(gets.GetPayload(), GetResponseDataBlockPdu)
                                         ' Raw block data builds up across replies and is cleared
-                                        ' only when GetAttributes starts. If a block carries an
-                                        ' access result instead of raw data, GetRowData is Nothing
-                                        ' and the failure is reported through the catch.
+                                        ' when GetAttributes starts and after each value. If a block
+                                        ' carries an access result instead of raw data, GetRowData is
+                                        ' Nothing and the failure is reported through the catch.
                                         mDataBlockGResult.AddRange(blockResponse.DataBlock().GetBlockResult().GetRowData().Value)
                                         If blockResponse.DataBlock().GetLastBlock().Value Then
-                                            ' The bytes joined from all blocks are parsed once, as
-                                            ' a single Data, and delivered as one result.
+                                            If mAttributeDescriptorList.Count > 1 AndAlso Not mSingleBlock Then
+                                                ' A with-list reply: the joined bytes are its list of
+                                                ' results.
+                                                OnDataReceived(New AccessEntryList(mDataBlockGResult).GetEntries())
+                                                Return
+                                            End If
+                                            ' The bytes joined from all blocks are one Data, the value
+                                            ' of the descriptor asked for; it counts as a Normal reply.
                                             Dim fullData As New Landador.Driver.Cosem.Data(mDataBlockGResult)
-                                            Dim results As New List(Of GetDataResultPdu)
+                                            mDataBlockGResult.Clear()
                                             Dim result As New GetDataResultPdu
-                                            result.aab(GetDataResultPdu.GetDataResultType.Data)
-                                            result.aab(fullData)
-                                            results.Add(result)
-                                            OnDataReceived(results)
+                                            result.SetResultKind(GetDataResultPdu.GetDataResultType.Data)
+                                            result.SetDataValue(fullData)
+                                            mDaPortareValori.Add(result)
+                                            mNextInvokeId += 1
+                                            If mDaPortareValori.Count = mAttributeDescriptorList.Count Then
+                                                OnDataReceived(mDaPortareValori)
+                                                Return
+                                            End If
+                                            Dim nextAttribute As New GetRequestPdu
+                                            Dim nextNormal As New GetRequestNormal
+                                            nextNormal.SetInvokeId(New InvokeIdAndPriority(1, True, False))
+                                            nextNormal.SetTargetAttribute(mAttributeDescriptorList(mNextInvokeId))
+                                            nextAttribute.SetRequestType(GetTypeEnum.Normal)
+                                            nextAttribute.SetSubRequest(nextNormal)
+                                            OnLog(nextAttribute.ToString, True)
+                                            mTransport.SendApdu(nextAttribute.ToBytes().ToArray)
                                         Else
                                             Dim nextBlockRequest As New GetRequestPdu
                                             With nextBlockRequest
-                                                .aaj(GetTypeEnum.Next)
+                                                .SetRequestType(GetTypeEnum.Next)
                                                 Dim nextBlock As New GetRequestNext
                                                 nextBlock.SetInvokeId(New InvokeIdAndPriority(1, True, False))
                                                 ' The next request sends back the block number just
                                                 ' received.
                                                 nextBlock.SetBlockNumber(blockResponse.DataBlock().GetBlockNumber())
-                                                .aaj(nextBlock)
+                                                .SetSubRequest(nextBlock)
                                                 OnLog(.ToString, True)
-                                                mTransport.awt(.ToBytes().ToArray)
+                                                mTransport.SendApdu(.ToBytes().ToArray)
                                             End With
                                         End If
                                 End Select

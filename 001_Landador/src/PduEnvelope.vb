@@ -26,7 +26,7 @@ Friend NotInheritable Class PduEnvelope
         With Me
             ' The prefix is read first, and Pdu.Decode is then given the rest of the list.
             length = TextFormatter.ToText(data)
-            .field_pdu = Global.Pdu.Decode(data)
+            .field_pdu = Global.Landador.Pdu.Decode(data)
         End With
     End Sub
 

@@ -199,10 +199,11 @@ Partial Friend NotInheritable Class ProfileReadForm
     End Function
 
     Private Sub GenericProfileGrid_SelChange(sender As Object, e As EventArgs) Handles GenericProfileGrid.SelChange
-
+        If Not GenericProfileGrid.Selection.IsValid Then Return
 
         Dim profilo As CosemIC.ProfileGeneric = DirectCast(GenericProfileGrid.Rows(GenericProfileGrid.Selection.TopRow).DataSource, CosemIC.ProfileGeneric)
 
+        If profilo Is Nothing Then Return
         CaptureObjectGrid.DataSource = profilo.CaptureObjects
 
     End Sub
@@ -212,11 +213,14 @@ Partial Friend NotInheritable Class ProfileReadForm
     ''' </summary>
     Private Function GetProfiloSelezionato() As ProfileGeneric
         Dim igd As C1.Win.C1FlexGrid.C1FlexGrid = GenericProfileGrid
+        If Not igd.Selection.IsValid Then Return Nothing
         Return DirectCast(igd.Rows(igd.Selection.TopRow).DataSource, ProfileGeneric)
     End Function
 
 
     Private Sub ReadButton_Click(sender As Object, e As EventArgs) Handles ReadButton.Click
+        ' Nothing to read without a device and a chosen profile.
+        If _device Is Nothing OrElse GetProfiloSelezionato() Is Nothing Then Return
 
         With _device
 

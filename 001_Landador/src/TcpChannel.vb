@@ -130,14 +130,15 @@ Friend NotInheritable Class TcpChannel
 #End Region
 
     ''' <summary>
-    ''' Poll waits 10 microseconds, and a closed or reset peer makes it return True. Any exception
-    ''' text is kept in mTxRxError for the message raised by Send.
+    ''' Poll waits 10 microseconds, and a closed or reset peer makes it return True with no byte
+    ''' available; unread bytes of a late reply make it return True too, and the socket is then
+    ''' alive. Any exception text is kept in mTxRxError for the message raised by Send.
     ''' </summary>
     Public Function IsSocketAlive() As Boolean
         If mTCPClient IsNot Nothing Then
             Try
                 mTxRxError = String.Empty
-                Return Not mTCPClient.Client.Poll(10, SelectMode.SelectRead)
+                Return Not (mTCPClient.Client.Poll(10, SelectMode.SelectRead) AndAlso mTCPClient.Available = 0)
             Catch ex As Exception
                 mTxRxError = ex.Message
                 Return False
@@ -149,7 +150,13 @@ Friend NotInheritable Class TcpChannel
     Private Sub mTmrTimeout_Elapsed(ByVal sender As Object, ByVal eventArgs As System.Timers.ElapsedEventArgs) Handles mTmrTimeout.Elapsed
         mTmrTimeout.Stop()
 
-        mState = Landador.DriverIO.ConnectionStates.Connected
+        ' The connect did not complete: the pending client is dropped (its late completion then
+        ' raises nothing) and the channel stays Disconnected, so Connect can try again.
+        mState = Landador.DriverIO.ConnectionStates.Disconnected
+        If mTCPClient IsNot Nothing Then
+            mTCPClient.Close()
+            mTCPClient = Nothing
+        End If
         MyBase.OnTimeout()
     End Sub
     ''' <summary>
@@ -327,11 +334,11 @@ Friend NotInheritable Class TcpChannel
 
     ''' <summary>
     ''' One value sets both the wait for a response and the connect timer. Timer.Interval rejects
-    ''' values of zero or less.
+    ''' values of zero or less, so those keep the connect timer as it is.
     ''' </summary>
     Public Overrides Sub SetTimeout(ByVal Timeout As Integer)
         mReadTimeout = Timeout
-        mTmrTimeout.Interval = Timeout
+        If Timeout > 0 Then mTmrTimeout.Interval = Timeout
     End Sub
 
     Private mReadStart As Long
@@ -386,6 +393,7 @@ Friend NotInheritable Class TcpChannel
 
             Try
                 SetReadTimeout(mReadTimeout)
+                ActualRead = 0
                 ' Polls every 3 ms so the first byte is noticed quickly.
                 Do While Not CheckReadTimeout()
                     If mClosing Then

@@ -208,7 +208,7 @@ Public Class C1FlexGrid
 
     Private Sub mGrid_DataBindingComplete(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs) Handles mGrid.DataBindingComplete
         If mAutoResize AndAlso mGrid.Columns.Count > 0 Then
-            mGrid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.DisplayedCells)
+            mGrid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
         End If
     End Sub
 

@@ -83,16 +83,20 @@ static void variant_clear(VARIANT *v)
 }
 
 /* Copies a value: scalars (the whole 16/24 bytes, so DECIMAL, which also uses the reserved
- * words, comes along), BSTR (a copy of the string) and interfaces (one more reference).
- * Arrays, records and by-reference values are refused. */
+ * words, comes along) and BSTR (a copy of the string). An interface (Mono's wrapper of a
+ * DateTime, for one) is kept as VT_EMPTY: holding a reference would keep the managed object
+ * alive after the call, and Mono aborts when it unloads an AppDomain whose objects native code
+ * still holds. Arrays, records and by-reference values are refused. */
 static int variant_copy(VARIANT *dst, const VARIANT *src)
 {
     VARTYPE vt = src->vt;
     if ((vt & (VT_ARRAY | VT_BYREF)) || vt == VT_VARIANT || vt == VT_RECORD)
         return 0;
+    if (vt == VT_DISPATCH || vt == VT_UNKNOWN) {
+        memset(dst, 0, sizeof(*dst));
+        return 1;
+    }
     *dst = *src;
-    if ((vt == VT_DISPATCH || vt == VT_UNKNOWN) && src->u.punkVal)
-        src->u.punkVal->lpVtbl->AddRef(src->u.punkVal);
     if (vt == VT_BSTR && src->u.bstrVal) {
         dst->u.bstrVal = bstr_copy(src->u.bstrVal);
         if (!dst->u.bstrVal) {

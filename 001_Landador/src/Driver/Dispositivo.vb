@@ -836,7 +836,7 @@ Public Class Dispositivo
     Friend Function FormatMessage(ByVal detail As String) As String
         ' Requires mConnessione; without it this throws NullReferenceException. Online and
         ' SetPhase log through here.
-        Return mConnessione.bgl(Me, detail)
+        Return mConnessione.FormatDeviceMessage(Me, detail)
     End Function
 
 #End Region '------------- Funzioni interne ------------------------------------
@@ -1042,10 +1042,10 @@ Public Class Dispositivo
         ' GenericProfileList is only filled by UpdateGenericProfile, so it must run after the
         ' object list is read, or this throws.
         If aProfileGeneric Is Nothing Then Throw New Exception(My.Resources.TestiDLMS.ProfilesGenericNotAvailable & aPLogical)
-        aPSeq.apl(aProfileGeneric(2))
+        aPSeq.SetVariableName(aProfileGeneric(2))
 
         ' Richiede l'accesso selettivo per intervallo
-        aPSeq.apl(ParametrisedAccess.dl.Range)
+        aPSeq.SetSelector(ParametrisedAccess.SelectorKind.Range)
 
         ' Costruisce il parametro richiedere selective access, solo un range sull'orario
         aPRange = New Landador.Driver.Cosem.RangeDescriptor
@@ -1069,7 +1069,7 @@ Public Class Dispositivo
         aPRange.ToValue.Value = aPOctetString
 
         ' Inserisce il range nei parametri di accesso
-        aPSeq.apl(aPRange)
+        aPSeq.SetParameter(aPRange)
 
         ' Assegna i parametri alla richiesta 
         aPRequest.SubPdu(aPSeq)

@@ -205,9 +205,12 @@ Namespace Driver.CosemIC
 
         Friend Overloads Overrides Function GetAttributeDescriptors() As List(Of AttributeDescriptor)
             Dim ris As New List(Of AttributeDescriptor)
-            ' Logical-name descriptors cover the buffer (2), entries in use (7) and profile
-            ' entries (8).
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H2S))
+            ' Attributes 3 to 8, as GetSubPDUs, in the order ObjectListElement.ApplyValues
+            ' reads them; the buffer (2) is read by the profile read.
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H3S))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H4S))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H5S))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H6S))
             ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H7S))
             ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H8S))
             Return ris
@@ -276,7 +279,7 @@ Namespace Driver.CosemIC
 
         Public Sub New()
             MyBase.New()
-            LogicalName.ValueString = "0.0.?.0.0.255"
+            LogicalName.ValueString = "0.0.41.0.0.255"
             ' Fixed base name. The assignment list below is read at &HFC08.
             BaseName.Value = &HFC00US
             mClassID = ClassID.SapAssignment

@@ -13,10 +13,9 @@ Public Class Scaling
     Private mScaledLow As Double = 0
     Private mParent As Variabile
     ''' <summary>
-    ''' Only the setters rebuild mConversion. Until one runs, this initial instance is used, not one
-    ''' built from the default ranges.
+    ''' The setters rebuild mConversion; until one runs, it is built from the default ranges above.
     ''' </summary>
-    Private mConversion As Utils.LinearTransformation = New Utils.LinearTransformation(-500.44, 52.37, 10, 11)
+    Private mConversion As Utils.LinearTransformation = New Utils.LinearTransformation(mRowLow, mRowHigh, mScaledLow, mScaledHigh)
 
     Private Sub New()
     End Sub

@@ -1,5 +1,6 @@
 Imports Landador.Utils
 Imports System.Timers
+Imports System.Runtime.InteropServices
 
 Imports Landador.My.Resources
 
@@ -25,9 +26,9 @@ Partial Public Class ServerOPC
     Private Declare Function _UpdateRegistry Lib "WtOPCSvr" Alias "_UpdateRegistry@16" (ByRef GUID As Byte, ByVal ProgID As String, ByVal VerID As String, ByVal ProgIDdesc As String) As Integer
     Private Declare Function _AddLocalServiceKeysToRegistry Lib "WtOPCSvr" Alias "_AddLocalServiceKeysToRegistry@4" (ByVal ProgID As String) As Integer
     Private Declare Function _UnregisterServer Lib "WtOPCSvr" Alias "_UnregisterServer@8" (ByRef GUID As Byte, ByVal ProgID As String) As Integer
-    Private Declare Function _CreateTag Lib "WtOPCSvr" Alias "_CreateTag@28" (ByVal ItemID As String, ByVal ItemValue As Object, ByVal ItemQuality As Short, ByVal IsWriteable As Integer) As Integer
-    Private Declare Function _UpdateTag Lib "WtOPCSvr" Alias "_UpdateTag@24" (ByVal ItemHandle As Integer, ByVal NewValue As Object, ByVal NewQuality As Short) As Integer
-    Private Declare Function _UpdateTagWithTimeStamp Lib "WtOPCSvr" Alias "_UpdateTagWithTimeStamp@32" (ByVal ItemHandle As Integer, ByVal NewValue As Object, ByVal NewQuality As Short, ByVal NewTimeStamp As Long) As Integer
+    Private Declare Function _CreateTag Lib "WtOPCSvr" Alias "_CreateTag@28" (ByVal ItemID As String, <MarshalAs(UnmanagedType.Struct)> ByVal ItemValue As Object, ByVal ItemQuality As Short, ByVal IsWriteable As Integer) As Integer
+    Private Declare Function _UpdateTag Lib "WtOPCSvr" Alias "_UpdateTag@24" (ByVal ItemHandle As Integer, <MarshalAs(UnmanagedType.Struct)> ByVal NewValue As Object, ByVal NewQuality As Short) As Integer
+    Private Declare Function _UpdateTagWithTimeStamp Lib "WtOPCSvr" Alias "_UpdateTagWithTimeStamp@32" (ByVal ItemHandle As Integer, <MarshalAs(UnmanagedType.Struct)> ByVal NewValue As Object, ByVal NewQuality As Short, ByVal NewTimeStamp As Long) As Integer
     Private Declare Function _UpdateTagByName Lib "WtOPCSvr" Alias "_UpdateTagByName@24" (ByVal ItemID As String, ByVal NewValue As Object, ByVal NewQuality As Short) As Integer
     Private Declare Function _StartUpdateTags Lib "WtOPCSvr" Alias "_StartUpdateTags@0" () As Integer
     Private Declare Function _UpdateTagToList Lib "WtOPCSvr" Alias "_UpdateTagToList@24" (ByVal ItemHandle As Integer, ByVal NewValue As Object, ByVal NewQuality As Short) As Integer

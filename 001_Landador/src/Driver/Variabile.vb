@@ -135,7 +135,7 @@ Namespace Driver
         ''' Built as "connection$device$name". It is empty while the variable has no device or the
         ''' device has no connection.
         ''' </summary>
-        Friend ReadOnly Property ItemID() As String
+        Friend ReadOnly Property ItemID() As String Implements IVariable.ItemID
             Get
                 If Dispositivo Is Nothing Then Return String.Empty
                 If Dispositivo.Connessione Is Nothing Then Return String.Empty
@@ -199,7 +199,7 @@ Namespace Driver
         End Property
 
         <System.Xml.Serialization.XmlIgnore()> _
-        Public Property Value() As Object
+        Public Property Value() As Object Implements IVariable.Value
             Set(ByVal value As Object)
                 GetValore(value)
             End Set
@@ -361,21 +361,19 @@ Namespace Driver
                         Case Else
                     End Select
                 Else
-                    ' The data types are compared with Is, so this matches by reference. Only the
-                    ' same shared instances will match.
-                    If Element.DataType Is Cosem.Data.DataType.TypeEnum Then
+                    If Element.DataType = Cosem.Data.DataType.TypeEnum Then
                         mValue = CByte(v)
                         Exit Sub
-                    ElseIf Element.DataType Is Cosem.Data.DataType.BitString Then
+                    ElseIf Element.DataType = Cosem.Data.DataType.BitString Then
                         ' A bit string must arrive as List(Of Boolean). It is stored as a Boolean
                         ' array, which is what ValoreToString expects.
                         Dim br As List(Of Boolean) = CType(v, List(Of Boolean))
                         mValue = br.ToArray
                         Exit Sub
-                    ElseIf Element.DataType Is Cosem.Data.DataType.SequenceStructure Then
+                    ElseIf Element.DataType = Cosem.Data.DataType.SequenceStructure Then
                         mValue = v
                         Exit Sub
-                    ElseIf Element.DataType Is Cosem.Data.DataType.OctetString Then
+                    ElseIf Element.DataType = Cosem.Data.DataType.OctetString Then
                         If v.GetType Is GetType(Byte()) Then
                             Dim bytesString As New List(Of Byte)
                             bytesString.AddRange(CType(v, Byte()))
@@ -504,12 +502,6 @@ Namespace Driver
                             ' Types with no case here cannot be written and report OPC_E_BADTYPE.
                             msgerrore = OPCError.OPC_E_BADTYPE
                     End Select
-                    'se il driver è in simulazione scrivo e termino la routine restituendo true
-                    If mDispositivo.Connessione.IsSimulation Then
-                        Value = ValueToSet
-                        Status = StatoEnum.Connesso
-                        Return True
-                    End If
                 Catch ex As Exception
                     'Errore di type mismatch
                     msgerrore = OPCError.OPC_E_RANGE
@@ -539,6 +531,12 @@ Namespace Driver
             ' The request stays in ValueToSet, which is read through ValueToWrite, until
             ' InScrittura is set.
             If String.IsNullOrEmpty(msgerrore) Then
+                'se il driver è in simulazione scrivo e termino la routine restituendo true
+                If mDispositivo.Connessione.IsSimulation Then
+                    Me.Value = ValueToSet
+                    Status = StatoEnum.Connesso
+                    Return True
+                End If
                 'Accodo la variabile nella lista delle richieste
                 mScrivi = True
                 Return True
@@ -635,7 +633,10 @@ Namespace Driver
                 Return mNome
             End Get
             Set(ByVal value As String)
+                ' The tag leaves the server under the old ItemID and comes back under the new one.
+                Connessione.RemoveTag(Me, Quality.Good)
                 mNome = value
+                Connessione.AddTag(Me, Quality.NotConnected)
             End Set
         End Property
 
@@ -659,7 +660,7 @@ Namespace Driver
             End Set
         End Property
 
-        Friend Property Handle() As Integer
+        Friend Property Handle() As Integer Implements IVariable.Handle
             Get
                 Return mHandle
             End Get
@@ -899,7 +900,7 @@ Namespace Driver
             End Set
         End Property
 
-        Friend Property Handle() As Integer
+        Friend Property Handle() As Integer Implements IVariable.Handle
             Get
                 Return mHandle
             End Get
@@ -908,7 +909,7 @@ Namespace Driver
             End Set
         End Property
 
-        Public Property Value() As Object
+        Public Property Value() As Object Implements IVariable.Value
             Get
                 Return mValue
             End Get
@@ -929,7 +930,7 @@ Namespace Driver
         ''' A root returns its bare name. Any other item is empty unless its parent has an ID, for
         ''' example "parent.name".
         ''' </summary>
-        Friend ReadOnly Property ItemID() As String
+        Friend ReadOnly Property ItemID() As String Implements IVariable.ItemID
             Get
                 If mIsRoot Then Return mName
                 If mParent Is Nothing Then Return String.Empty

@@ -24,7 +24,7 @@ Public Class ctlSerialParameters
 			Me.cmbDataBits.Items.Add("8")
 
 			Me.cmbStopBits.Items.Add(Costanti.One)
-			Me.cmbStopBits.Items.Add(Costanti.onepointfive)
+			Me.cmbStopBits.Items.Add(Costanti.Two)
 		End If
 
 
@@ -49,11 +49,11 @@ Public Class ctlSerialParameters
 					If .StopBits = StopBitEnum.One Then
 						Me.cmbStopBits.SelectedItem = Costanti.One
 					Else
-						Me.cmbStopBits.SelectedItem = Costanti.onepointfive
+						Me.cmbStopBits.SelectedItem = Costanti.Two
 					End If
 					' Parity is stored as the list position, so the parity list order must match
 					' ParityEnum values; ControlToClass reads it back the same way.
-					Me.cmbParità.SelectedIndex = .Parity
+					If .Parity < Me.cmbParità.Items.Count Then Me.cmbParità.SelectedIndex = .Parity
 				End With
 			End If
 		End Set
@@ -101,8 +101,8 @@ Public Class ctlSerialParameters
 		End Get
 		Set(ByVal value As Boolean)
 			Me.cmbBaudrate.Enabled = Not value
-			If value = True Then
-				' Locking forces the first baud rate entry, so the baud list must not be empty.
+			If value = True AndAlso Me.cmbBaudrate.Items.Count > 0 Then
+				' Locking forces the first baud rate entry (an empty list stays empty).
 				Me.cmbBaudrate.SelectedIndex = 0
 			End If
 		End Set

@@ -475,8 +475,10 @@ Partial Friend Class frmMain
         fileNuovo()
     End Sub
     Private Sub msFileImporta_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msFileImporta.Click
+        ImportaVariabili()
     End Sub
     Private Sub msFileEsporta_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msFileEsporta.Click
+        EsportaVariabili()
     End Sub
 
     Private Sub fileNuovo()

@@ -385,7 +385,7 @@ Partial Class frmMain
         '
         Me.MyImageList1.SetImageList(Me.cmsErrori, CType(resources.GetObject(StringResolver.ResolveString(-1299196615)), System.Boolean))
         Me.cmsErrori.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.msCancellaLog})
-        Me.cmsErrori.Name = StringResolver.ResolveString(-1299196940)
+        Me.cmsErrori.Name = StringResolver.ResolveString(-1299196637)
         resources.ApplyResources(Me.cmsErrori, StringResolver.ResolveString(-1299196637))
         '
         'msCancellaLog

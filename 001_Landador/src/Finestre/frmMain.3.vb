@@ -29,6 +29,7 @@ Namespace Finestre
       NI.Icon = Icon
       SetText()
       NI.Text = App.Descrizione & mForCitect
+      NI.Visible = True
 
       TabControl.Dock = DockStyle.Fill
       grdVariabili.Dock = DockStyle.Fill
@@ -443,7 +444,7 @@ Namespace Finestre
         End If
       End With
 
-      msAiutoAbout.Text += Landador.Configurazione.App.Descrizione & StringResolver.ResolveString(-1299193422)
+      If Not msAiutoAbout.Text.EndsWith(Landador.Configurazione.App.Descrizione & StringResolver.ResolveString(-1299193422)) Then msAiutoAbout.Text += Landador.Configurazione.App.Descrizione & StringResolver.ResolveString(-1299193422)
 
       SetText()
       ' IsRunning also marks unsaved changes; closing asks to save while it is set.

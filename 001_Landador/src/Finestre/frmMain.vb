@@ -115,12 +115,12 @@ Partial Friend Class frmMain
     ''' Description, joined by the same ";" as IMP_EXP_SEP. Changing one without the other makes the
     ''' header stop matching the data rows.
     ''' </summary>
-    Private Const IMP_EXP_INTESTAZIONE As String = "Name;RefreshTime;Tipo;Indirizzo;TipoDati;Bit;Attivo;Description"
+    Friend Const IMP_EXP_INTESTAZIONE As String = "Name;RefreshTime;Tipo;Indirizzo;TipoDati;Bit;Attivo;Description"
     ''' <summary>
     ''' This is the separator between fields in both directions of the CSV exchange. It must stay
     ''' equal to the one used inside IMP_EXP_INTESTAZIONE.
     ''' </summary>
-    Private Const IMP_EXP_SEP As String = ";"
+    Friend Const IMP_EXP_SEP As String = ";"
 
     Private mIsColumnResizing As Boolean = False
 

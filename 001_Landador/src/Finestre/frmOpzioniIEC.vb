@@ -52,9 +52,8 @@ Namespace Finestre
             TxtTime.Text = dispositivo.TimeFormat
             TxtDateTime.Text = dispositivo.DateTimeFormat
 
-            ' A RetryOnLRCError above 8 or below -1 makes this assignment throw; -1 leaves nothing
-            ' selected.
-            CmbMaxRetries.SelectedIndex = dispositivo.RetryOnLRCError
+            ' A RetryOnLRCError outside the list leaves nothing selected.
+            CmbMaxRetries.SelectedIndex = If(dispositivo.RetryOnLRCError < CmbMaxRetries.Items.Count, dispositivo.RetryOnLRCError, -1)
 
             TxtDelayBetweenMessages.Value = dispositivo.DelayBetweenMessages
 

@@ -109,7 +109,7 @@ Namespace Obis
                 Dim i As Integer = line.IndexOf("Entry[" & group)
                 Dim e As Integer = line.IndexOf("]", i)
                 Dim v As Integer = value
-                Dim n As String = line.Substring(i + 3, e - i - 3).Trim
+                Dim n As String = line.Substring(i + 7, e - i - 7).Trim
                 v += CInt(n)
                 line = line.Substring(0, i) & v & line.Substring(e + 1)
             End While

@@ -35,9 +35,8 @@ Public Class CaptureObject
 
                 'logical-name
                 If .Elements(1).Type = Data.DataType.OctetString Then
-                    ' Sets the field's Value directly rather than through LogicalName, so a
-                    ' decoded entry has no Description until LogicalName is assigned.
-                    mLogicalName.Value = CType(.Elements(1).Value, OctetString).Value
+                    ' Through LogicalName, so a decoded entry gets its Description too.
+                    LogicalName = CType(.Elements(1).Value, OctetString)
                 Else
                     Throw New PduException(StringResolver.ResolveString(-1299210708) & CType(.Elements(1).Type, System.Enum).ToString)
                 End If

@@ -71,7 +71,7 @@ Public Class DemandRegister
         End Get
     End Property
 
-    Friend Overrides Function GetObjectInstance() As List(Of AccessRequest)
+    Friend Overrides Function GetSubPDUs() As List(Of AccessRequest)
         Dim subPDUDescriptorList As New List(Of AccessRequest)
         subPDUDescriptorList.Add(New AccessRequest(SN_CurrentAverageValue))
         subPDUDescriptorList.Add(New AccessRequest(SN_LastAverageValue))
@@ -82,7 +82,7 @@ Public Class DemandRegister
     Friend Overrides Function GetAttributeDescriptors() As List(Of AttributeDescriptor)
         Dim attributeDescriptorList As New List(Of AttributeDescriptor)
 
-        ' Same order as GetObjectInstance, so attribute 4 lines up with SN_ScalerUnit.
+        ' Same order as GetSubPDUs, so attribute 4 lines up with SN_ScalerUnit.
         attributeDescriptorList.Add(New AttributeDescriptor(LogicalName, ClassID, 2)) 'current average
         attributeDescriptorList.Add(New AttributeDescriptor(LogicalName, ClassID, 3)) 'last average
         attributeDescriptorList.Add(New AttributeDescriptor(LogicalName, ClassID, 4))

@@ -9,7 +9,7 @@ Public Class ExtendedRegister
     Inherits Register
 
     Public Sub New()
-        mClassID = ClassID.Register
+        mClassID = ClassID.ExtRegister
     End Sub
 
     Private _status As Object 'immutable
@@ -55,7 +55,7 @@ Public Class ExtendedRegister
     ''' Kept in the same attribute order as GetAttributeDescriptors, from value through capture
     ''' time.
     ''' </summary>
-    Friend Overrides Function GetObjectInstance() As List(Of AccessRequest)
+    Friend Overrides Function GetSubPDUs() As List(Of AccessRequest)
         Dim subPDUList As New List(Of AccessRequest)
         subPDUList.Add(New AccessRequest(SN_Value))
         subPDUList.Add(New AccessRequest(SN_ScalerUnit))

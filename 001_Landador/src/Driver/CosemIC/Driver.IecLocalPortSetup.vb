@@ -189,7 +189,7 @@ Public Class IecLocalPortSetup
     ''' Only attributes 2 to 6 are requested, and the password short names are not read here. The
     ''' order is the same as in GetAttributeDescriptors.
     ''' </summary>
-    Friend Overrides Function GetObjectInstance() As List(Of AccessRequest)
+    Friend Overrides Function GetSubPDUs() As List(Of AccessRequest)
         Dim subPDUList As New List(Of AccessRequest)
         subPDUList.Add(New AccessRequest(SN_Mode))
         subPDUList.Add(New AccessRequest(SN_Baudrate))

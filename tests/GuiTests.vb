@@ -1,0 +1,239 @@
+Imports System.Threading
+Imports Landador.Driver
+Imports Landador.Finestre
+
+''' <summary>
+''' Part 001's dialogs and the CSV exchange of frmMain, through their own save code: the variables'
+''' CSV export and import, the connection / device / variable dialogs, and the progress window's
+''' Cancel. WinForms: run under xvfb-run.
+''' </summary>
+Public Class GuiTests
+    Implements IDisposable
+
+    Private Shared sCounter As Integer
+    Private ReadOnly mProject As New Project
+    Private ReadOnly mPrevious As Project
+
+    Public Sub New()
+        If Application2.Log() Is Nothing Then Application2.SetLog(New Landador.McLog.Log("GuiTests", False))
+        mPrevious = Application2.Project()
+        Application2.SetProject(mProject)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mProject.Connessioni.RemoveAll()
+        Application2.SetProject(mPrevious)
+    End Sub
+
+    ''' <summary>A connection of the test project (unique name: all tags share one server) with one IEC device.</summary>
+    Private Function NewDevice() As Dispositivo
+        Dim c As New Connessione
+        c.Name = "GT" & Interlocked.Increment(sCounter).ToString(Globalization.CultureInfo.InvariantCulture)
+        mProject.Connessioni.Add(c)
+        Dim d As New Dispositivo
+        d.Name = "D1"
+        d.ProtocolType = ProtocolType.IEC
+        c.Dispositivi.Add(d)
+        Return d
+    End Function
+
+    Private Shared Function NewVariable(ByVal name As String, ByVal address As String, ByVal type As ProtocolDataType, ByVal active As Boolean, ByVal description As String) As Variabile
+        Dim v As New Variabile
+        v.Name = name
+        v.Indirizzo = address
+        v.TipoDati = type
+        v.Attivo = active
+        v.Description = description
+        Return v
+    End Function
+
+    Private Shared Function Snapshot(ByVal d As Dispositivo) As String()
+        Return d.Variabili.Select(Function(v) String.Join("|", v.Name, v.Indirizzo, v.TipoDati, v.Attivo, v.Description)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub CsvExport_ThenImportIntoAnotherDevice_GivesTheSameVariables()
+        Dim source As Dispositivo = NewDevice()
+        source.Variabili.Add(NewVariable("Energia", "1.8.0", ProtocolDataType.TypeFloat32, True, "Energia attiva"))
+        source.Variabili.Add(NewVariable("Seriale", "0.0.0", ProtocolDataType.TypeVisibleString, False, "Numero di serie"))
+        Dim target As Dispositivo = NewDevice()
+        ' A variable of the same name is modified, not added twice.
+        target.Variabili.Add(NewVariable("Energia", "2.8.0", ProtocolDataType.TypeFloat32, False, "vecchia"))
+
+        Dim csv As String = VariabiliCsv.Esporta(source, frmMain.IMP_EXP_INTESTAZIONE, frmMain.IMP_EXP_SEP)
+        Dim lines() As String = csv.Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+        Assert.Equal(frmMain.IMP_EXP_INTESTAZIONE, lines(0))
+
+        Dim result As VariabiliCsv.Esito = VariabiliCsv.Importa(target, lines, frmMain.IMP_EXP_INTESTAZIONE, frmMain.IMP_EXP_SEP, Application2.Log())
+
+        Assert.Null(result.Errore)
+        Assert.Equal(1, result.Aggiunte)
+        Assert.Equal(1, result.Modificate)
+        Assert.Equal(Snapshot(source), Snapshot(target))
+        Assert.Same(target, target.Variabili(1).Dispositivo)
+    End Sub
+
+    <Fact>
+    Public Sub CsvImport_WrongHeader_IsRejectedAndChangesNothing()
+        Dim d As Dispositivo = NewDevice()
+        d.Variabili.Add(NewVariable("V1", "1.8.0", ProtocolDataType.TypeFloat32, True, "uno"))
+        Dim lines() As String = {"Name;Indirizzo;TipoDati", "V2;2.8.0;" & CInt(ProtocolDataType.TypeFloat32)}
+
+        Dim result As VariabiliCsv.Esito = VariabiliCsv.Importa(d, lines, frmMain.IMP_EXP_INTESTAZIONE, frmMain.IMP_EXP_SEP, Nothing)
+
+        Assert.Equal(Global.Landador.My.Resources.TestiCommon.ImportErrorCSV, result.Errore)
+        Assert.Equal(New String() {"V1"}, d.Variabili.Select(Function(v) v.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub CsvImport_BadRow_IsRejectedBeforeAnyChange()
+        Dim d As Dispositivo = NewDevice()
+        Dim header As String = frmMain.IMP_EXP_INTESTAZIONE
+        Dim ok As String = String.Join(";", "A", "15", "x", "1.8.0", CInt(ProtocolDataType.TypeFloat32), "0", "1", "")
+        Dim badActive As String = String.Join(";", "B", "15", "x", "2.8.0", CInt(ProtocolDataType.TypeFloat32), "0", "forse", "")
+
+        Dim result As VariabiliCsv.Esito = VariabiliCsv.Importa(d, {header, ok, badActive}, header, frmMain.IMP_EXP_SEP, Nothing)
+
+        Assert.EndsWith(Global.Landador.My.Resources.TestiCommon.ImportErrorActive, result.Errore)
+        Assert.Empty(d.Variabili)
+        result = VariabiliCsv.Importa(d, {header, "A;15;x;1.8.0"}, header, frmMain.IMP_EXP_SEP, Nothing)
+        Assert.EndsWith(Global.Landador.My.Resources.TestiCommon.ImportErrorNum, result.Errore)
+    End Sub
+
+    <Fact>
+    Public Sub Dialogs_AddConnectionDeviceAndVariable_ThroughTheirSaveCode()
+        Dim existing As Dispositivo = NewDevice()
+        Dim taken As String = existing.Connessione.Name
+
+        Using cf As New ConnectionForm()
+            cf.txtNome.Text = taken
+            cf.txtHost.Text = "127.0.0.1"
+            cf.nudPorta.Value = 4059
+            cf.txtDescrizione.Text = "contatore"
+            Assert.True(cf.Salva())
+            Dim conn As Connessione = cf.Connessione
+            Assert.Contains(conn, mProject.Connessioni)
+            ' The name was taken: the dialog made it unique.
+            Assert.NotEqual(taken, conn.Name)
+            Assert.Single(mProject.Connessioni, Function(c) c.Name = conn.Name)
+            Assert.Equal("127.0.0.1", conn.HostRemoto)
+            Assert.Equal(4059, conn.PortaRemota)
+            Assert.Equal("contatore", conn.Description)
+
+            Dim connNode As New ConnectionTreeNode(conn)
+            Using df As New DeviceForm(connNode, Nothing)
+                df.txtNome.Text = "Contatore1"
+                df.cmbProtocollo.SelectedItem = ProtocolType.IEC
+                df.txtIndirizzoIEC.Text = "12345678"
+                Assert.True(df.Salva())
+                Assert.Equal(DeviceForm.DeviceFormAction.None, df.Azione)
+            End Using
+            Dim disp As Dispositivo = Assert.Single(conn.Dispositivi)
+            Assert.Equal("Contatore1", disp.Name)
+            Assert.Equal("12345678", disp.IndirizzoIEC)
+            Assert.Same(conn, disp.Connessione)
+
+            Using vf As New VariableForm(New DeviceTreeNode(disp))
+                vf.txtNome.Text = "Energia"
+                vf.txtIndirizzo.Text = "1.8.0"
+                vf.cmbTipoDati.SelectedItem = ProtocolDataType.TypeFloat32
+                Assert.True(vf.Salva())
+            End Using
+            Dim v As Variabile = Assert.Single(disp.Variabili)
+            Assert.Equal("Energia", v.Name)
+            Assert.Equal("1.8.0", v.Indirizzo)
+            Assert.Equal(CInt(ProtocolDataType.TypeFloat32), v.TipoDati)
+            Assert.Same(disp, v.Dispositivo)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusWindow_Cancel_RaisesCancelAndTheModalShowReturns()
+        Using s As New Landador.Background.Stato
+            Dim cancelled As Integer = 0
+            AddHandler s.Cancel, Sub(sender, e)
+                                     cancelled += 1
+                                     s.Close()
+                                 End Sub
+            For round As Integer = 1 To 2
+                ' The window is shown again for every read: the same instance, not disposed.
+                Using t As New System.Windows.Forms.Timer With {.Interval = 200}
+                    AddHandler t.Tick, Sub(sender, e)
+                                           t.Stop()
+                                           s.Percent = 50
+                                           s.btnAnnulla.PerformClick()
+                                       End Sub
+                    ' Should Cancel not close the window, this ends the modal loop so the test fails instead of hanging.
+                    Using watchdog As New System.Windows.Forms.Timer With {.Interval = 5000}
+                        AddHandler watchdog.Tick, Sub(sender, e)
+                                                      watchdog.Stop()
+                                                      s.DialogResult = DialogResult.Abort
+                                                      s.Hide()
+                                                  End Sub
+                        t.Start()
+                        watchdog.Start()
+                        s.Show("lettura " & round, Landador.Background.WindowOptions.Modal)
+                    End Using
+                End Using
+                Assert.Equal(round, cancelled)
+                Assert.False(s.Visible)
+                Assert.False(s.IsDisposed)
+                Assert.Equal("lettura " & round, s.Text)
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MainWindow_CopyPasteDeleteDevice_AndStartStop()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "GuiTests_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Application2.SetSettings(Settings.Restore(IO.Path.Combine(dir, "settings.xml")))
+        Application2.SetLicenceSettings(LicenceSettings.RestoreOrEmpty(IO.Path.Combine(dir, "licence.xml")))
+        Application2.ApplyLanguage()
+        Dim f As New frmMain
+        Application2.SetMainForm(f)
+        Try
+            f.Show()
+            Application.DoEvents()
+            ' The window's Load made a new project: the device goes in through the model.
+            Dim d As Dispositivo = NewDevice()
+            Application2.SetProject(mProject)
+            d.Variabili.Add(NewVariable("V1", "1.8.0", ProtocolDataType.TypeFloat32, True, ""))
+            f.updateTV()
+            Dim conn As Connessione = d.Connessione
+            Dim connNode As TreeNode = f.TV.Nodes(conn.Name)
+            f.TV.SelectedNode = connNode.Nodes(0)
+            f.TV.Focus()
+            Application.DoEvents()
+            Assert.Equal(2, f.grdVariabili.Rows.Count)
+            Assert.Same(d.Variabili(0), f.grdVariabili.Rows(1).DataSource)
+
+            f.msEditCopia.PerformClick()
+            f.msEditIncolla.PerformClick()
+            Assert.Equal(New String() {"D1", "D1_1"}, conn.Dispositivi.Select(Function(x) x.Name).ToArray())
+            Assert.Equal(2, connNode.Nodes.Count)
+            Dim copy As Dispositivo = conn.Dispositivi(1)
+            Assert.Equal("V1", Assert.Single(copy.Variabili).Name)
+            Assert.NotSame(d.Variabili(0), copy.Variabili(0))
+
+            f.TV.SelectedNode = connNode.Nodes(1)
+            f.TV.Focus()
+            f.msEditElimina.PerformClick()
+            Assert.Equal(New String() {"D1"}, conn.Dispositivi.Select(Function(x) x.Name).ToArray())
+            Assert.Equal(1, connNode.Nodes.Count)
+
+            f.msStart.PerformClick()
+            Assert.True(Application2.IsTagWriteEnabled())
+            Assert.True(f.msStop.Visible)
+            f.msStop.PerformClick()
+            Assert.False(Application2.IsTagWriteEnabled())
+            Assert.True(f.msStart.Visible)
+        Finally
+            Application2.SetRunning(False)
+            f.Dispose()
+            Application2.SetMainForm(Nothing)
+            IO.Directory.Delete(dir, True)
+        End Try
+    End Sub
+
+End Class
