@@ -192,11 +192,45 @@ Public Class DlmsCoreTests
     End Sub
 
     <Fact>
+    Public Sub SetRequestNormalAndItsResponse()
+        Dim ln As New OctetString
+        ln.ValueString = "1.0.1.8.0.255"
+        Dim value As New CData
+        value.Value = New TypeUnsigned32 With {.Value = 5}
+        Dim normal As New NormalSetRequest
+        normal.SetInvokeIdAndPriority(New InvokeIdAndPriority(1, True, False))
+        normal.SetAttributeDescriptor(New AttributeDescriptor(ln, Driver.CosemIC.ClassID.Register, 2))
+        normal.SetData(value)
+        Dim req As New SetRequestPdu
+        req.SetSetType(SetTypeEnum.Normal)
+        req.SetSubPdu(normal)
+        Assert.Equal("C1 01 41 00 03 01 00 01 08 00 FF 02 00 06 00 00 00 05", ToHex(req.ToBytes()))
+
+        Dim ok = Assert.IsType(Of SetResponsePdu)(Pdu.Decode(Hex("C5 01 41 00")))
+        Assert.Equal(DataAccessResult.DataAccessResultValues.Success, CType(ok.GetSubPdu(), NormalSetResponse).GetResult().Value)
+        Dim denied = CType(Pdu.Decode(Hex("C5 01 41 03")), SetResponsePdu)
+        Assert.Equal(DataAccessResult.DataAccessResultValues.ReadWriteDenied, CType(denied.GetSubPdu(), NormalSetResponse).GetResult().Value)
+    End Sub
+
+    <Fact>
     Public Sub ExceptionResponseIsDecoded()
         Dim ex = Assert.IsType(Of ExceptionResponsePdu)(Pdu.Decode(Hex("D8 01 02")))
         Assert.Equal(ExceptionResponsePdu.ExceptionStateErrorValues.ServiceNotAllowed, ex.StateError())
         Assert.Equal(ExceptionResponsePdu.ExceptionServiceErrorValues.ServiceNotSupported, ex.ServiceError())
         Assert.False(String.IsNullOrEmpty(ex.ToString()))
+    End Sub
+
+    <Theory>
+    <InlineData("61 1F A1 09 06 07 60 85 74 05 08 01 01 A2 03 02 01 01 A3 05 A1 03 02 01 00 BE 06 04 04 0E 01 06 01")>
+    <InlineData("C4 01 41 00 02 03 12 00 05 09 06 01 00 01 08 00 FF 19 07 E6 0C 10 05 0A 1E 00 FF 80 00 00")>
+    <InlineData("C4 02 41 00 00 00 00 01 00 06 01 02 06 00 00 00")>
+    <InlineData("C4 03 41 02 00 11 07 01 04")>
+    <InlineData("0C 02 00 0A 03 41 42 43 01 03")>
+    <InlineData("C5 01 41 03")>
+    <InlineData("63 03 80 01 00")>
+    Public Sub ReceivedApdusGiveTheirLogText(ByVal apdu As String)
+        ' AssociationClient logs every received APDU's text before it handles it.
+        Assert.False(String.IsNullOrEmpty(Pdu.Decode(Hex(apdu)).ToString()))
     End Sub
 
     <Fact>

@@ -259,7 +259,8 @@ Partial Public Class ServerOPC
         ResultValue = 0
 
         ' get handle and write value into item...
-        Dim item As IVariable = Items(HandleItemValue)
+        Dim item As IVariable = Nothing
+        Items.TryGetValue(HandleItemValue, item)
         If item Is Nothing Then
             Exit Sub
         Else
@@ -308,7 +309,8 @@ Partial Public Class ServerOPC
 
     Private Sub ItemRemovedCallBack(ByVal HandleItemValue As Integer, ByVal AccessPath As String, ByVal Itemid As String)
         Dim EventMessage As String = TestiCommon.OPC_Removed_Item
-        Dim item As IVariable = Items(HandleItemValue)
+        Dim item As IVariable = Nothing
+        Items.TryGetValue(HandleItemValue, item)
         If Not item Is Nothing Then
             _SuspendTagUpdates(item.Handle, -1)
             item.Subscribed = False
