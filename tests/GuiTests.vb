@@ -3,9 +3,9 @@ Imports Landador.Driver
 Imports Landador.Finestre
 
 ''' <summary>
-''' Part 001's dialogs and the CSV exchange of frmMain, through their own save code: the variables'
-''' CSV export and import, the connection / device / variable dialogs, and the progress window's
-''' Cancel. WinForms: run under xvfb-run.
+''' Part 001's windows through their own code: the variables' CSV export and import, the
+''' connection / device / variable dialogs' save code, the progress window's Cancel, and the main
+''' window's edit commands and polling against the meter stand-in. WinForms: run under xvfb-run.
 ''' </summary>
 Public Class GuiTests
     Implements IDisposable
@@ -183,10 +183,24 @@ Public Class GuiTests
         End Using
     End Sub
 
+    ''' <summary>The meter stand-in's sample data file (stubs/meter/meter.txt), found upwards from the tests.</summary>
+    Private Shared Function MeterFile() As String
+        Dim dir As String = IO.Path.GetDirectoryName(GetType(GuiTests).Assembly.Location)
+        Do While Not String.IsNullOrEmpty(dir)
+            Dim f As String = IO.Path.Combine(dir, "stubs", "meter", "meter.txt")
+            If IO.File.Exists(f) Then Return f
+            If IO.File.Exists(IO.Path.Combine(dir, "meter.txt")) Then Return IO.Path.Combine(dir, "meter.txt")
+            dir = IO.Path.GetDirectoryName(dir)
+        Loop
+        Throw New IO.FileNotFoundException("stubs/meter/meter.txt")
+    End Function
+
     <Fact>
-    Public Sub MainWindow_CopyPasteDeleteDevice_AndStartStop()
+    Public Sub MainWindow_CopyPasteDeleteDevice_AndPollTheMeter()
         Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "GuiTests_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
+        Dim oldSettings As Settings = Application2.Settings()
+        Dim oldLicence As LicenceSettings = Application2.LicenceSettings()
         Application2.SetSettings(Settings.Restore(IO.Path.Combine(dir, "settings.xml")))
         Application2.SetLicenceSettings(LicenceSettings.RestoreOrEmpty(IO.Path.Combine(dir, "licence.xml")))
         Application2.ApplyLanguage()
@@ -222,16 +236,40 @@ Public Class GuiTests
             Assert.Equal(New String() {"D1"}, conn.Dispositivi.Select(Function(x) x.Name).ToArray())
             Assert.Equal(1, connNode.Nodes.Count)
 
-            f.msStart.PerformClick()
-            Assert.True(Application2.IsTagWriteEnabled())
-            Assert.True(f.msStop.Visible)
-            f.msStop.PerformClick()
+            ' Polling against the meter stand-in: the value read reaches the variables grid.
+            Dim meter As New MeterStandIn.Meter(MeterFile())
+            meter.Start(0)
+            Try
+                conn.TipoConnessione = TipiConnessione.TCP
+                conn.HostRemoto = "127.0.0.1"
+                conn.PortaRemota = meter.Port
+                d.IndirizzoIEC = "12345678"
+                d.PasswordLogin = "00000000"
+                d.Attivo = True
+                f.TV.SelectedNode = connNode.Nodes(0)
+                f.msStart.PerformClick()
+                Assert.True(Application2.IsTagWriteEnabled())
+                Assert.True(f.msStop.Visible)
+                Dim shown As Variabile = CType(f.grdVariabili.Rows(1).DataSource, Variabile)
+                Dim limit As DateTime = DateTime.Now.AddSeconds(15)
+                Do While shown.LastReadTime = "Mai" AndAlso DateTime.Now < limit
+                    Application.DoEvents()
+                    Thread.Sleep(50)
+                Loop
+                Assert.Same(d.Variabili(0), shown)
+                Assert.Equal(1234.567, Convert.ToDouble(shown.Value, Globalization.CultureInfo.InvariantCulture), 3)
+                f.msStop.PerformClick()
+            Finally
+                meter.Stop()
+            End Try
             Assert.False(Application2.IsTagWriteEnabled())
             Assert.True(f.msStart.Visible)
         Finally
             Application2.SetRunning(False)
             f.Dispose()
             Application2.SetMainForm(Nothing)
+            Application2.SetSettings(oldSettings)
+            Application2.SetLicenceSettings(oldLicence)
             IO.Directory.Delete(dir, True)
         End Try
     End Sub

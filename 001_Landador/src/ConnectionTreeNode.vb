@@ -34,6 +34,9 @@ Friend NotInheritable Class ConnectionTreeNode
     End Sub
 
     Private Sub mConn_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles mConn.PropertyChanged
+        ' A renamed connection shows its new name; the connections grid shows the new values.
+        RefreshName()
+        If Application2.MainForm IsNot Nothing Then Application2.MainForm.bsConnessione.ResetBindings(False)
     End Sub
 
     ''' <summary>

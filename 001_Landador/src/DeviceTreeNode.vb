@@ -49,8 +49,8 @@ Friend NotInheritable Class DeviceTreeNode
         With Application2.MainForm.StatusForm
             .Options = Landador.Background.WindowOptions.ShowPercent
             ' Multiplying before the integer division keeps precision: index 3 of count 8 gives
-            ' 300 \ 8 = 37. A count of 0 leaves the percentage as it is.
-            If count > 0 Then .Percent = index * 100 \ count
+            ' 300 \ 8 = 37. A count of 0 throws DivideByZeroException.
+            .Percent = index * 100 \ count
             .Text = My.Resources.TestiDlms.LetturaObjectListFormat(disp.Name, index, count)
         End With
     End Sub

@@ -87,15 +87,5 @@ Partial Friend NotInheritable Class LicenseInfoDialog
     Private Sub btnTipoLicenza_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LicenseTypeButton.Click
         Application2.LicenceSettings.SoftwareLicence = True
         Application2.LicenceSettings.Save(Application2.CommonConfigFilePath)
-        mCambioTipo = True
-    End Sub
-
-    ''' <summary>Set by the licence-type button: only that Cancel makes frmMain reopen the licence dialog.</summary>
-    Private mCambioTipo As Boolean
-
-    ''' <summary>Closing the window is not a licence-type switch, so it returns Abort rather than Cancel.</summary>
-    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
-        If Not mCambioTipo AndAlso (DialogResult = DialogResult.Cancel OrElse DialogResult = DialogResult.None) Then DialogResult = DialogResult.Abort
-        MyBase.OnFormClosing(e)
     End Sub
 End Class

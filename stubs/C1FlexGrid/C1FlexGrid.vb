@@ -207,9 +207,13 @@ Public Class C1FlexGrid
     End Sub
 
     Private Sub mGrid_DataBindingComplete(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs) Handles mGrid.DataBindingComplete
-        If mAutoResize AndAlso mGrid.Columns.Count > 0 Then
-            mGrid.AutoResizeColumns(DataGridViewAutoSizeColumnsMode.AllCells)
-        End If
+        ' The columns fit their content and header; without data they keep the layout's widths.
+        If Not mAutoResize OrElse mGrid.Rows.Count = 0 Then Return
+        For Each c As DataGridViewColumn In mGrid.Columns
+            If c.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill Then Continue For
+            c.Width = Math.Max(c.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCellsExceptHeader, True),
+                               c.GetPreferredWidth(DataGridViewAutoSizeColumnMode.ColumnHeader, True))
+        Next
     End Sub
 
 #End Region

@@ -95,6 +95,8 @@ Public NotInheritable Class RowCollection
             Return mGrid.RowTemplate.Height
         End Get
         Set(ByVal value As Integer)
+            ' Never lower than the text needs: the grid's font may be taller than C1's default.
+            value = Math.Max(value, mGrid.Font.Height + 6)
             mGrid.RowTemplate.Height = value
             For Each r As DataGridViewRow In mGrid.Rows
                 r.Height = value

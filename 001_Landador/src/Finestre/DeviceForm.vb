@@ -62,6 +62,8 @@ Friend Class DeviceForm
         If disp Is Nothing Then
             mDisp = New Dispositivo
             mDisp.Name = frmMain.NomeDispositivoUnico(conn.GetConnection(), "Disp1")
+            ' A new device is polled unless the user turns it off.
+            mDisp.Attivo = True
             Text = My.Resources.TestiCommon.AggiungiDispositivo1
         Else
             mDisp = disp.GetDevice()

@@ -53,7 +53,7 @@ Public Class ctlSerialParameters
 					End If
 					' Parity is stored as the list position, so the parity list order must match
 					' ParityEnum values; ControlToClass reads it back the same way.
-					If .Parity < Me.cmbParità.Items.Count Then Me.cmbParità.SelectedIndex = .Parity
+					Me.cmbParità.SelectedIndex = .Parity
 				End With
 			End If
 		End Set
@@ -101,8 +101,8 @@ Public Class ctlSerialParameters
 		End Get
 		Set(ByVal value As Boolean)
 			Me.cmbBaudrate.Enabled = Not value
-			If value = True AndAlso Me.cmbBaudrate.Items.Count > 0 Then
-				' Locking forces the first baud rate entry (an empty list stays empty).
+			If value = True Then
+				' Locking forces the first baud rate entry, so the baud list must not be empty.
 				Me.cmbBaudrate.SelectedIndex = 0
 			End If
 		End Set

@@ -659,7 +659,6 @@ Partial Friend Class frmMain
                 Case StringResolver.ResolveString(-1299196807)
                     Dim cr As CellRange = Me.grdDisp.Selection
                     If cr.IsValid Then
-                        Dim cn As Connessione = CType(TV.SelectedNode, ConnectionTreeNode).GetConnection()
                         ' rimuovo!
                         Dim i As Integer
                         For i = cr.BottomRow To cr.TopRow Step -1

@@ -52,8 +52,9 @@ Namespace Finestre
             TxtTime.Text = dispositivo.TimeFormat
             TxtDateTime.Text = dispositivo.DateTimeFormat
 
-            ' A RetryOnLRCError outside the list leaves nothing selected.
-            CmbMaxRetries.SelectedIndex = If(dispositivo.RetryOnLRCError < CmbMaxRetries.Items.Count, dispositivo.RetryOnLRCError, -1)
+            ' A RetryOnLRCError above 8 or below -1 makes this assignment throw; -1 leaves nothing
+            ' selected.
+            CmbMaxRetries.SelectedIndex = dispositivo.RetryOnLRCError
 
             TxtDelayBetweenMessages.Value = dispositivo.DelayBetweenMessages
 
