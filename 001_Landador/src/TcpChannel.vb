@@ -237,15 +237,16 @@ Friend NotInheritable Class TcpChannel
             mClosing = False
             mTCPClient = New TcpClient
 
-            mTCPClient.BeginConnect(mTCPParameters.Hostname, mTCPParameters.Port, New AsyncCallback(AddressOf TCPOpenCallback), Nothing)
-
             '------------------------------------------
-            '   Imposta il time out
+            '   Imposta il time out (prima della connessione, che può completarsi subito e fermarlo)
             '------------------------------------------
             mTmrTimeout.AutoReset = False
             mTmrTimeout.Start()
 
+            mTCPClient.BeginConnect(mTCPParameters.Hostname, mTCPParameters.Port, New AsyncCallback(AddressOf TCPOpenCallback), Nothing)
+
         Catch MySocketException As SocketException
+            mTmrTimeout.Stop()
             ' errore nell'apertura della porta
             MyBase.OnError("Errore connessione: " & MySocketException.ErrorCode & " " & MySocketException.Message)
         End Try

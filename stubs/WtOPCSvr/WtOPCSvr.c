@@ -84,9 +84,12 @@ static void variant_clear(VARIANT *v)
 
 /* Copies a value: scalars (the whole 16/24 bytes, so DECIMAL, which also uses the reserved
  * words, comes along) and BSTR (a copy of the string). An interface (Mono's wrapper of a
- * DateTime, for one) is kept as VT_EMPTY: holding a reference would keep the managed object
- * alive after the call, and Mono aborts when it unloads an AppDomain whose objects native code
- * still holds. Arrays, records and by-reference values are refused. */
+ * DateTime, for one) is kept as VT_EMPTY: a reference held here would be released later from
+ * native code (RemoveTag, the next update), and Mono 6.8's Release, when the count drops to 0,
+ * leaves a handle to the object on the calling thread; if that thread outlives an AppDomain
+ * (xunit's runner thread in a test class's Dispose removing a device), unloading the domain
+ * aborts ("mono_object_domain (elem->o) != domain"). Arrays, records and by-reference values are
+ * refused. */
 static int variant_copy(VARIANT *dst, const VARIANT *src)
 {
     VARTYPE vt = src->vt;
