@@ -170,8 +170,12 @@ Namespace Finestre
       End If
     End Sub
 
+    ' Set before Application.Exit: Mono's Exit raises Closing again for each open form.
+    Private mUscita As Boolean
+
     'frm chiusura
     Private Sub frm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+      If mUscita Then Exit Sub
       If Application2.IsRunning() Then
         ' OkCancel (1) Or AbortRetryIgnore (2) gives 3, the YesNoCancel value, so the buttons are
         ' Yes, No and Cancel. No saves settings without saving the file.
@@ -201,6 +205,7 @@ Namespace Finestre
       clCount = Application2.GetServerOpc().ClientConnections
       ' With no clients and polling stopped, the application exits at once.
       If clCount = 0 AndAlso Application2.IsTagWriteEnabled() = False Then
+        mUscita = True
         Application.Exit()
       Else
         If Application2.IsTagWriteEnabled() = True Then
@@ -230,10 +235,12 @@ Namespace Finestre
       ' clears the flag and keeps the form open.
       If Application2.IsClientNotifyEnabled() Then
         If MsgBox(My.Resources.TestiCommon.strOPC1, MsgBoxStyle.Exclamation Or MsgBoxStyle.YesNo, My.Resources.TestiCommon.strOPCServer3) = MsgBoxResult.Yes Then
+          mUscita = True
           Application.Exit()
         End If
         Application2.SetClientNotifyEnabled(False)
       Else
+        mUscita = True
         Application.Exit()
       End If
     End Sub
