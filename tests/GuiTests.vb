@@ -264,6 +264,20 @@ Public Class GuiTests
             End Try
             Assert.False(Application2.IsTagWriteEnabled())
             Assert.True(f.msStart.Visible)
+
+            ' Sorting the variables grid: clicks on the name column's header, one per direction.
+            d.Variabili.Add(NewVariable("A0", "2.8.0", ProtocolDataType.TypeFloat32, True, ""))
+            f.AggiornaGrids()
+            Dim griglia As DataGridView = f.grdVariabili.Controls.OfType(Of DataGridView)().Single()
+            Dim clic As Reflection.MethodInfo = GetType(DataGridView).GetMethod("OnColumnHeaderMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim nomi As Func(Of String()) = Function() {CType(f.grdVariabili.Rows(1).DataSource, Variabile).Name, CType(f.grdVariabili.Rows(2).DataSource, Variabile).Name}
+            Assert.Equal(New String() {"V1", "A0"}, nomi())
+            For Each attesa In {New With {.Nomi = New String() {"A0", "V1"}, .Freccia = SortOrder.Ascending},
+                                New With {.Nomi = New String() {"V1", "A0"}, .Freccia = SortOrder.Descending}}
+                clic.Invoke(griglia, {New DataGridViewCellMouseEventArgs(2, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))})
+                Assert.Equal(attesa.Nomi, nomi())
+                Assert.Equal(attesa.Freccia, griglia.Columns(2).HeaderCell.SortGlyphDirection)
+            Next
         Finally
             Application2.SetRunning(False)
             f.Dispose()
