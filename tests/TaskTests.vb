@@ -171,6 +171,26 @@ Public Class TaskTests
         Assert.True(WaitFor(Function() mMeter.ValueOf("1.0.1.8.0.255") IsNot Nothing AndAlso mMeter.ValueOf("1.0.1.8.0.255").Contains("12345680")))
     End Sub
 
+    ''' <summary>The meter refuses a SET/WRITE of a read-only attribute: the variable keeps the value read.</summary>
+    <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub DlmsWriteRefusedByMeterKeepsValueRead(ByVal ln As Boolean)
+        Dim d As Dispositivo = DlmsDevice("W1", ln)
+        Dim voltage As Variabile = DlmsVar("Voltage", 3, "1.0.32.7.0.255", &H220US, ProtocolDataType.TypeUnsigned16)
+        d.Variabili.Add(voltage)
+        Dim newValue As Object = 2400
+        Assert.True(voltage.WriteValue(newValue))
+
+        mConn.Connetti()
+
+        Assert.True(WaitFor(Function() d.IsWaiting AndAlso Not voltage.Scrivi))
+        Assert.NotEqual(StatoEnum.Connesso, voltage.Status)
+        ' 2301 V with scaler -1, as read before the write.
+        Assert.Equal(230.1, CDbl(voltage.Value), 3)
+        Assert.Contains("2301", mMeter.ValueOf("1.0.32.7.0.255"))
+    End Sub
+
     <Fact>
     Public Sub ReadoutFillsReadoutObjectList()
         Dim d As Dispositivo = IecDevice("R1")

@@ -219,6 +219,37 @@ Namespace Driver
             End Try
         End Sub
 
+        ''' <summary>
+        ''' Writes queued by Variabile.WriteValue, one after the other: write sends the value and
+        ''' returns Nothing when the device took it, otherwise the text of the refusal.
+        ''' </summary>
+        Private Sub WriteQueued(ByVal d As Dispositivo, ByVal write As Func(Of Dispositivo, Variabile, Object, String))
+            For n As Integer = 1 To d.Variabili.Count
+                If StopRequested Then Exit Sub
+                Dim v As Variabile = d.GetVarToWrite()
+                If v Is Nothing Then Exit Sub
+                Dim newValue As Object = v.ValueToWrite
+                v.InScrittura = True
+                Application2.Log().WriteInfo(FormatDeviceMessage(d, My.Resources.TestiCommon.ScritturaVariabileFormat(v.Name, Convert.ToString(newValue, CultureInfo.InvariantCulture))))
+                Dim refusal As String = write(d, v, newValue)
+                If refusal Is Nothing Then
+                    v.Value = newValue
+                    v.Status = StatoEnum.Connesso
+                Else
+                    VariableError(d, v, refusal)
+                End If
+                v.InScrittura = False
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Logs the error of one variable and puts it in Errore.
+        ''' </summary>
+        Private Sub VariableError(ByVal d As Dispositivo, ByVal v As Variabile, ByVal detail As String)
+            Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & detail))
+            v.Status = StatoEnum.Errore
+        End Sub
+
 #End Region
 
 #Region " Canale fisico "
@@ -238,8 +269,7 @@ Namespace Driver
                 mChannel = ch
                 mIecMode = True
                 mChannelConnected = False
-                mReplyError = Nothing
-                mReplyEvent.Reset()
+                ClearReply()
             End SyncLock
             ch.SetTimeout(Math.Max(d.Timeout, 1))
             ch.Connect()
@@ -344,6 +374,17 @@ Namespace Driver
         End Sub
 
         ''' <summary>
+        ''' Forgets the last reply and its error before a new request; called under mReplyLock.
+        ''' </summary>
+        Private Sub ClearReply()
+            mReplyBytes = Nothing
+            mDlmsResults = Nothing
+            mDlmsRawReply = Nothing
+            mReplyError = Nothing
+            mReplyEvent.Reset()
+        End Sub
+
+        ''' <summary>
         ''' Waits for the event set by a handler; Disconnetti interrupts the wait.
         ''' </summary>
         Private Sub WaitReply(ByVal d As Dispositivo)
@@ -388,9 +429,7 @@ Namespace Driver
             Dim ch As ChannelPh
             SyncLock mReplyLock
                 ch = mChannel
-                mReplyBytes = Nothing
-                mReplyError = Nothing
-                mReplyEvent.Reset()
+                ClearReply()
             End SyncLock
             If ch Is Nothing Then Throw New OperationCanceledException()
             If Not expectReply Then
@@ -412,9 +451,7 @@ Namespace Driver
         ''' </summary>
         Private Function IecReceive(ByVal d As Dispositivo) As Byte()
             SyncLock mReplyLock
-                mReplyBytes = Nothing
-                mReplyError = Nothing
-                mReplyEvent.Reset()
+                ClearReply()
             End SyncLock
             mChannel.Receive()
             WaitReply(d)
@@ -512,7 +549,7 @@ Namespace Driver
                     If StopRequested Then Exit For
                     If v.Attivo Then IecReadVariable(d, v)
                 Next
-                IecWriteQueued(d)
+                WriteQueued(d, AddressOf IecWrite)
             Finally
                 ' Break: ends the programming mode; the meter gives no reply.
                 If mChannel IsNot Nothing Then
@@ -540,8 +577,7 @@ Namespace Driver
                         v.Value = value
                         v.Status = StatoEnum.Connesso
                     Else
-                        Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & My.Resources.TestiDlms.CaratteriNonRiconosciuti & " " & ControlCharsToText(IecText(reply))))
-                        v.Status = StatoEnum.Errore
+                        VariableError(d, v, My.Resources.TestiDlms.CaratteriNonRiconosciuti & " " & ControlCharsToText(IecText(reply)))
                     End If
                     Exit Sub
                 End If
@@ -573,28 +609,14 @@ Namespace Driver
         End Function
 
         ''' <summary>
-        ''' Writes queued by Variabile.WriteValue: W1 addr(value), ACK expected.
+        ''' One write queued by Variabile.WriteValue: W1 addr(value), ACK expected.
         ''' </summary>
-        Private Sub IecWriteQueued(ByVal d As Dispositivo)
-            For n As Integer = 1 To d.Variabili.Count
-                If StopRequested Then Exit Sub
-                Dim v As Variabile = d.GetVarToWrite()
-                If v Is Nothing Then Exit Sub
-                Dim newValue As Object = v.ValueToWrite
-                v.InScrittura = True
-                Dim text As String = Convert.ToString(newValue, CultureInfo.InvariantCulture)
-                Application2.Log().WriteInfo(FormatDeviceMessage(d, My.Resources.TestiCommon.ScritturaVariabileFormat(v.Name, text)))
-                Dim reply As Byte() = IecExchange(d, IecCommand("W1", v.Indirizzo & "(" & text & ")"), True)
-                If reply(0) = ACK Then
-                    v.Value = newValue
-                    v.Status = StatoEnum.Connesso
-                Else
-                    Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & My.Resources.TestiDlms.BadCommand & " " & ControlCharsToText(IecText(reply))))
-                    v.Status = StatoEnum.Errore
-                End If
-                v.InScrittura = False
-            Next
-        End Sub
+        Private Function IecWrite(ByVal d As Dispositivo, ByVal v As Variabile, ByVal newValue As Object) As String
+            Dim text As String = Convert.ToString(newValue, CultureInfo.InvariantCulture)
+            Dim reply As Byte() = IecExchange(d, IecCommand("W1", v.Indirizzo & "(" & text & ")"), True)
+            If reply(0) = ACK Then Return Nothing
+            Return My.Resources.TestiDlms.BadCommand & " " & ControlCharsToText(IecText(reply))
+        End Function
 
         ''' <summary>
         ''' Data readout (ACK 0 Z 0, or nothing in mode A): every data line of the block through
@@ -644,10 +666,7 @@ Namespace Driver
             Dim tl As TransportLayer
             SyncLock mReplyLock
                 mIecMode = False
-                Dim tcp As TcpChannel = TryCast(ch, TcpChannel)
-                If tcp IsNot Nothing Then tcp.SetRemoveParity(False)
-                Dim rs232 As RS232 = TryCast(ch, RS232)
-                If rs232 IsNot Nothing Then rs232.SetRemoveParity(False)
+                ' TransportLayer puts the channel on HDLC frames, parity bit kept.
                 tl = New TransportLayer(ch, d, New LinkOptions)
                 mTransport = tl
             End SyncLock
@@ -663,8 +682,7 @@ Namespace Driver
             SyncLock mReplyLock
                 mClient = cl
                 mDlmsAssociated = False
-                mReplyError = Nothing
-                mReplyEvent.Reset()
+                ClearReply()
             End SyncLock
             cl.Associate(d.Referencing, d.Conformance, d.Authentication, d.AuthenticationValue)
             WaitReply(d)
@@ -789,15 +807,7 @@ Namespace Driver
         End Function
 
         Private Function DlmsRequest(ByVal d As Dispositivo, ByVal send As Action) As List(Of GetDataResultPdu)
-            If d.DelayBetweenMessages > 0 Then Thread.Sleep(d.DelayBetweenMessages)
-            SyncLock mReplyLock
-                If mClient Is Nothing Then Throw New OperationCanceledException()
-                mDlmsResults = Nothing
-                mReplyError = Nothing
-                mReplyEvent.Reset()
-            End SyncLock
-            send()
-            WaitReply(d)
+            DlmsExchange(d, send)
             SyncLock mReplyLock
                 If mDlmsResults Is Nothing Then
                     Throw New ApplicationException(If(mReplyError, My.Resources.TestiCommon.ConnessioneTimeOut))
@@ -807,18 +817,34 @@ Namespace Driver
         End Function
 
         ''' <summary>
-        ''' The attribute results of one object: READ of its sub-PDUs (SN) or GET of its
-        ''' descriptors (LN), handed to ApplyValues.
+        ''' One DLMS request: the pause between messages, send, then the wait for the handlers
+        ''' (results, message, timeout or Disconnetti). Without a session the request is cancelled.
+        ''' </summary>
+        Private Sub DlmsExchange(ByVal d As Dispositivo, ByVal send As Action)
+            If d.DelayBetweenMessages > 0 Then Thread.Sleep(d.DelayBetweenMessages)
+            SyncLock mReplyLock
+                If mClient Is Nothing Then Throw New OperationCanceledException()
+                ClearReply()
+            End SyncLock
+            send()
+            WaitReply(d)
+        End Sub
+
+        ''' <summary>
+        ''' The attribute results of one object, handed to ApplyValues.
         ''' </summary>
         Private Sub DlmsReadElement(ByVal d As Dispositivo, ByVal el As ObjectListElement)
-            Dim results As List(Of GetDataResultPdu)
-            If d.IsReferencingLN Then
-                results = DlmsGet(d, el.ClassInstance.GetAttributeDescriptors())
-            Else
-                results = DlmsRead(d, el.ClassInstance.GetSubPDUs())
-            End If
-            el.ApplyValues(results)
+            el.ApplyValues(DlmsReadAttributes(d, el.ClassInstance))
         End Sub
+
+        ''' <summary>
+        ''' The attributes of one interface class object: GET of its descriptors (LN) or READ of
+        ''' its sub-PDUs (SN).
+        ''' </summary>
+        Private Function DlmsReadAttributes(ByVal d As Dispositivo, ByVal ic As BaseIC) As List(Of GetDataResultPdu)
+            If d.IsReferencingLN Then Return DlmsGet(d, ic.GetAttributeDescriptors())
+            Return DlmsRead(d, ic.GetSubPDUs())
+        End Function
 
         Private Sub DlmsPolling(ByVal d As Dispositivo)
             For Each v As Variabile In d.Variabili.ToArray()
@@ -833,17 +859,15 @@ Namespace Driver
                         v.Value = v.Element.Value
                         v.Status = StatoEnum.Connesso
                     Else
-                        Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & v.Element.ClassInstance.ErrorResult.ToString))
-                        v.Status = StatoEnum.Errore
+                        VariableError(d, v, v.Element.ClassInstance.ErrorResult.ToString)
                     End If
                 Catch ex As OperationCanceledException
                     Throw
                 Catch ex As Exception
-                    Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & ex.Message))
-                    v.Status = StatoEnum.Errore
+                    VariableError(d, v, ex.Message)
                 End Try
             Next
-            DlmsWriteQueued(d)
+            WriteQueued(d, AddressOf DlmsWrite)
 
             ' Profile export requested through the device's tags.
             Dim export As Object = d.GetExportRequest().Value
@@ -861,68 +885,47 @@ Namespace Driver
         End Sub
 
         ''' <summary>
-        ''' Writes queued by Variabile.WriteValue: SET (LN) or WRITE (SN) of the element's attribute.
+        ''' One write queued by Variabile.WriteValue: SET (LN) or WRITE (SN) of the element's
+        ''' attribute. A value that cannot be sent is refused here with its error.
         ''' </summary>
-        Private Sub DlmsWriteQueued(ByVal d As Dispositivo)
-            For n As Integer = 1 To d.Variabili.Count
-                If StopRequested Then Exit Sub
-                Dim v As Variabile = d.GetVarToWrite()
-                If v Is Nothing Then Exit Sub
-                Dim newValue As Object = v.ValueToWrite
-                v.InScrittura = True
-                Try
-                    Application2.Log().WriteInfo(FormatDeviceMessage(d, My.Resources.TestiCommon.ScritturaVariabileFormat(v.Name, Convert.ToString(newValue, CultureInfo.InvariantCulture))))
-                    Dim data As Cosem.Data = DlmsValue(v.TipoDati, newValue)
-                    Dim apdu As List(Of Byte)
-                    Dim el As ObjectListElement = v.Element
-                    If d.IsReferencingLN Then
-                        Dim normal As New NormalSetRequest
-                        normal.SetInvokeIdAndPriority(New InvokeIdAndPriority(1, True, False))
-                        normal.SetAttributeDescriptor(New AttributeDescriptor(el.LogicalName, CType(el.ClassID, CosemIC.ClassID), CSByte(el.AttributeID)))
-                        normal.SetData(data)
-                        Dim setReq As New SetRequestPdu
-                        setReq.SetSetType(SetTypeEnum.Normal)
-                        setReq.SetSubPdu(normal)
-                        apdu = setReq.ToBytes()
-                    Else
-                        ' write-request: tag 6, one variable-access-specification, one data.
-                        apdu = New List(Of Byte)
-                        apdu.Add(CByte(Pdu.PduType.WriteRequest))
-                        apdu.AddRange(TextFormatter.ToText(1))
-                        apdu.AddRange(New AccessRequest(el.ClassInstance(el.AttributeID)).ToBytes())
-                        apdu.AddRange(TextFormatter.ToText(1))
-                        apdu.AddRange(data.Bytes)
-                    End If
-                    If DlmsSendForResult(d, apdu.ToArray()) Then
-                        v.Value = newValue
-                        v.Status = StatoEnum.Connesso
-                    Else
-                        Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & My.Resources.TestiDlms.BadCommand & " " & If(mReplyError, String.Empty)))
-                        v.Status = StatoEnum.Errore
-                    End If
-                Catch ex As OperationCanceledException
-                    Throw
-                Catch ex As Exception
-                    Application2.Log().WriteError(FormatDeviceMessage(d, v.Name & " " & ex.Message))
-                    v.Status = StatoEnum.Errore
-                End Try
-                v.InScrittura = False
-            Next
-        End Sub
+        Private Function DlmsWrite(ByVal d As Dispositivo, ByVal v As Variabile, ByVal newValue As Object) As String
+            Try
+                Dim data As Cosem.Data = DlmsValue(v.TipoDati, newValue)
+                Dim apdu As List(Of Byte)
+                Dim el As ObjectListElement = v.Element
+                If d.IsReferencingLN Then
+                    Dim normal As New NormalSetRequest
+                    normal.SetInvokeIdAndPriority(New InvokeIdAndPriority(1, True, False))
+                    normal.SetAttributeDescriptor(New AttributeDescriptor(el.LogicalName, CType(el.ClassID, CosemIC.ClassID), CSByte(el.AttributeID)))
+                    normal.SetData(data)
+                    Dim setReq As New SetRequestPdu
+                    setReq.SetSetType(SetTypeEnum.Normal)
+                    setReq.SetSubPdu(normal)
+                    apdu = setReq.ToBytes()
+                Else
+                    ' write-request: tag 6, one variable-access-specification, one data.
+                    apdu = New List(Of Byte)
+                    apdu.Add(CByte(Pdu.PduType.WriteRequest))
+                    apdu.AddRange(TextFormatter.ToText(1))
+                    apdu.AddRange(New AccessRequest(el.ClassInstance(el.AttributeID)).ToBytes())
+                    apdu.AddRange(TextFormatter.ToText(1))
+                    apdu.AddRange(data.Bytes)
+                End If
+                If DlmsSendForResult(d, apdu.ToArray()) Then Return Nothing
+                Return My.Resources.TestiDlms.BadCommand & " " & If(mReplyError, String.Empty)
+            Catch ex As OperationCanceledException
+                Throw
+            Catch ex As Exception
+                Return If(ex.Message, String.Empty)
+            End Try
+        End Function
 
         ''' <summary>
         ''' Sends a SET or WRITE request and checks its response: set-response-normal
         ''' (C5 01 invoke result) or write-response (0D count CHOICE), 0 meaning success.
         ''' </summary>
         Private Function DlmsSendForResult(ByVal d As Dispositivo, ByVal apdu As Byte()) As Boolean
-            If d.DelayBetweenMessages > 0 Then Thread.Sleep(d.DelayBetweenMessages)
-            SyncLock mReplyLock
-                mDlmsRawReply = Nothing
-                mReplyError = Nothing
-                mReplyEvent.Reset()
-            End SyncLock
-            mTransport.SendApdu(apdu)
-            WaitReply(d)
+            DlmsExchange(d, Sub() mTransport.SendApdu(apdu))
             Dim raw As Byte()
             SyncLock mReplyLock
                 raw = mDlmsRawReply
@@ -1065,13 +1068,7 @@ Namespace Driver
         ''' logical_device_name} pairs.
         ''' </summary>
         Private Sub DlmsReadSapAssignmentList(ByVal d As Dispositivo)
-            Dim sap As New SapAssignment
-            Dim results As List(Of GetDataResultPdu)
-            If d.IsReferencingLN Then
-                results = DlmsGet(d, sap.GetAttributeDescriptors())
-            Else
-                results = DlmsRead(d, sap.GetSubPDUs())
-            End If
+            Dim results As List(Of GetDataResultPdu) = DlmsReadAttributes(d, New SapAssignment)
             d.SapAssignmentList.Clear()
             If results.Count = 0 OrElse results(0).DataValue Is Nothing Then Exit Sub
             Dim list As SequenceArray = TryCast(results(0).DataValue.Value, SequenceArray)
