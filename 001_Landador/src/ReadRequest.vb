@@ -2,55 +2,74 @@ Imports System.Text
 Imports Landador.Driver.Cosem
 
 ''' <summary>
-''' ReadRequest (tag 5) of short-name referencing: the count, then each variable access
-''' specification (AccessRequest).
+''' Base of the short-name READ PDUs: the tag, the count (TextFormatter.ToText), then the items.
+''' ToBytes and ToString are built on ItemBytes.
 ''' </summary>
-Friend NotInheritable Class ReadRequest
+Friend MustInherit Class CountedListPdu(Of TItem)
     Inherits Pdu
 
-    Private ReadOnly mAccessRequests As New List(Of AccessRequest)
+    Protected ReadOnly mItems As New List(Of TItem)
 
-    Public Sub New()
+    Protected Sub New(ByVal type As PduType)
         MyBase.New()
-        _pduType = PduType.ReadRequest
+        _pduType = type
     End Sub
 
     ''' <summary>
-    ''' Starts after the tag, which Pdu.Decode has removed.
+    ''' Starts after the tag, which Pdu.Decode has removed: reads the count, then each item with
+    ''' readItem.
     ''' </summary>
-    Public Sub New(ByVal bytes As List(Of Byte))
-        Me.New()
-        Dim count As Integer = TextFormatter.ToText(bytes)
-        For i As Integer = 0 To count - 1
-            mAccessRequests.Add(New AccessRequest(bytes))
-        Next
+    Protected Sub New(ByVal type As PduType, ByVal bytes As List(Of Byte), ByVal readItem As Func(Of List(Of Byte), TItem))
+        Me.New(type)
+        CountedList.Read(bytes, mItems, readItem)
     End Sub
 
-    Public Function GetAccessRequests() As List(Of AccessRequest)
-        Return mAccessRequests
-    End Function
+    ''' <summary>The encoding of one item.</summary>
+    Protected MustOverride Function ItemBytes(ByVal item As TItem) As List(Of Byte)
 
     Public Overrides Function ToBytes() As List(Of Byte)
         Dim result As New List(Of Byte)
-        With result
-            .Add(CByte(_pduType))
-            .AddRange(TextFormatter.ToText(mAccessRequests.Count))
-            For Each ar As AccessRequest In mAccessRequests
-                .AddRange(ar.ToBytes)
-            Next
-        End With
+        result.Add(CByte(_pduType))
+        CountedList.Write(result, mItems, AddressOf ItemBytes)
         Return result
     End Function
 
     Public Overrides Function ToString() As String
         Dim sb As New StringBuilder
         With sb
-            .AppendLine("ReadRequest (" & mAccessRequests.Count.ToString & ")")
-            For i As Integer = 0 To mAccessRequests.Count - 1
-                .AppendLine(TextFormatter.ToText((i + 1).ToString, mAccessRequests(i)))
+            .AppendLine(_pduType.ToString & " (" & mItems.Count.ToString & ")")
+            For i As Integer = 0 To mItems.Count - 1
+                .AppendLine(TextFormatter.ToText((i + 1).ToString, mItems(i)))
             Next
         End With
         Return sb.ToString
+    End Function
+End Class
+
+''' <summary>
+''' ReadRequest (tag 5) of short-name referencing: the count, then each variable access
+''' specification (AccessRequest).
+''' </summary>
+Friend NotInheritable Class ReadRequest
+    Inherits CountedListPdu(Of AccessRequest)
+
+    Public Sub New()
+        MyBase.New(PduType.ReadRequest)
+    End Sub
+
+    ''' <summary>
+    ''' Starts after the tag, which Pdu.Decode has removed.
+    ''' </summary>
+    Public Sub New(ByVal bytes As List(Of Byte))
+        MyBase.New(PduType.ReadRequest, bytes, Function(b As List(Of Byte)) New AccessRequest(b))
+    End Sub
+
+    Public Function GetAccessRequests() As List(Of AccessRequest)
+        Return mItems
+    End Function
+
+    Protected Overrides Function ItemBytes(ByVal item As AccessRequest) As List(Of Byte)
+        Return item.ToBytes
     End Function
 End Class
 
@@ -60,50 +79,28 @@ End Class
 ''' block-number (3) are not supported.
 ''' </summary>
 Friend NotInheritable Class ReadResponse
-    Inherits Pdu
-
-    Private ReadOnly mResultItems As New List(Of GetDataResultPdu)
+    Inherits CountedListPdu(Of GetDataResultPdu)
 
     Public Sub New()
-        MyBase.New()
-        _pduType = PduType.ReadResponse
+        MyBase.New(PduType.ReadResponse)
     End Sub
 
     Public Sub New(ByVal bytes As List(Of Byte))
-        Me.New()
-        Dim count As Integer = TextFormatter.ToText(bytes)
-        For i As Integer = 0 To count - 1
-            If bytes.Count > 0 AndAlso bytes(0) > 1 Then
-                Throw New PduException("ReadResponse: choice not supported " & bytes(0).ToString)
-            End If
-            mResultItems.Add(New GetDataResultPdu(bytes))
-        Next
+        MyBase.New(PduType.ReadResponse, bytes, AddressOf ReadResult)
     End Sub
 
+    Private Shared Function ReadResult(ByVal bytes As List(Of Byte)) As GetDataResultPdu
+        If bytes.Count > 0 AndAlso bytes(0) > 1 Then
+            Throw New PduException("ReadResponse: choice not supported " & bytes(0).ToString)
+        End If
+        Return New GetDataResultPdu(bytes)
+    End Function
+
     Public Function GetResultItems() As List(Of GetDataResultPdu)
-        Return mResultItems
+        Return mItems
     End Function
 
-    Public Overrides Function ToBytes() As List(Of Byte)
-        Dim result As New List(Of Byte)
-        With result
-            .Add(CByte(_pduType))
-            .AddRange(TextFormatter.ToText(mResultItems.Count))
-            For Each item As GetDataResultPdu In mResultItems
-                .AddRange(item.Bytes)
-            Next
-        End With
-        Return result
-    End Function
-
-    Public Overrides Function ToString() As String
-        Dim sb As New StringBuilder
-        With sb
-            .AppendLine("ReadResponse (" & mResultItems.Count.ToString & ")")
-            For i As Integer = 0 To mResultItems.Count - 1
-                .AppendLine(TextFormatter.ToText((i + 1).ToString, mResultItems(i)))
-            Next
-        End With
-        Return sb.ToString
+    Protected Overrides Function ItemBytes(ByVal item As GetDataResultPdu) As List(Of Byte)
+        Return item.Bytes
     End Function
 End Class

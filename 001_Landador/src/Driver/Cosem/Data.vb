@@ -211,6 +211,35 @@ Namespace Driver.Cosem
     End Class
 
     ''' <summary>
+    ''' The A-XDR counted list of arrays, structures and the READ PDUs: the count
+    ''' (TextFormatter.ToText), then the items.
+    ''' </summary>
+    Friend NotInheritable Class CountedList
+        Private Sub New()
+        End Sub
+
+        ''' <summary>
+        ''' Reads the count, then that many items with readItem, from the front of the shared list.
+        ''' </summary>
+        Public Shared Sub Read(Of T)(ByVal bytes As List(Of Byte), ByVal items As List(Of T), ByVal readItem As Func(Of List(Of Byte), T))
+            Dim count As Integer = TextFormatter.ToText(bytes)
+            For i As Integer = 0 To count - 1
+                items.Add(readItem(bytes))
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' Appends the count, then the encoding of each item.
+        ''' </summary>
+        Public Shared Sub Write(Of T)(ByVal result As List(Of Byte), ByVal items As List(Of T), ByVal itemBytes As Func(Of T, List(Of Byte)))
+            result.AddRange(TextFormatter.ToText(items.Count))
+            For Each item As T In items
+                result.AddRange(itemBytes(item))
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>
     ''' A-XDR array (tag 1): the element count (TextFormatter.ToText) followed by each element as
     ''' Data, tag included.
     ''' </summary>
@@ -225,10 +254,7 @@ Namespace Driver.Cosem
 
         Public Sub New(ByVal bytes As List(Of Byte))
             Me.New()
-            Dim count As Integer = TextFormatter.ToText(bytes)
-            For i As Integer = 0 To count - 1
-                mElements.Add(New Data(bytes))
-            Next
+            CountedList.Read(bytes, mElements, Function(b As List(Of Byte)) New Data(b))
         End Sub
 
         Public ReadOnly Property Elements() As List(Of Data)
@@ -241,10 +267,7 @@ Namespace Driver.Cosem
         Public Overrides ReadOnly Property Bytes() As List(Of Byte)
             Get
                 Dim result As New List(Of Byte)
-                result.AddRange(TextFormatter.ToText(mElements.Count))
-                For Each d As Data In mElements
-                    result.AddRange(d.Bytes)
-                Next
+                CountedList.Write(result, mElements, Function(d As Data) d.Bytes)
                 Return result
             End Get
         End Property

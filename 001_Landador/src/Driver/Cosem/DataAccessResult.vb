@@ -1,12 +1,10 @@
-Imports System.Xml.Serialization
-
 Namespace Driver.Cosem
 
     ''' <summary>
     ''' Data-Access-Result: one byte, the reason a GET or READ item carries no data.
     ''' </summary>
     Public Class DataAccessResult
-        Inherits SubPDU
+        Inherits FixedSizeType(Of DataAccessResult.DataAccessResultValues)
 
         Public Enum DataAccessResultValues As Byte
             Success = 0
@@ -27,8 +25,6 @@ Namespace Driver.Cosem
             OtherReason = 250
         End Enum
 
-        Private mValue As DataAccessResultValues
-
         Public Sub New()
             MyBase.New(SubPduType.DataAccessResult)
         End Sub
@@ -37,32 +33,15 @@ Namespace Driver.Cosem
         ''' Consumes one byte. A code outside the list is kept as its number.
         ''' </summary>
         Public Sub New(ByVal bytes As List(Of Byte))
-            Me.New()
-            mValue = CType(BigEndian.Take(bytes, 1)(0), DataAccessResultValues)
+            MyBase.New(SubPduType.DataAccessResult, bytes, 1)
         End Sub
 
-        Public Property Value() As DataAccessResultValues
-            Get
-                Return mValue
-            End Get
-            Set(ByVal value As DataAccessResultValues)
-                mValue = value
-            End Set
-        End Property
-
-        <XmlIgnore()> _
-        Public Overrides ReadOnly Property Bytes() As List(Of Byte)
-            Get
-                Return New List(Of Byte)(New Byte() {CByte(mValue)})
-            End Get
-        End Property
-
-        Public Overrides Function GetValue() As Object
-            Return mValue
+        Protected Overrides Function FromHost(ByVal raw As Byte()) As DataAccessResultValues
+            Return CType(raw(0), DataAccessResultValues)
         End Function
 
-        Public Overrides Function ToString() As String
-            Return mValue.ToString
+        Protected Overrides Function ToHost() As Byte()
+            Return New Byte() {CByte(mValue)}
         End Function
     End Class
 

@@ -6,9 +6,7 @@ Namespace Driver.Cosem
     ''' Short name (ObjectName) of an attribute or method: two bytes, big-endian.
     ''' </summary>
     Public Class ObjectName
-        Inherits SubPDU
-
-        Private mValue As UShort
+        Inherits FixedSizeType(Of UShort)
 
         Public Sub New()
             MyBase.New(SubPduType.ObjectName)
@@ -18,28 +16,15 @@ Namespace Driver.Cosem
         ''' Consumes two bytes from the front of the shared list.
         ''' </summary>
         Public Sub New(ByVal bytes As List(Of Byte))
-            Me.New()
-            mValue = BitConverter.ToUInt16(BigEndian.Take(bytes, 2), 0)
+            MyBase.New(SubPduType.ObjectName, bytes, 2)
         End Sub
 
-        Public Property Value() As UShort
-            Get
-                Return mValue
-            End Get
-            Set(ByVal value As UShort)
-                mValue = value
-            End Set
-        End Property
+        Protected Overrides Function FromHost(ByVal raw As Byte()) As UShort
+            Return BitConverter.ToUInt16(raw, 0)
+        End Function
 
-        <XmlIgnore()> _
-        Public Overrides ReadOnly Property Bytes() As List(Of Byte)
-            Get
-                Return BigEndian.Wire(BitConverter.GetBytes(mValue))
-            End Get
-        End Property
-
-        Public Overrides Function GetValue() As Object
-            Return mValue
+        Protected Overrides Function ToHost() As Byte()
+            Return BitConverter.GetBytes(mValue)
         End Function
 
         ''' <summary>
@@ -80,9 +65,7 @@ Namespace Driver.Cosem
         ''' </summary>
         Public Sub New(ByVal bytes As List(Of Byte))
             Me.New()
-            If bytes.Count < Size Then Throw New PduException("InstanceId: 6 bytes expected, " & bytes.Count.ToString & " left")
-            mValue = bytes.GetRange(0, Size).ToArray
-            bytes.RemoveRange(0, Size)
+            mValue = BigEndian.Consume(bytes, Size, "InstanceId")
         End Sub
 
         <XmlIgnore()> _

@@ -63,13 +63,59 @@ Namespace Driver.Cosem
         End Function
 
         Public Shared Function Take(ByVal bytes As List(Of Byte), ByVal count As Integer) As Byte()
-            If bytes.Count < count Then
-                Throw New PduException("COSEM date/time: " & count.ToString & " bytes expected, " & bytes.Count.ToString & " left")
-            End If
-            Dim raw As Byte() = bytes.GetRange(0, count).ToArray
-            bytes.RemoveRange(0, count)
-            Return raw
+            Return BigEndian.Consume(bytes, count, "COSEM date/time")
         End Function
+    End Class
+
+    ''' <summary>
+    ''' Base of the COSEM date and time types: the raw octets, kept as read, with Value as a Date
+    ''' built on two overrides, Decode and Encode. ToString writes Value in the invariant format
+    ''' the subclass gives.
+    ''' </summary>
+    Public MustInherit Class CosemDateTimeType
+        Inherits SubPDU
+
+        Protected mRaw As Byte()
+        Private ReadOnly mFormat As String
+
+        ''' <summary>
+        ''' notSpecified is the raw value of a new instance; format is the one ToString uses.
+        ''' </summary>
+        Protected Sub New(ByVal kind As SubPduType, ByVal notSpecified As Byte(), ByVal format As String)
+            MyBase.New(kind)
+            mRaw = notSpecified
+            mFormat = format
+        End Sub
+
+        Public Property Value() As Date
+            Get
+                Return Decode()
+            End Get
+            Set(ByVal value As Date)
+                mRaw = Encode(value)
+            End Set
+        End Property
+
+        <XmlIgnore()> _
+        Public Overrides ReadOnly Property Bytes() As List(Of Byte)
+            Get
+                Return New List(Of Byte)(mRaw)
+            End Get
+        End Property
+
+        Public Overrides Function GetValue() As Object
+            Return Value
+        End Function
+
+        Public Overrides Function ToString() As String
+            Return Value.ToString(mFormat, CultureInfo.InvariantCulture)
+        End Function
+
+        ''' <summary>The raw octets as a Date.</summary>
+        Protected MustOverride Function Decode() As Date
+
+        ''' <summary>A Date as raw octets.</summary>
+        Protected MustOverride Function Encode(ByVal value As Date) As Byte()
     End Class
 
     ''' <summary>
@@ -79,14 +125,12 @@ Namespace Driver.Cosem
     ''' with tag 25).
     ''' </summary>
     Public Class TypeDateTime
-        Inherits SubPDU
+        Inherits CosemDateTimeType
 
         Private Const Length As Integer = 12
-        Private mRaw As Byte()
 
         Public Sub New()
-            MyBase.New(SubPduType.TypeDateTime)
-            mRaw = New Byte() {&HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &H80, &H0, &HFF}
+            MyBase.New(SubPduType.TypeDateTime, New Byte() {&HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &HFF, &H80, &H0, &HFF}, "yyyy-MM-dd HH:mm:ss")
         End Sub
 
         ''' <summary>
@@ -106,34 +150,21 @@ Namespace Driver.Cosem
 
         ''' <summary>
         ''' Date and time as written by the meter; deviation and clock status are kept but not
-        ''' applied. Setting it writes deviation "not specified" and clock status 0xFF.
+        ''' applied.
         ''' </summary>
-        Public Property Value() As Date
-            Get
-                Return CosemDate.DecodeDate(mRaw, 0).Add(CosemDate.DecodeTime(mRaw, 5))
-            End Get
-            Set(ByVal value As Date)
-                Dim raw As New List(Of Byte)
-                raw.AddRange(CosemDate.EncodeDate(value))
-                raw.AddRange(CosemDate.EncodeTime(value))
-                raw.AddRange(New Byte() {&H80, &H0, &HFF})
-                mRaw = raw.ToArray
-            End Set
-        End Property
-
-        <XmlIgnore()> _
-        Public Overrides ReadOnly Property Bytes() As List(Of Byte)
-            Get
-                Return New List(Of Byte)(mRaw)
-            End Get
-        End Property
-
-        Public Overrides Function GetValue() As Object
-            Return Value
+        Protected Overrides Function Decode() As Date
+            Return CosemDate.DecodeDate(mRaw, 0).Add(CosemDate.DecodeTime(mRaw, 5))
         End Function
 
-        Public Overrides Function ToString() As String
-            Return Value.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+        ''' <summary>
+        ''' Writes deviation "not specified" and clock status 0xFF.
+        ''' </summary>
+        Protected Overrides Function Encode(ByVal value As Date) As Byte()
+            Dim raw As New List(Of Byte)
+            raw.AddRange(CosemDate.EncodeDate(value))
+            raw.AddRange(CosemDate.EncodeTime(value))
+            raw.AddRange(New Byte() {&H80, &H0, &HFF})
+            Return raw.ToArray
         End Function
     End Class
 
@@ -141,13 +172,10 @@ Namespace Driver.Cosem
     ''' COSEM date, 5 octets: year (2), month, day of month, day of week.
     ''' </summary>
     Public Class TypeDate
-        Inherits SubPDU
-
-        Private mRaw As Byte()
+        Inherits CosemDateTimeType
 
         Public Sub New()
-            MyBase.New(SubPduType.TypeDate)
-            mRaw = New Byte() {&HFF, &HFF, &HFF, &HFF, &HFF}
+            MyBase.New(SubPduType.TypeDate, New Byte() {&HFF, &HFF, &HFF, &HFF, &HFF}, "yyyy-MM-dd")
         End Sub
 
         Public Sub New(ByVal bytes As List(Of Byte))
@@ -155,28 +183,12 @@ Namespace Driver.Cosem
             mRaw = CosemDate.Take(bytes, 5)
         End Sub
 
-        Public Property Value() As Date
-            Get
-                Return CosemDate.DecodeDate(mRaw, 0)
-            End Get
-            Set(ByVal value As Date)
-                mRaw = CosemDate.EncodeDate(value)
-            End Set
-        End Property
-
-        <XmlIgnore()> _
-        Public Overrides ReadOnly Property Bytes() As List(Of Byte)
-            Get
-                Return New List(Of Byte)(mRaw)
-            End Get
-        End Property
-
-        Public Overrides Function GetValue() As Object
-            Return Value
+        Protected Overrides Function Decode() As Date
+            Return CosemDate.DecodeDate(mRaw, 0)
         End Function
 
-        Public Overrides Function ToString() As String
-            Return Value.ToString("yyyy-MM-dd", CultureInfo.InvariantCulture)
+        Protected Overrides Function Encode(ByVal value As Date) As Byte()
+            Return CosemDate.EncodeDate(value)
         End Function
     End Class
 
@@ -185,13 +197,10 @@ Namespace Driver.Cosem
     ''' year 1.
     ''' </summary>
     Public Class TypeTime
-        Inherits SubPDU
-
-        Private mRaw As Byte()
+        Inherits CosemDateTimeType
 
         Public Sub New()
-            MyBase.New(SubPduType.TypeTime)
-            mRaw = New Byte() {&HFF, &HFF, &HFF, &HFF}
+            MyBase.New(SubPduType.TypeTime, New Byte() {&HFF, &HFF, &HFF, &HFF}, "HH:mm:ss.ff")
         End Sub
 
         Public Sub New(ByVal bytes As List(Of Byte))
@@ -199,28 +208,12 @@ Namespace Driver.Cosem
             mRaw = CosemDate.Take(bytes, 4)
         End Sub
 
-        Public Property Value() As Date
-            Get
-                Return Date.MinValue.Add(CosemDate.DecodeTime(mRaw, 0))
-            End Get
-            Set(ByVal value As Date)
-                mRaw = CosemDate.EncodeTime(value)
-            End Set
-        End Property
-
-        <XmlIgnore()> _
-        Public Overrides ReadOnly Property Bytes() As List(Of Byte)
-            Get
-                Return New List(Of Byte)(mRaw)
-            End Get
-        End Property
-
-        Public Overrides Function GetValue() As Object
-            Return Value
+        Protected Overrides Function Decode() As Date
+            Return Date.MinValue.Add(CosemDate.DecodeTime(mRaw, 0))
         End Function
 
-        Public Overrides Function ToString() As String
-            Return Value.ToString("HH:mm:ss.ff", CultureInfo.InvariantCulture)
+        Protected Overrides Function Encode(ByVal value As Date) As Byte()
+            Return CosemDate.EncodeTime(value)
         End Function
     End Class
 

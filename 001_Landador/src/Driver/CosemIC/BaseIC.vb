@@ -90,10 +90,39 @@ Namespace Driver.CosemIC
     End Class
 
     ''' <summary>
+    ''' Base of the interface classes read through attribute 2 alone (Data, Clock): one READ
+    ''' request and one GET attribute descriptor, both for attribute 2.
+    ''' </summary>
+    Public MustInherit Class SingleAttributeIC
+        Inherits BaseIC
+
+        ''' <summary>
+        ''' Short name of attribute 2, 8 past the base name.
+        ''' </summary>
+        Protected Function SN_Attribute2() As ObjectName
+            Dim sn As New ObjectName
+            sn.Value = BaseName.Value + 8US
+            Return sn
+        End Function
+
+        Friend Overrides Function GetSubPDUs() As List(Of AccessRequest)
+            Dim ris As New List(Of AccessRequest)
+            ris.Add(New AccessRequest(SN_Attribute2))
+            Return ris
+        End Function
+
+        Friend Overrides Function GetAttributeDescriptors() As List(Of AttributeDescriptor)
+            Dim ris As New List(Of AttributeDescriptor)
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, 2))
+            Return ris
+        End Function
+    End Class
+
+    ''' <summary>
     ''' Interface class 1, Data: one value (attribute 2).
     ''' </summary>
     Public Class Data
-        Inherits BaseIC
+        Inherits SingleAttributeIC
 
         Private mValue As SubPDU
 
@@ -116,30 +145,16 @@ Namespace Driver.CosemIC
         ''' </summary>
         Public ReadOnly Property SN_Value() As ObjectName
             Get
-                Dim sn As New ObjectName
-                sn.Value = BaseName.Value + 8US
-                Return sn
+                Return SN_Attribute2()
             End Get
         End Property
-
-        Friend Overrides Function GetSubPDUs() As List(Of AccessRequest)
-            Dim ris As New List(Of AccessRequest)
-            ris.Add(New AccessRequest(SN_Value))
-            Return ris
-        End Function
-
-        Friend Overrides Function GetAttributeDescriptors() As List(Of AttributeDescriptor)
-            Dim ris As New List(Of AttributeDescriptor)
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, 2))
-            Return ris
-        End Function
     End Class
 
     ''' <summary>
     ''' Interface class 8, Clock: the time (attribute 2).
     ''' </summary>
     Public Class Clock
-        Inherits BaseIC
+        Inherits SingleAttributeIC
 
         Private mTime As SubPDU
 
@@ -159,23 +174,9 @@ Namespace Driver.CosemIC
 
         Public ReadOnly Property SN_Time() As ObjectName
             Get
-                Dim sn As New ObjectName
-                sn.Value = BaseName.Value + 8US
-                Return sn
+                Return SN_Attribute2()
             End Get
         End Property
-
-        Friend Overrides Function GetSubPDUs() As List(Of AccessRequest)
-            Dim ris As New List(Of AccessRequest)
-            ris.Add(New AccessRequest(SN_Time))
-            Return ris
-        End Function
-
-        Friend Overrides Function GetAttributeDescriptors() As List(Of AttributeDescriptor)
-            Dim ris As New List(Of AttributeDescriptor)
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, 2))
-            Return ris
-        End Function
     End Class
 
 End Namespace
