@@ -334,12 +334,12 @@ Partial Friend Class frmMain
         showFormDispositivo(conn, Nothing)
     End Sub
 
-    Private Sub msAddConnessione_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAddConnessione.Click
+    Private Sub msAddConnessione_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAddConnessione.Click, cmConnessione.Click
         Dim f As New ConnectionForm
         f.ShowDialog(Me)
     End Sub
 
-    Private Sub msAddDispositivo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAddDispositivo.Click
+    Private Sub msAddDispositivo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAddDispositivo.Click, cmDispositivo.Click
         If IsNodoConnessione(TV.SelectedNode) Then
             showFormDispositivo(CType(TV.SelectedNode, ConnectionTreeNode))
         ElseIf IsNodoDispositivo(TV.SelectedNode) Then
@@ -351,7 +351,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Private Sub msAddVariabile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAddVariabile.Click
+    Private Sub msAddVariabile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAddVariabile.Click, cmVariabile.Click
         If TV.SelectedNode Is Nothing Then
             MsgBox(My.Resources.TestiCommon.mnuAddDispositivo_Click, MsgBoxStyle.Critical)
             Return
@@ -603,7 +603,7 @@ Partial Friend Class frmMain
 
 #Region " edit "
 
-    Private Sub msEditProprietà_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditProprietà.Click
+    Private Sub msEditProprietà_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditProprietà.Click, cmProprietà.Click
         If ActiveControl Is TV Then
             TV_Proprietà()
         ElseIf ActiveControl Is grdVariabili Then
@@ -615,7 +615,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Private Sub msEditElimina_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditElimina.Click
+    Private Sub msEditElimina_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditElimina.Click, cmElimina.Click
         Try
             Select Case ActiveControl.Name
                 Case StringResolver.ResolveString(-1299197040)
@@ -679,7 +679,7 @@ Partial Friend Class frmMain
         nodoDisp.Parent.Nodes.Remove(nodoDisp)
     End Sub
 
-    Private Sub msEditCopia_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditCopia.Click
+    Private Sub msEditCopia_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditCopia.Click, cmCopia.Click
         ' faccio il check su control corrente
         mAppunti.Clear()
         Select Case getSelectedControl()
@@ -708,7 +708,7 @@ Partial Friend Class frmMain
         aggiornaMenuEdit()
     End Sub
 
-    Private Sub msEditTaglia_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditTaglia.Click
+    Private Sub msEditTaglia_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditTaglia.Click, cmTaglia.Click
         ' faccio il check su control corrente
         ' taglia = copia + elimina
         Dim cr1 As CellRange = Me.grdVariabili.Selection

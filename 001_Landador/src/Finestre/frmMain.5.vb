@@ -331,7 +331,7 @@ Namespace Finestre
     ''' selected connection (or the selected device's one), connections into the project. Names
     ''' are made unique.
     ''' </summary>
-    Private Sub msEditIncolla_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msEditIncolla.Click
+    Private Sub msEditIncolla_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msEditIncolla.Click, cmIncolla.Click
       If mAppunti.Count = 0 Then Return
       Try
         Dim n As TreeNode = TV.SelectedNode
@@ -426,32 +426,6 @@ Namespace Finestre
       ' The actions of the device form act on the tree's selected node.
       TV.SelectedNode = nd
       showFormDispositivo(CType(nd.Parent, ConnectionTreeNode), nd)
-    End Sub
-
-    ' The tree's context menu does what the menu items it mirrors do.
-    Private Sub cmTaglia_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmTaglia.Click
-      msEditTaglia_Click(sender, e)
-    End Sub
-    Private Sub cmCopia_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmCopia.Click
-      msEditCopia_Click(sender, e)
-    End Sub
-    Private Sub cmIncolla_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmIncolla.Click
-      msEditIncolla_Click(sender, e)
-    End Sub
-    Private Sub cmElimina_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmElimina.Click
-      msEditElimina_Click(sender, e)
-    End Sub
-    Private Sub cmProprietà_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmProprietà.Click
-      msEditProprietà_Click(sender, e)
-    End Sub
-    Private Sub cmConnessione_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmConnessione.Click
-      msAddConnessione_Click(sender, e)
-    End Sub
-    Private Sub cmDispositivo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmDispositivo.Click
-      msAddDispositivo_Click(sender, e)
-    End Sub
-    Private Sub cmVariabile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmVariabile.Click
-      msAddVariabile_Click(sender, e)
     End Sub
 
 #End Region
