@@ -156,12 +156,16 @@ Public Class TaskTests
         Dim d As Dispositivo = DlmsDevice("D1", ln)
         Dim energy As Variabile = DlmsVar("Energy", 3, "1.0.1.8.0.255", &H200US, ProtocolDataType.TypeUnsigned32)
         d.Variabili.Add(energy)
+        ' The profile buffer (attribute 2), as "Aggiungi tutti" adds it: polling decodes nothing for it.
+        Dim buffer As Variabile = DlmsVar("Buffer", 7, "1.0.99.1.0.255", &H500US, ProtocolDataType.NullData)
+        d.Variabili.Add(buffer)
 
         mConn.Connetti()
 
-        Assert.True(WaitFor(Function() energy.Status = StatoEnum.Connesso AndAlso d.Status = StatoEnum.Connesso))
+        Assert.True(WaitFor(Function() energy.Status = StatoEnum.Connesso AndAlso buffer.Status = StatoEnum.Connesso AndAlso d.Status = StatoEnum.Connesso))
         ' 12345670 Wh with scaler -1.
         Assert.Equal(1234567.0, CDbl(energy.Value), 3)
+        Assert.NotNull(buffer.ValoreToString)
 
         mConn.Disconnetti()
         Dim newValue As Object = 12345680

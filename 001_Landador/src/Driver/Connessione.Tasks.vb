@@ -276,7 +276,7 @@ Namespace Driver
             WaitReply(d)
             SyncLock mReplyLock
                 If Not mChannelConnected Then
-                    Throw New ApplicationException(My.Resources.TestiCommon.strTCPerror & " " & If(mReplyError, String.Empty))
+                    Throw New ApplicationException(My.Resources.TestiCommon.strTCPerror & " " & If(mReplyError, TimeoutText(d)))
                 End If
             End SyncLock
         End Sub
@@ -350,13 +350,19 @@ Namespace Driver
             mReplyEvent.Set()
         End Sub
 
+        ''' <summary>
+        ''' Ends the wait; the waiting task words the timeout with its device (TimeoutText).
+        ''' </summary>
         Private Sub Channel_Timeout(ByVal sender As Object, ByVal e As EventArgs)
             SyncLock mReplyLock
                 If sender IsNot mChannel Then Exit Sub
-                mReplyError = My.Resources.TestiCommon.ConnessioneTimeOut
             End SyncLock
             mReplyEvent.Set()
         End Sub
+
+        Private Function TimeoutText(ByVal d As Dispositivo) As String
+            Return My.Resources.TestiCommon.ConnessioneTimeOutFormat(Name, d.Name, Math.Max(d.Timeout, 1))
+        End Function
 
         ''' <summary>
         ''' Communication log: IEC frames as text with the control characters named, HDLC frames
@@ -393,7 +399,7 @@ Namespace Driver
             If i = 1 Then Throw New OperationCanceledException()
             If i = WaitHandle.WaitTimeout Then
                 SyncLock mReplyLock
-                    If mReplyError Is Nothing Then mReplyError = My.Resources.TestiCommon.ConnessioneTimeOut
+                    If mReplyError Is Nothing Then mReplyError = TimeoutText(d)
                 End SyncLock
             End If
         End Sub
@@ -440,7 +446,7 @@ Namespace Driver
             WaitReply(d)
             SyncLock mReplyLock
                 If mReplyBytes Is Nothing OrElse mReplyBytes.Length = 0 Then
-                    Throw New TimeoutException(My.Resources.TestiCommon.ConnessioneTimeOut2Format(d.Name, If(mReplyError, String.Empty)))
+                    Throw New TimeoutException(If(mReplyError, TimeoutText(d)))
                 End If
                 Return mReplyBytes
             End SyncLock
@@ -456,7 +462,7 @@ Namespace Driver
             mChannel.Receive()
             WaitReply(d)
             SyncLock mReplyLock
-                If mReplyBytes Is Nothing Then Throw New TimeoutException(My.Resources.TestiCommon.ConnessioneTimeOut)
+                If mReplyBytes Is Nothing Then Throw New TimeoutException(If(mReplyError, TimeoutText(d)))
                 Return mReplyBytes
             End SyncLock
         End Function
@@ -687,7 +693,7 @@ Namespace Driver
             cl.Associate(d.Referencing, d.Conformance, d.Authentication, d.AuthenticationValue)
             WaitReply(d)
             SyncLock mReplyLock
-                If Not mDlmsAssociated Then Throw New ApplicationException(My.Resources.TestiDlms.BadMessage & " " & If(mReplyError, String.Empty))
+                If Not mDlmsAssociated Then Throw New ApplicationException(My.Resources.TestiDlms.BadMessage & " " & If(mReplyError, TimeoutText(d)))
             End SyncLock
 
             Try
@@ -711,7 +717,7 @@ Namespace Driver
         Private Sub WaitLinkState(ByVal d As Dispositivo, ByVal tl As TransportLayer, ByVal state As Hdlc.HDLCProtocolState)
             Dim limit As DateTime = DateTime.Now.AddMilliseconds(Math.Max(d.Timeout, 1) + MarginMs)
             Do While tl.GetState() <> state
-                If DateTime.Now > limit Then Throw New TimeoutException(My.Resources.TestiCommon.ConnessioneTimeOut)
+                If DateTime.Now > limit Then Throw New TimeoutException(TimeoutText(d))
                 If mStopEvent.WaitOne(10) Then Throw New OperationCanceledException()
             Loop
         End Sub
@@ -810,7 +816,7 @@ Namespace Driver
             DlmsExchange(d, send)
             SyncLock mReplyLock
                 If mDlmsResults Is Nothing Then
-                    Throw New ApplicationException(If(mReplyError, My.Resources.TestiCommon.ConnessioneTimeOut))
+                    Throw New ApplicationException(If(mReplyError, TimeoutText(d)))
                 End If
                 Return mDlmsResults
             End SyncLock
@@ -856,7 +862,8 @@ Namespace Driver
                     End If
                     DlmsReadElement(d, v.Element)
                     If v.Element.ClassInstance.ErrorResult = DataAccessResult.DataAccessResultValues.Success Then
-                        v.Value = v.Element.Value
+                        ' An attribute the element decodes no value for (a profile buffer) shows its text.
+                        v.Value = If(v.Element.Value, v.Element.ValueString)
                         v.Status = StatoEnum.Connesso
                     Else
                         VariableError(d, v, v.Element.ClassInstance.ErrorResult.ToString)
