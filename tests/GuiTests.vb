@@ -74,6 +74,22 @@ Public Class GuiTests
     End Sub
 
     <Fact>
+    Public Sub CsvImport_IntoTheSameDevice_ModifiesEveryVariable()
+        Dim d As Dispositivo = NewDevice()
+        ' Scaled with a type whose default value is no number: only a type change may reset it.
+        Dim scaled As Variabile = NewVariable("Nulla", "1.8.0", ProtocolDataType.NullData, True, "")
+        scaled.Scaling.Enabled = True
+        d.Variabili.Add(scaled)
+        d.Variabili.Add(NewVariable("Dopo", "2.8.0", ProtocolDataType.TypeFloat32, True, ""))
+        Dim lines() As String = VariabiliCsv.Esporta(d, frmMain.IMP_EXP_INTESTAZIONE, frmMain.IMP_EXP_SEP).Split(New String() {Environment.NewLine}, StringSplitOptions.None)
+
+        Dim result As VariabiliCsv.Esito = VariabiliCsv.Importa(d, lines, frmMain.IMP_EXP_INTESTAZIONE, frmMain.IMP_EXP_SEP, Nothing)
+
+        Assert.Null(result.Errore)
+        Assert.Equal(2, result.Modificate)
+    End Sub
+
+    <Fact>
     Public Sub CsvImport_WrongHeader_IsRejectedAndChangesNothing()
         Dim d As Dispositivo = NewDevice()
         d.Variabili.Add(NewVariable("V1", "1.8.0", ProtocolDataType.TypeFloat32, True, "uno"))
@@ -278,6 +294,16 @@ Public Class GuiTests
                 Assert.Equal(attesa.Nomi, nomi())
                 Assert.Equal(attesa.Freccia, griglia.Columns(2).HeaderCell.SortGlyphDirection)
             Next
+
+            ' The 3rd row is current, then a device with one variable is selected.
+            d.Variabili.Add(NewVariable("B0", "3.8.0", ProtocolDataType.TypeFloat32, True, ""))
+            f.AggiornaGrids()
+            griglia.CurrentCell = griglia.Rows(2).Cells(2)
+            Dim altro As Dispositivo = NewDevice()
+            altro.Variabili.Add(NewVariable("W1", "1.8.0", ProtocolDataType.TypeFloat32, True, ""))
+            f.updateTV()
+            f.TV.SelectedNode = f.TV.Nodes(altro.Connessione.Name).Nodes(0)
+            Assert.Same(altro.Variabili(0), f.grdVariabili.Rows(1).DataSource)
         Finally
             Application2.SetRunning(False)
             f.Dispose()

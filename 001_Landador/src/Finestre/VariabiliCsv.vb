@@ -84,11 +84,12 @@ Namespace Finestre
                 Dim nome As String = campi(F_NAME).Trim
                 Dim v As Variabile = disp.GetVariabile(nome)
                 Dim nuova As Boolean = v Is Nothing
+                ' Setting the type resets the value: only a new variable gets it (an existing one keeps its type).
                 If nuova Then
                     v = New Variabile
                     v.Name = nome
+                    v.TipoDati = Integer.Parse(campi(F_TIPODATI).Trim, Globalization.CultureInfo.InvariantCulture)
                 End If
-                v.TipoDati = Integer.Parse(campi(F_TIPODATI).Trim, Globalization.CultureInfo.InvariantCulture)
                 v.Indirizzo = campi(F_INDIRIZZO).Trim
                 v.Attivo = LeggiAttivo(campi(F_ATTIVO))
                 v.Description = campi(F_DESCRIPTION).Trim

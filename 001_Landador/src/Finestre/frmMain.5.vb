@@ -136,6 +136,10 @@ Namespace Finestre
         conn = CType(n, ConnectionTreeNode).GetConnection()
       End If
 
+      ' Back to the first row: Mono's grid moves to the old row in the new, shorter list and throws.
+      For Each bs As BindingSource In {bsConnessione, bsDispositivo, bsVariabile}
+        If bs.Count > 0 Then bs.Position = 0
+      Next
       If Application2.Project IsNot Nothing Then
         bsConnessione.DataSource = Application2.Project.Connessioni
       Else
