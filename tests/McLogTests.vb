@@ -30,6 +30,30 @@ Public Class McLogTests
     End Sub
 
     <Fact>
+    Public Sub LinesFromAnotherThreadReachTheListAtItsMaximum()
+        Using f As New Form(), lv As New ListView(), lg As New Log("Test", False)
+            f.Controls.Add(lv)
+            f.Show()
+            lg.Impostazioni.MaxRighe = 3
+            lg.ListView = lv
+            lg.WriteInfo("prima")
+            Dim t As New Threading.Thread(Sub()
+                                              For i As Integer = 1 To 5
+                                                  lg.WriteInfo("riga" & i)
+                                              Next
+                                          End Sub)
+            t.Start()
+            t.Join()
+            Dim limite As DateTime = DateTime.Now.AddSeconds(10)
+            Do While lv.Items(lv.Items.Count - 1).SubItems(2).Text <> "riga5" AndAlso DateTime.Now < limite
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+            Assert.Equal(New String() {"riga3", "riga4", "riga5"}, lv.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(2).Text).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SettingsRoundTripThroughXmlAndDataContract()
         Dim imp As New ImpostazioniLog With {.ScriviTrace = False, .ScriviEccezioni = False, .MaxRighe = 42, .ScriviSuFile = True}
 

@@ -17,8 +17,14 @@ Namespace McLog
         Private mAutoscroll As Boolean = True
         Private mListView As ListView
         Private mFilePath As String
-        ''' <summary>Righe scritte prima che una ListView sia collegata.</summary>
+        ''' <summary>Righe scritte e non ancora nella ListView (al più MaxRighe).</summary>
         Private ReadOnly mInAttesa As New Queue(Of ListViewItem)
+        ''' <summary>
+        ''' Porta nella ListView, sul thread dell'interfaccia, le righe scritte dagli altri thread: un
+        ''' gruppo per scatto, perché Mono ridispone tutte le righe a ogni modifica della ListView.
+        ''' </summary>
+        Private WithEvents mTimerMostra As System.Windows.Forms.Timer
+        Private Const IntervalloMostraMs As Integer = 250
         Private ReadOnly mLock As New Object
         Private ReadOnly mFileLock As New Object
         Private mDisposed As Boolean
@@ -81,13 +87,8 @@ Namespace McLog
                 Return mListView
             End Get
             Set(ByVal value As ListView)
-                Dim righe As ListViewItem() = Nothing
                 SyncLock mLock
                     mListView = value
-                    If value IsNot Nothing AndAlso mInAttesa.Count > 0 Then
-                        righe = mInAttesa.ToArray()
-                        mInAttesa.Clear()
-                    End If
                 End SyncLock
                 If value Is Nothing Then Return
                 If value.Columns.Count = 0 Then
@@ -96,7 +97,11 @@ Namespace McLog
                     value.Columns.Add("Tipo", 80)
                     value.Columns.Add("Messaggio", 500)
                 End If
-                If righe IsNot Nothing Then Mostra(value, righe)
+                If mTimerMostra Is Nothing Then
+                    mTimerMostra = New System.Windows.Forms.Timer With {.Interval = IntervalloMostraMs}
+                    mTimerMostra.Start()
+                End If
+                AggiungiRighe(value)
             End Set
         End Property
 
@@ -145,15 +150,14 @@ Namespace McLog
             Dim riga As ListViewItem = CreaRiga(ora, testo, tipo)
             Dim lv As ListView
             SyncLock mLock
+                mInAttesa.Enqueue(riga)
+                While imp.MaxRighe > 0 AndAlso mInAttesa.Count > imp.MaxRighe
+                    mInAttesa.Dequeue()
+                End While
                 lv = mListView
-                If lv Is Nothing Then
-                    mInAttesa.Enqueue(riga)
-                    While imp.MaxRighe > 0 AndAlso mInAttesa.Count > imp.MaxRighe
-                        mInAttesa.Dequeue()
-                    End While
-                End If
             End SyncLock
-            If lv IsNot Nothing Then Mostra(lv, New ListViewItem() {riga})
+            ' Dal thread dell'interfaccia la riga compare subito; dagli altri, al prossimo scatto.
+            If lv IsNot Nothing AndAlso Not lv.InvokeRequired Then AggiungiRighe(lv)
 
             RaiseEvent LogWritten(testo, tipo)
         End Sub
@@ -198,39 +202,38 @@ Namespace McLog
             Return riga
         End Function
 
-        ''' <summary>
-        ''' Porta le righe nella ListView, passando dal thread dell'interfaccia se serve.
-        ''' </summary>
-        Private Sub Mostra(ByVal lv As ListView, ByVal righe As ListViewItem())
-            If lv.IsDisposed OrElse lv.Disposing Then Return
-            If lv.InvokeRequired Then
-                Try
-                    lv.BeginInvoke(New Action(Of ListView, ListViewItem())(AddressOf AggiungiRighe), lv, righe)
-                Catch ex As InvalidOperationException
-                    ' La ListView è stata chiusa nel frattempo: le righe restano solo su file ed evento.
-                End Try
-            Else
-                AggiungiRighe(lv, righe)
-            End If
+        Private Sub mTimerMostra_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimerMostra.Tick
+            Dim lv As ListView = mListView
+            If lv IsNot Nothing Then AggiungiRighe(lv)
         End Sub
 
-        Private Sub AggiungiRighe(ByVal lv As ListView, ByVal righe As ListViewItem())
-            If lv.IsDisposed Then Return
+        ''' <summary>
+        ''' Aggiunge le righe in attesa in un colpo solo; le righe oltre MaxRighe escono tutte insieme.
+        ''' Il lock non è tenuto mentre si tocca la ListView.
+        ''' </summary>
+        Private Sub AggiungiRighe(ByVal lv As ListView)
+            Dim righe As ListViewItem()
             SyncLock mLock
-                Dim max As Integer = mImpostazioni.MaxRighe
-                lv.BeginUpdate()
-                Try
-                    lv.Items.AddRange(righe)
-                    While max > 0 AndAlso lv.Items.Count > max
-                        lv.Items.RemoveAt(0)
-                    End While
-                    If mAutoscroll AndAlso lv.Items.Count > 0 AndAlso lv.IsHandleCreated Then
-                        lv.Items(lv.Items.Count - 1).EnsureVisible()
-                    End If
-                Finally
-                    lv.EndUpdate()
-                End Try
+                righe = mInAttesa.ToArray()
+                mInAttesa.Clear()
             End SyncLock
+            If lv.IsDisposed OrElse righe.Length = 0 Then Return
+            Dim max As Integer = mImpostazioni.MaxRighe
+            lv.BeginUpdate()
+            Try
+                If max > 0 AndAlso lv.Items.Count + righe.Length > max Then
+                    Dim tenute As New List(Of ListViewItem)(lv.Items.Cast(Of ListViewItem)())
+                    tenute.AddRange(righe)
+                    righe = tenute.GetRange(tenute.Count - max, max).ToArray()
+                    lv.Items.Clear()
+                End If
+                lv.Items.AddRange(righe)
+                If mAutoscroll AndAlso lv.Items.Count > 0 AndAlso lv.IsHandleCreated Then
+                    lv.Items(lv.Items.Count - 1).EnsureVisible()
+                End If
+            Finally
+                lv.EndUpdate()
+            End Try
         End Sub
 
         Private Sub ScriviFile(ByVal ora As DateTime, ByVal testo As String, ByVal tipo As TipoLog)
@@ -254,6 +257,7 @@ Namespace McLog
         ''' </summary>
         Public Sub Dispose() Implements IDisposable.Dispose
             mDisposed = True
+            If mTimerMostra IsNot Nothing Then mTimerMostra.Dispose()
             SyncLock mLock
                 mListView = Nothing
                 mInAttesa.Clear()
