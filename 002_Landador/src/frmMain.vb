@@ -101,6 +101,7 @@ Friend Class frmMain
             With mServiceSetting
                 Me.chkStartChannelOnStart.Checked = .StartChannelOnStart
                 Me.chkStartAppOnStart.Checked = .StartAppOnStart
+                Me.chkExitWithNoClient.Checked = .ExitWithNoClient
                 Me.lblProjectFile.Text = .ProjectFile
                 Me.rbItaliano.Checked = .Language = Lingue.Italiano
                 Me.rbInglese.Checked = Not (Me.rbItaliano.Checked)
