@@ -21,12 +21,9 @@ Public Class ServiceManagerTests
         Directory.CreateDirectory(Path.Combine(store, "ClassesRoot", "clsid"))
         Directory.CreateDirectory(Path.Combine(store, "ClassesRoot", "appid"))
         Dim work As String = Path.Combine(Path.GetTempPath(), "landador-manager-" & System.Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(work)
 
-        Dim frm As Landador.frmMain = Landador.Globali.Avvia()
+        Dim frm As Landador.frmMain = AvviaInCartella(work)
         Try
-            Landador.Globali.Setting.File = Path.Combine(work, "Settings.xml")
-            Landador.Globali.Setting.ServiceFilePath = Path.Combine(work, "Dlms.exe")
             File.WriteAllBytes(Landador.Globali.Setting.ServiceFilePath, New Byte() {})
             frm.Show()
             Application.DoEvents()
@@ -62,5 +59,43 @@ Public Class ServiceManagerTests
             Directory.Delete(work, True)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' The settings Connect receives from the service show on the options; a switch to English and
+    ''' back leaves the two path fields as the code filled them.
+    ''' </summary>
+    <Fact>
+    Public Sub ServiceSettingsShowOnTheWindowAndThePathsOutlastALanguageSwitch()
+        Dim work As String = Path.Combine(Path.GetTempPath(), "landador-manager-" & System.Guid.NewGuid().ToString("N"))
+        Dim frm As Landador.frmMain = AvviaInCartella(work)
+        Try
+            frm.Show()
+            Application.DoEvents()
+
+            ' What Connect receives from the service.
+            Dim ricevute As New Landador.ServiceSettings With {.ExitWithNoClient = True, .ProjectFile = Path.Combine(work, "progetto.xml")}
+            Call New Landador.Communication.ChannelCallbackHandler().SendSettings(ricevute)
+            Assert.True(frm.chkExitWithNoClient.Checked)
+
+            frm.msStrumentiInglese.PerformClick()
+            frm.msStrumentiItaliano.PerformClick()
+            Assert.Equal(Path.Combine(work, "Dlms.exe"), frm.lblServiceFilePath.Text)
+            Assert.Equal(ricevute.ProjectFile, frm.lblProjectFile.Text)
+        Finally
+            frm.Dispose()
+            Directory.Delete(work, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The window started as Main starts it, its settings file and service file in the folder work.
+    ''' </summary>
+    Private Shared Function AvviaInCartella(ByVal work As String) As Landador.frmMain
+        Directory.CreateDirectory(work)
+        Dim frm As Landador.frmMain = Landador.Globali.Avvia()
+        Landador.Globali.Setting.File = Path.Combine(work, "Settings.xml")
+        Landador.Globali.Setting.ServiceFilePath = Path.Combine(work, "Dlms.exe")
+        Return frm
+    End Function
 
 End Class
