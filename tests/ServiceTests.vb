@@ -175,6 +175,18 @@ Public Class ServiceTests
     End Sub
 
     ''' <summary>
+    ''' Install runs ProjectInstaller inside another program (part 002, through ManagedInstallerClass):
+    ''' the service still carries Dlms.exe's product name and description.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjectInstallerNamesTheServiceAfterDlmsExe()
+        Dim dlms As Reflection.Assembly = GetType(ProjectInstaller).Assembly
+        Dim servizio As ServiceProcess.ServiceInstaller = New ProjectInstaller().Installers.OfType(Of ServiceProcess.ServiceInstaller)().Single()
+        Assert.Equal(Reflection.CustomAttributeExtensions.GetCustomAttribute(Of Reflection.AssemblyProductAttribute)(dlms).Product, servizio.DisplayName)
+        Assert.Equal(Reflection.CustomAttributeExtensions.GetCustomAttribute(Of Reflection.AssemblyDescriptionAttribute)(dlms).Description, servizio.Description)
+    End Sub
+
+    ''' <summary>
     ''' The service side, in OnStart's order: service log, service settings (from the given file),
     ''' application settings and log (its lines forwarded to the clients), licence settings, OPC
     ''' server and tags.

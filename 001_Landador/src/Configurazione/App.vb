@@ -2,13 +2,12 @@ Imports System.Reflection
 
 Namespace Configurazione
     ''' <summary>
-    ''' Informazioni sull'applicazione in esecuzione, lette dagli attributi dell'assembly di avvio.
-    ''' Sotto un test runner non c'è assembly di avvio: si usa allora l'assembly che contiene
-    ''' questa classe.
+    ''' Informazioni sul programma, lette dagli attributi dell'assembly che contiene questa classe
+    ''' (ogni programma ne compila la sua copia), anche quando lo carica un altro programma.
     ''' </summary>
     Public NotInheritable Class App
 
-        Private Shared ReadOnly mAssembly As System.Reflection.Assembly = If(System.Reflection.Assembly.GetEntryAssembly(), System.Reflection.Assembly.GetExecutingAssembly())
+        Private Shared ReadOnly mAssembly As System.Reflection.Assembly = GetType(App).Assembly
         Private Shared ReadOnly mVersione As Version = If(mAssembly.GetName().Version, New Version(0, 0, 0, 0))
 
         ''' <summary>
