@@ -92,12 +92,6 @@ Friend NotInheritable Class DecodedPdu
         End Get
     End Property
 
-    Public ReadOnly Property SourceAddress() As Byte()
-        Get
-            Return mSource
-        End Get
-    End Property
-
     Public ReadOnly Property Control() As Byte
         Get
             Return mControl

@@ -36,30 +36,6 @@ Friend NotInheritable Class ResultSourceDiagnostic
     End Sub
 
     ''' <summary>
-    ''' The acse-service-user diagnostic, Nothing when the provider answered.
-    ''' </summary>
-    Public Function GetUserDiagnostic() As AcseUserPdu
-        Return mUser
-    End Function
-
-    Public Sub SetUserDiagnostic(ByVal value As AcseUserPdu)
-        mUser = value
-        If value IsNot Nothing Then mProvider = Nothing
-    End Sub
-
-    ''' <summary>
-    ''' The acse-service-provider diagnostic, Nothing when the user answered.
-    ''' </summary>
-    Public Function GetProviderDiagnostic() As AcseProviderPdu
-        Return mProvider
-    End Function
-
-    Public Sub SetProviderDiagnostic(ByVal value As AcseProviderPdu)
-        mProvider = value
-        If value IsNot Nothing Then mUser = Nothing
-    End Sub
-
-    ''' <summary>
     ''' Length, choice tag, its length, INTEGER tag, then "01 reason".
     ''' </summary>
     Public Function ToBytes() As List(Of Byte)

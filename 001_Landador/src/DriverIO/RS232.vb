@@ -37,24 +37,12 @@ Namespace DriverIO
         End Sub
 
 #Region "Proprietà"
-        Public Function PortName() As String
-            Return mPortName
-        End Function
-
-        Public Sub SetExpectedLength(ByVal value As Integer)
-            mReadCharCount = value
-        End Sub
-
         Public Sub SetFrameChecker(ByVal value As CheckIncomingData)
             mReadCheckFunctionCallback = value
         End Sub
 
         Public Sub SetRemoveParity(ByVal value As Boolean)
             mRemoveParity = value
-        End Sub
-
-        Public Sub SetPollDelay(ByVal value As Integer)
-            mReadDataTimeout = value
         End Sub
 #End Region
 

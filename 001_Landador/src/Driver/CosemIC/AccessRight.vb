@@ -1,11 +1,10 @@
 Namespace Driver.CosemIC
 
     ''' <summary>
-    ''' access_rights of an object_list element: the access of each attribute and method.
+    ''' access_rights of an object_list element: the access of each attribute.
     ''' </summary>
     Public Class AccessRight
         Private ReadOnly mAttributeAccessList As New List(Of AttributeAccessItem)
-        Private ReadOnly mMethodAccessList As New List(Of MethodAccess)
 
         Public Sub New()
         End Sub
@@ -16,12 +15,6 @@ Namespace Driver.CosemIC
         Public ReadOnly Property AttributeAccessList() As List(Of AttributeAccessItem)
             Get
                 Return mAttributeAccessList
-            End Get
-        End Property
-
-        Public ReadOnly Property MethodAccessList() As List(Of MethodAccess)
-            Get
-                Return mMethodAccessList
             End Get
         End Property
     End Class

@@ -171,12 +171,6 @@ Namespace Driver.CosemIC
                 mTime = value
             End Set
         End Property
-
-        Public ReadOnly Property SN_Time() As ObjectName
-            Get
-                Return SN_Attribute2()
-            End Get
-        End Property
     End Class
 
 End Namespace
