@@ -7,7 +7,7 @@ Namespace DriverIO
 
     ''' <summary>
     ''' Canale seriale (System.IO.Ports). Riceve come TcpChannel: un thread attende Receive, poi
-    ''' legge secondo la lunghezza fissa, la funzione di controllo o il silenzio della linea. Mono
+    ''' legge secondo la funzione di controllo o il silenzio della linea. Mono
     ''' non solleva SerialPort.DataReceived, percio' la porta e' interrogata a intervalli.
     ''' </summary>
     Public NotInheritable Class RS232
@@ -24,7 +24,6 @@ Namespace DriverIO
         Private mReadTimeout As Integer = 1000
         ' Pausa fra due letture dopo i primi byte; in modalita' "fino al silenzio" chiude la risposta.
         Private mReadDataTimeout As Integer = 30
-        Private mReadCharCount As Integer = Integer.MinValue
         Private mReadCheckFunctionCallback As CheckIncomingData
         Private mRemoveParity As Boolean
         Private mBuffer As New List(Of Byte)
@@ -226,11 +225,7 @@ Namespace DriverIO
                         Throw New IOTimeoutException(mPortName)
                     End If
 
-                    If mReadCharCount <> Integer.MinValue Then
-                        ' Lunghezza fissa.
-                        Do While mBuffer.Count < mReadCharCount AndAlso WaitBytes(mReadTimeout, mReadDataTimeout)
-                        Loop
-                    ElseIf mReadCheckFunctionCallback Is Nothing Then
+                    If mReadCheckFunctionCallback Is Nothing Then
                         ' Fino al silenzio della linea.
                         Do While WaitBytes(mReadDataTimeout, mReadDataTimeout)
                         Loop
