@@ -2,6 +2,9 @@ Imports System.Globalization
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Reflection.Emit
+Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports Landador.Driver
 Imports Landador.Driver.Cosem
@@ -129,6 +132,33 @@ Public Class TaskTests
         mConn.Task = Connessione.TaskType.Polling
         mConn.SelectedDeviceIndex = -1
     End Sub
+
+    ''' <summary>
+    ''' Calls fn(handle, VARIANT*, int*) from native code, as the toolkit calls the write callback,
+    ''' and returns the result it sets. Mono's GetDelegateForFunctionPointer gives back the managed
+    ''' delegate a pointer was made from, so the call goes through an unmanaged calli.
+    ''' </summary>
+    Private Shared Function CallToolkitWrite(ByVal fn As IntPtr, ByVal handle As Integer, ByVal value As Object) As Integer
+        Dim m As New DynamicMethod("ToolkitWrite", Nothing, {GetType(Integer), GetType(IntPtr), GetType(IntPtr), GetType(IntPtr)}, GetType(TaskTests).Module)
+        Dim il As ILGenerator = m.GetILGenerator()
+        il.Emit(OpCodes.Ldarg_0)
+        il.Emit(OpCodes.Ldarg_1)
+        il.Emit(OpCodes.Ldarg_2)
+        il.Emit(OpCodes.Ldarg_3)
+        il.EmitCalli(OpCodes.Calli, CallingConvention.Cdecl, Nothing, {GetType(Integer), GetType(IntPtr), GetType(IntPtr)})
+        il.Emit(OpCodes.Ret)
+        Dim nativeValue As IntPtr = Marshal.AllocHGlobal(24)
+        Dim result As IntPtr = Marshal.AllocHGlobal(4)
+        Try
+            Marshal.GetNativeVariantForObject(value, nativeValue)
+            Marshal.WriteInt32(result, -1)
+            m.Invoke(Nothing, New Object() {handle, nativeValue, result, fn})
+            Return Marshal.ReadInt32(result)
+        Finally
+            Marshal.FreeHGlobal(nativeValue)
+            Marshal.FreeHGlobal(result)
+        End Try
+    End Function
 #End Region
 
     <Fact>
@@ -193,6 +223,35 @@ Public Class TaskTests
         ' 2301 V with scaler -1, as read before the write.
         Assert.Equal(230.1, CDbl(voltage.Value), 3)
         Assert.Contains("2301", mMeter.ValueOf("1.0.32.7.0.255"))
+    End Sub
+
+    ''' <summary>
+    ''' An OPC client's write as the toolkit delivers it: a native call of the write callback
+    ''' ServerOPC registered, with the tag's handle and a VARIANT; the next poll takes it to the meter.
+    ''' </summary>
+    <Fact>
+    Public Sub OpcClientWriteReachesMeterOnNextPoll()
+        ' As the desktop and service starts do, in the demo mode the licence stand-ins leave.
+        If Application2.TagClientCount() Is Nothing Then
+            Application2.GetServerOpc().Initialize(500, Application2.Log(), True)
+            Application2.RegisterTags()
+        End If
+        Dim d As Dispositivo = IecDevice("O1")
+        d.RefreshTime = 1
+        Dim code As Variabile = IecVar("Code", "0000600A")
+        code.TipoDati = ProtocolDataType.TypeVisibleString
+        d.Variabili.Add(code)
+        Assert.True(code.IsWritable AndAlso code.Handle > 0)
+        mConn.Connetti()
+        Assert.True(WaitFor(Function() d.Status = StatoEnum.Connesso))
+        Application2.SetTagWriteEnabled(True)
+        Try
+            Dim callback As [Delegate] = CType(GetType(ServerOPC).GetField("mWriteCallback", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Application2.GetServerOpc()), [Delegate])
+            Assert.Equal(0, CallToolkitWrite(Marshal.GetFunctionPointerForDelegate(callback), code.Handle, "ABBABA"))
+            Assert.True(WaitFor(Function() mMeter.ValueOf("0000600A") = "ABBABA"))
+        Finally
+            Application2.SetTagWriteEnabled(False)
+        End Try
     End Sub
 
     <Fact>

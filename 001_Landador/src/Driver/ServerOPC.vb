@@ -337,7 +337,7 @@ Partial Public Class ServerOPC
 
 #Region "CallbackDelegate"
     ' Write the value into the server
-    Private Delegate Sub WriteRequestHandler(ByVal HandleItemValue As Integer, ByRef NewValue As Object, ByRef ResultValue As Integer)
+    Private Delegate Sub WriteRequestHandler(ByVal HandleItemValue As Integer, <MarshalAs(UnmanagedType.Struct)> ByRef NewValue As Object, ByRef ResultValue As Integer)
 
     ' if a client requests an unknown item
     Private Delegate Sub ItemSubscribeHandler(ByVal accessPath As String, ByVal itemID As String)
@@ -353,7 +353,7 @@ Partial Public Class ServerOPC
     ''' <summary>
     ''' Delegate signatures must match the native callback layouts, including ByRef parameters.
     ''' </summary>
-    Private Delegate Sub DeviceReadHandler(ByVal HandleItemValue As Integer, ByRef nVTFromDevice As Object, ByRef deviceValueQuality As Short, ByRef timestamp As Date)
+    Private Delegate Sub DeviceReadHandler(ByVal HandleItemValue As Integer, <MarshalAs(UnmanagedType.Struct)> ByRef nVTFromDevice As Object, ByRef deviceValueQuality As Short, ByRef timestamp As Date)
 
     ''' <summary>
     ''' Two 32-bit fields, 8 bytes in total, the size of a FILETIME. Field order defines the layout
