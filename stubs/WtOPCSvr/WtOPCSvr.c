@@ -130,7 +130,6 @@ static int tag_capacity;
 static int initialized;
 static int server_rate = 1000;
 static int server_state;
-static int timer_deactivated;
 static char *vendor_info;
 static void *callbacks[5]; /* write, disconnect, unknown item, item removal, device read */
 
@@ -177,13 +176,12 @@ static int store_value(Tag *t, const VARIANT *value, int16_t quality, int64_t ti
 
 /* ---- entry points ------------------------------------------------------------------------ */
 
-/* Licensed use switches the toolkit's demo time limit off; this stand-in has no limit. */
+/* Licensed use switches the toolkit's demo time limit off with a key. A licence stand-in refuses
+ * every key (and this stand-in has no time limit to switch off). */
 EXPORT int Deactivate30MinTimer(const char *key)
 {
-    pthread_mutex_lock(&lock);
-    timer_deactivated = key != NULL && key[0] != '\0';
-    pthread_mutex_unlock(&lock);
-    return timer_deactivated;
+    (void)key;
+    return 0;
 }
 
 EXPORT int ResetServerRate(int rate)
