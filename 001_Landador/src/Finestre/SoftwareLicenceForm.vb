@@ -15,7 +15,7 @@ Friend Class SoftwareLicenceForm
 
     ''' <param name="mostraTipo">True shows the button that switches to the dongle licence.</param>
     Public Sub New(ByVal mostraTipo As Boolean)
-        Text = My.Resources.TestiCommon.StrLic
+        Text = My.Resources.TestiCommon.StrLicFormat(Configurazione.App.Descrizione)
         Icon = AppSettingsModule.frmIcon
         txtInstallazione = AggiungiCampo("Codice di installazione", New TextBox)
         txtRegistrazione = AggiungiCampo("Codice di registrazione", New TextBox)
