@@ -210,7 +210,8 @@ Namespace Driver
                 End If
             Catch ex As Exception
                 If StopRequested Then Exit Try
-                Application2.Log().WriteError(FormatDeviceMessage(d, ex.Message))
+                ' A timeout's text (TimeoutText) already names the connection and the device.
+                Application2.Log().WriteError(If(TypeOf ex Is TimeoutException, ex.Message, FormatDeviceMessage(d, ex.Message)))
                 d.Status = StatoEnum.Errore
                 If task = TaskType.Polling Then d.Online = False
                 Status = StatoEnum.Errore
