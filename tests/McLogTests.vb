@@ -13,6 +13,7 @@ Public Class McLogTests
             lg.Impostazioni.ScriviTrace = False
             lg.WriteInfo("prima")                  ' scritta prima del collegamento: arriva al collegamento
             lg.ListView = lv
+            Dim handle As IntPtr = lv.Handle       ' la lista è già visibile: le righe compaiono subito
             lg.WriteError("errore")
             lg.WriteTrace("trace")                  ' tipologia disabilitata
             lg.WriteException("eccezione")
@@ -31,9 +32,9 @@ Public Class McLogTests
 
     <Fact>
     Public Sub LinesFromAnotherThreadReachTheListAtItsMaximum()
+        ' La lista sta su una finestra mai mostrata (nessun handle), come su una scheda mai aperta.
         Using f As New Form(), lv As New ListView(), lg As New Log("Test", False)
             f.Controls.Add(lv)
-            f.Show()
             lg.Impostazioni.MaxRighe = 3
             lg.ListView = lv
             lg.WriteInfo("prima")
@@ -44,8 +45,9 @@ Public Class McLogTests
                                           End Sub)
             t.Start()
             t.Join()
+            Assert.Equal(0, lv.Items.Count)
             Dim limite As DateTime = DateTime.Now.AddSeconds(10)
-            Do While lv.Items(lv.Items.Count - 1).SubItems(2).Text <> "riga5" AndAlso DateTime.Now < limite
+            Do While lv.Items.Count < 3 AndAlso DateTime.Now < limite
                 Application.DoEvents()
                 Threading.Thread.Sleep(20)
             Loop

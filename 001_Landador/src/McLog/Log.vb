@@ -156,8 +156,8 @@ Namespace McLog
                 End While
                 lv = mListView
             End SyncLock
-            ' Dal thread dell'interfaccia la riga compare subito; dagli altri, al prossimo scatto.
-            If lv IsNot Nothing AndAlso Not lv.InvokeRequired Then AggiungiRighe(lv)
+            ' Dal thread dell'interfaccia, se la lista ha già l'handle, la riga compare subito; altrimenti al prossimo scatto.
+            If lv IsNot Nothing AndAlso lv.IsHandleCreated AndAlso Not lv.InvokeRequired Then AggiungiRighe(lv)
 
             RaiseEvent LogWritten(testo, tipo)
         End Sub
