@@ -237,7 +237,7 @@ Public Class ServiceTests
     ''' The binding of part 002's client and of the service's endpoint in Dlms.exe.config.
     ''' </summary>
     Private Shared Function Binding() As NetTcpBinding
-        Dim b As New NetTcpBinding(SecurityMode.None)
+        Dim b As New NetTcpBinding(SecurityMode.Transport)
         b.MaxReceivedMessageSize = 52428800
         b.MaxBufferSize = 52428800
         b.ReaderQuotas.MaxBytesPerRead = 52428800

@@ -224,6 +224,7 @@ Friend Class frmMain
             .Copyright = App.Copyright
             .ByLandador = False
             .ShowDialog(Me)
+            .Dispose()
         End With
 
     End Sub
@@ -313,9 +314,9 @@ Friend Class frmMain
     Private Sub btnInstalla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInstalla.Click
         If isServiceFilePathOK() = False Then Return
 
+        Dim tw As TextWriter = Console.Out
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim tw As TextWriter = Console.Out
             'Mi creo uno stream di memoria, dove dirotterò l'output della installazione
             Dim ms As New MemoryStream
             'Uno stream writer per la conversione da char a byte
@@ -336,6 +337,7 @@ Friend Class frmMain
             sw.Close()
             ServiceLogger.WriteInfo(str.Trim)
         Catch ex As Exception
+            Console.SetOut(tw)
             ServiceLogger.WriteError(ex.ToString())
         End Try
         Me.Cursor = Cursors.Default
@@ -345,9 +347,9 @@ Friend Class frmMain
 
     Private Sub btnDisinstalla_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDisinstalla.Click
         If isServiceFilePathOK() = False Then Return
+        Dim tw As TextWriter = Console.Out
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim tw As TextWriter = Console.Out
             'Mi creo uno stream di memoria, dove dirotterò l'output della installazione
             Dim ms As New MemoryStream
             'Uno stream writer per la conversione da char a byte
@@ -369,6 +371,7 @@ Friend Class frmMain
             sw.Close()
             ServiceLogger.WriteInfo(str.Trim)
         Catch ex As Exception
+            Console.SetOut(tw)
             ServiceLogger.WriteError(ex.ToString())
         End Try
         Me.Cursor = Cursors.Default
@@ -415,7 +418,7 @@ Friend Class frmMain
     Private Sub startClientChannel()
         Dim maxMessageSize As Integer = 52428800
         Dim endpoint As New EndpointAddress("net.tcp://" & Landador.Setting.Server & "/ServiceServer")
-        Dim binding As New NetTcpBinding(SecurityMode.None)
+        Dim binding As New NetTcpBinding(SecurityMode.Transport)
         binding.MaxReceivedMessageSize = maxMessageSize
         binding.MaxBufferSize = maxMessageSize
         binding.ReaderQuotas.MaxBytesPerRead = maxMessageSize
@@ -447,6 +450,7 @@ Friend Class frmMain
                 ServiceLogger.WriteError(ex.ToString)
             End Try
         End If
+        If Not mChannel Is Nothing Then mChannel.Abort()
         Me.mChannel = Nothing
         Me.mClientChannel = Nothing
         Me.UpdateUI()
