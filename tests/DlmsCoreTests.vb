@@ -38,6 +38,8 @@ Public Class DlmsCoreTests
         ' {block-transfer-with-get/set, get, set, selective-access, action}, max PDU size 0.
         Assert.Equal("60 1D A1 09 06 07 60 85 74 05 08 01 01 BE 10 04 0E 01 00 00 00 06 5F 1F 04 00 00 18 1D 00 00",
                      ToHex(aarq.ToBytes()))
+        ' Read back, the request keeps its type.
+        Assert.Equal(Pdu.PduType.AssociationRequest, Pdu.Decode(aarq.ToBytes()).GetPduType())
     End Sub
 
     <Fact>
@@ -113,6 +115,8 @@ Public Class DlmsCoreTests
         req.SetSubRequest(getNormal)
         ' Invoke-id 1, confirmed, normal priority; class 8, 0.0.1.0.0.255, attribute 2, no selection.
         Assert.Equal("C0 01 41 00 08 00 00 01 00 00 FF 02 00", ToHex(req.ToBytes()))
+        ' Read back and written again, with an attribute id of 128 or more as well.
+        Assert.Equal("C0 01 41 00 08 00 00 01 00 00 FF 82 00", ToHex(Pdu.Decode(Hex("C0 01 41 00 08 00 00 01 00 00 FF 82 00")).ToBytes()))
     End Sub
 
     <Fact>
@@ -210,6 +214,8 @@ Public Class DlmsCoreTests
         Assert.Equal(DataAccessResult.DataAccessResultValues.Success, CType(ok.GetSubPdu(), NormalSetResponse).GetResult().Value)
         Dim denied = CType(Pdu.Decode(Hex("C5 01 41 03")), SetResponsePdu)
         Assert.Equal(DataAccessResult.DataAccessResultValues.ReadWriteDenied, CType(denied.GetSubPdu(), NormalSetResponse).GetResult().Value)
+        ' A with-list request of no entries gives its text, with no failure shown in it.
+        Assert.DoesNotContain("<", Pdu.Decode(Hex("C1 04 41 00 00")).ToString())
     End Sub
 
     <Fact>
@@ -376,6 +382,13 @@ Public Class DlmsCoreTests
         codes.Obis.Add(row)
         Assert.Equal("Energia 1 tariffa 3", codes.GetObisDescription(1, 0, 1, 8, 2, 255))
         Assert.Equal("???", codes.GetObisDescription(1, 0, 10, 8, 2, 255))
+        ' A "{0" marker names the value of group C; a value with no name gives "???".
+        Dim named As New Obis.ObisRow With {.A = 2, .Descrizione = "Valore {0"}
+        named.C.Valori = "1-9"
+        codes.Obis.Add(named)
+        codes.GetDataSet().ObisValue.Rows.Add(2, 0, 1, "C", "uno")
+        Assert.Equal("Valore uno", codes.GetObisDescription(2, 0, 1, 8, 2, 255))
+        Assert.Equal("???", codes.GetObisDescription(2, 0, 2, 8, 2, 255))
     End Sub
 #End Region
 

@@ -263,17 +263,21 @@ Public Class GuiTests
                 d.PasswordLogin = "00000000"
                 d.Attivo = True
                 f.TV.SelectedNode = connNode.Nodes(0)
+                ' With the device selected, its status changes refresh the device grid.
+                Dim refreshes As Integer = 0
+                AddHandler f.bsDispositivo.ListChanged, Sub(s, e) If e.ListChangedType = ComponentModel.ListChangedType.Reset Then refreshes += 1
                 f.msStart.PerformClick()
                 Assert.True(Application2.IsTagWriteEnabled())
                 Assert.True(f.msStop.Visible)
                 Dim shown As Variabile = CType(f.grdVariabili.Rows(1).DataSource, Variabile)
                 Dim limit As DateTime = DateTime.Now.AddSeconds(15)
-                Do While shown.LastReadTime = "Mai" AndAlso DateTime.Now < limit
+                Do While (shown.LastReadTime = "Mai" OrElse refreshes = 0) AndAlso DateTime.Now < limit
                     Application.DoEvents()
                     Thread.Sleep(50)
                 Loop
                 Assert.Same(d.Variabili(0), shown)
                 Assert.Equal(1234.567, Convert.ToDouble(shown.Value, Globalization.CultureInfo.InvariantCulture), 3)
+                Assert.True(refreshes > 0)
                 f.msStop.PerformClick()
             Finally
                 meter.Stop()
@@ -304,6 +308,11 @@ Public Class GuiTests
             f.updateTV()
             f.TV.SelectedNode = f.TV.Nodes(altro.Connessione.Name).Nodes(0)
             Assert.Same(altro.Variabili(0), f.grdVariabili.Rows(1).DataSource)
+
+            ' Minimized to the tray, the window saves the state it is restored to.
+            f.WindowState = FormWindowState.Minimized
+            Application.DoEvents()
+            Assert.Equal(FormWindowState.Normal, f.Impostazioni.WindowState)
         Finally
             Application2.SetRunning(False)
             f.Dispose()

@@ -272,6 +272,25 @@ Public Class LinkTests
     End Sub
 
     <Fact>
+    Public Sub AnsweredReleaseEndsTheAssociation()
+        Dim ch As New RecordingChannel
+        Dim cl As New AssociationClient(OpenLink(ch, Nothing), New LinkOptions)
+        Dim released As Boolean = False
+        cl.SetDisconnectedHandler(Sub(s, e) released = True)
+        Dim conf As New Driver.Cosem.Conformance(24)
+        conf.SetDefaultValue(Driver.Cosem.ReferencingType.LN)
+        cl.Associate(Driver.Cosem.ReferencingType.LN, conf, Driver.Cosem.AuthenticationType.NO_SECURITY, "")
+        ch.Reply(ServerFrame(&H30, Hex("E6E700" & AareApdu), False))
+        Assert.Equal(ClientState.AssociationOpened, cl.GetState())
+
+        ' RLRQ, then the meter's RLRE (N(S)=1 N(R)=2): the client is Idle again.
+        cl.Release(True)
+        ch.Reply(ServerFrame(&H52, Hex("E6E7006303800100"), False))
+        Assert.Equal(ClientState.Idle, cl.GetState())
+        Assert.True(released)
+    End Sub
+
+    <Fact>
     Public Sub LongApduIsSentInSegmentsOfTheNegotiatedSize()
         Dim ch As New RecordingChannel
         ' The meter receives at most 16 bytes of information per frame (parameter 06).

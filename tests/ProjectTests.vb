@@ -192,6 +192,10 @@ Public Class ProjectTests
             Assert.False(dt.WriteValue(written))
             Assert.Equal(before, dt.Value)
             Assert.NotEqual(StatoEnum.Connesso, dt.Status)
+            ' So is it at the one address whose text is checked.
+            Dim code As Variabile = NewVariable("V4", "0000600A", ProtocolDataType.TypeDateTime)
+            d.Variabili.Add(code)
+            Assert.False(code.WriteValue(written))
         Finally
             Application2.SetSettings(previous)
         End Try
@@ -213,6 +217,8 @@ Public Class ProjectTests
         Dim separator As String = StringResolver.ResolveString(-1299208882)
         Dim names As String() = items.Select(Function(i) i.FormatName(offset)).ToArray()
         Assert.Equal(New String() {"1_8_0" & separator & "1", "1_8_0" & separator & "2", "1_8_0"}, names)
+        ' A fourth part after a dot is no storage number.
+        Assert.Equal("1_8_0_5", DataItem.Parse("1.8.0.5(000100.0*kWh)").FormatName(offset))
     End Sub
 
     <Fact>

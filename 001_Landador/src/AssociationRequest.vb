@@ -30,6 +30,7 @@ Friend NotInheritable Class AssociationRequest
     ''' through.
     ''' </summary>
     Public Sub New(ByVal data As List(Of Byte))
+        Me.New()
 
         ' Drops one leading byte before the tagged elements begin.
         data.RemoveAt(0)

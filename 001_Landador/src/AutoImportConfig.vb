@@ -411,6 +411,8 @@ Friend NotInheritable Class DataItem
             If position = -1 Then
                 position = Me.m_Code.IndexOf("&"c)
             End If
+            ' A fourth part after a dot is no storage number: the code keeps its plain name.
+            If position = -1 Then Return name
             Dim number As Integer
             Dim baseName As String = name.Substring(0, position)
             ' Example: code "1-0:1.8.0*3" with offset 5 gives base "1_0_1_8_0" and number 5 + 1 -

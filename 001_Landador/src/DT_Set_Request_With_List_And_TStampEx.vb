@@ -93,7 +93,7 @@ Friend NotInheritable Class NormalSetRequest
 
 
     Public Sub New()
-        MyBase.New(SubPduType.GetRequestNormal)
+        MyBase.New(SubPduType.SetRequestNormal)
     End Sub
 
 

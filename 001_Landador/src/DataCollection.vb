@@ -43,6 +43,7 @@ Friend NotInheritable Class DataCollection
         .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299207850), i + 1))
         .AppendLine(TextFormatter.ToText(_items(i).ToString()))
       Next
+      If _items.Count = 0 Then Return .ToString()
       .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299207850), i + 1))
       .Append(TextFormatter.ToText(_items(i).ToString()))
       Return .ToString()

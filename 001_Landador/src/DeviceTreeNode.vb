@@ -33,9 +33,9 @@ Friend NotInheritable Class DeviceTreeNode
         Dim key As String = mDisp.Status.ToString()
         ImageKey = key
         SelectedImageKey = key
-        ' The device is shown through its connection's selection, so the refresh depends on the
-        ' parent being selected. Parent must not be Nothing here.
-        If Parent.IsSelected Then
+        ' The device grid lists the connection's devices when the connection or this device is
+        ' selected. Parent must not be Nothing here.
+        If Parent.IsSelected OrElse IsSelected Then
             Application2.MainForm.bsDispositivo.ResetBindings(False)
         End If
     End Sub

@@ -346,8 +346,7 @@ Friend NotInheritable Class AssociationClient
         ' False ends the association locally: nothing is sent, and the Disconnected handler runs
         ' at once.
         If afirmativo Then
-            ' DataArrived has no branch for AssociationClosing, so the release reply is only
-            ' logged and the state is not changed by it.
+            ' The release reply takes the client back to Idle in DataArrived.
             mState = ClientState.AssociationClosing
             mStage = ClientStage.ReleaseRequested
             Dim releaseReq As New ReleaseRequest
@@ -554,10 +553,16 @@ Friend NotInheritable Class AssociationClient
                             End If
                         ' Replies that arrive in the Idle or ReleaseRequested stage while the
                         ' association is open are logged and reported as unexpected. In states
-                        ' other than opening and opened, replies are only logged.
+                        ' other than opening, opened and closing, replies are only logged.
                         Case Else
                             ThrowForiegnException("La primitiva ricevuta non è attesa")
                     End Select
+                Case ClientState.AssociationClosing
+                    If TypeOf received Is ReleaseResponse Then
+                        mStage = ClientStage.Idle
+                        mState = ClientState.Idle
+                        OnDisconnected()
+                    End If
             End Select
         Catch ex As Exception
             ' Every failure in this handler ends here, including the ClientException from

@@ -43,6 +43,7 @@ Friend NotInheritable Class EntryCollection
         .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299207850), i + 1))
         .AppendLine(TextFormatter.ToText(_entries(i).ToString()))
       Next
+      If _entries.Count = 0 Then Return .ToString()
       .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299207850), i + 1))
       .Append(TextFormatter.ToText(_entries(i).ToString()))
       Return .ToString()

@@ -778,7 +778,7 @@ Namespace Driver
 
         Private Sub Client_Log(ByVal sender As Object, ByVal e As LogMsgEventArgs)
             If Not e.OutGoing Then
-                ' The RLRE is only logged by the client: its arrival ends the wait of the release.
+                ' The client logs the RLRE before it handles it: its arrival ends the wait of the release.
                 Dim cl As AssociationClient = mClient
                 If sender Is cl AndAlso cl.GetState() = ClientState.AssociationClosing Then mReplyEvent.Set()
             End If

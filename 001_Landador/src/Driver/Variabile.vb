@@ -511,7 +511,7 @@ Namespace Driver
             ' This address is the only one IsWritable allows. Its value must be exactly 6
             ' characters, each A or B, in either case. "abbaab" passes, while "ABC" and "ABCABC"
             ' are rejected.
-            If mIndirizzo = "0000600A" Then
+            If mIndirizzo = "0000600A" AndAlso String.IsNullOrEmpty(msgerrore) Then
                 Dim c As Char
                 Dim s As String = ValueToSet.ToString.ToUpper
 

@@ -96,7 +96,8 @@ Partial Friend Class frmMain
         Get
             Dim ret As New ImpostazioniFinestra()
             With ret
-                .WindowState = Me.WindowState
+                ' A window minimized to the tray saves the state it is restored to.
+                .WindowState = mStatoFinestra
                 ' The stored bounds are the last ones seen in Normal state, so a maximized window
                 ' saves the size it returns to on restore.
                 .Left = mLeft2

@@ -73,7 +73,10 @@ Namespace Obis
                                             Return "???"
                                     End Select
 
-                                    sline = sline.Replace(marker, obisData.ObisValue.FindByGroupIndexValue(a, i, v).Description)
+                                    ' A group byte with no value row gives "???" as well.
+                                    Dim valueRow As ObisDataSet.ObisValueRow = obisData.ObisValue.FindByGroupIndexValue(a, i, v)
+                                    If valueRow Is Nothing Then Return "???"
+                                    sline = sline.Replace(marker, valueRow.Description)
                                 End If
                             Next
 

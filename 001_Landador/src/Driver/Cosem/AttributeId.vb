@@ -38,7 +38,7 @@ Public Class AttributeId
         Get
             Dim result As New List(Of Byte)
             ' Always a single byte, the whole of this part on the wire.
-            result.Add(CByte(mAttributeID))
+            result.Add(CByte(mAttributeID And &HFF))
             Return result
         End Get
     End Property

@@ -24,6 +24,7 @@ Namespace Driver.Cosem
         GetResponseNormal
         GetResponseWithDataBlock
         GetResponseWithList
+        SetRequestNormal
         SetRequestNormalWithList
         SetRequestWithDataBlock
         SetRequestWithFirstDataBlock
