@@ -40,8 +40,7 @@ Friend NotInheritable Class AssociationRequest
         While data.Count > 0
             Dim tag As Byte = data.Item(0)
             data.RemoveAt(0)
-            ' There is no Case Else, so an unknown tag byte is dropped and the next byte is read
-            ' as a tag.
+            ' An element not listed here is skipped whole: its length byte and its content.
             Select Case tag
                 Case &H8A
                     _senderAcseRequirements = New SingleBitString(data)
@@ -99,6 +98,8 @@ Friend NotInheritable Class AssociationRequest
                 Case &H80
                     _protocolVersion = New ProtocolVersion(data)
 
+                Case Else
+                    data.RemoveRange(0, data.Item(0) + 1)
             End Select
 
         End While

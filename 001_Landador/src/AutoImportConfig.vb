@@ -359,6 +359,9 @@ Friend NotInheritable Class DataItem
         Dim obisValue As String = Me.m_Code
         Dim parts() As String
 
+        ' Parts of an earlier code do not survive a new one.
+        Me.m_Class = String.Empty : Me.m_Group = String.Empty
+        Me.m_ObisA = String.Empty : Me.m_ObisB = String.Empty : Me.m_ObisC = String.Empty : Me.m_ObisD = String.Empty
         separatorIndex = obisValue.IndexOf(":"c)
         If separatorIndex >= 0 Then
             splittingChars = New Char() {"-"c}

@@ -17,9 +17,9 @@ Partial Friend NotInheritable Class DecodeForm
             Dim s As String = InputTextBox.Text.Trim
             Dim MA_SpaceMinus As Char() = {" "c, "-"c}
 
-            ' Tokens are split on space or hyphen. A doubled separator leaves an empty token, and
-            ' CByte then throws into the Catch below.
-            Dim arr As String() = s.Split(MA_SpaceMinus)
+            ' Tokens are split on space or hyphen. Empty tokens (a doubled or trailing separator,
+            ' an empty box) are dropped.
+            Dim arr As String() = s.Split(MA_SpaceMinus, StringSplitOptions.RemoveEmptyEntries)
             Dim ByteArray(arr.Length - 1) As Byte
 
             For ix As Integer = 0 To arr.Length - 1

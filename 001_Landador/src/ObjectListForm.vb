@@ -233,8 +233,8 @@ Friend NotInheritable Class ObjectListForm
     End Sub
 
     Private Sub btnAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnAdd.Click
-        ' Counts every listed object, so unmanaged ones count when the filter is off.
-        If mListaObjElment.Count > 0 Then
+        ' Only managed objects become variables, so a list of unmanaged ones shows the message.
+        If mListaObjElment.Exists(Function(o) o.IsManaged) Then
             AggiungiVariabili(mListaObjElment)
         Else
             MsgBox(My.Resources.TestiDlms.NoObject)
@@ -274,8 +274,7 @@ Friend NotInheritable Class ObjectListForm
                 Next
             End If
         Next
-        ' Reached whenever this method runs, even if every object was unmanaged and no variable
-        ' was added.
+        ' Both buttons pass at least one managed object, so a variable was added.
         Application2.SetRunning(True)
         Me.DialogResult = DialogResult.OK
         Me.Close()

@@ -245,10 +245,11 @@ Module ServiceBootstrap
         '   EVENTI che modificano lo STATO DEL SERVER
         ' ====================================================================================
         GetLog().WriteTrace(My.Resources.TestiSrvChannel.ServiceHostStateFormat(DescribeState(mServiceHost.State)))
-        ' Dropping a faulted host lets the next StartServiceHost call build a new one, because it
-        ' only creates a host when none is held.
+        ' A faulted host is aborted, which frees its listeners, and dropped: the next
+        ' StartServiceHost call builds a new one, because it only creates a host when none is held.
         If (mServiceHost.State = CommunicationState.Faulted) Then
             Try
+                mServiceHost.Abort()
                 mServiceHost = Nothing
             Catch ex As Exception
             End Try

@@ -270,10 +270,12 @@ Friend NotInheritable Class TcpChannel
         Try
             mTCPClient.EndConnect(asyncResult)
         Catch MySocketException As SocketException
-            ' errore nell'apertura della porta
+            ' errore nell'apertura della porta: il client fallito viene chiuso
+            mTCPClient.Close()
             MyBase.OnError("Errore connessione: " & MySocketException.ErrorCode & " " & MySocketException.Message)
             Exit Sub
         Catch MyEx As Exception
+            mTCPClient.Close()
             MyBase.OnError(MyEx.Message)
             Exit Sub
         End Try

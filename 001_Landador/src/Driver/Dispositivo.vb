@@ -105,7 +105,7 @@ Public Class Dispositivo
         Dim e As New System.ComponentModel.PropertyChangedEventArgs(proprieta)
         If Target Is Nothing Then
             RaiseEvent PropertyChanged(Me, e)
-        Else
+        ElseIf PropertyChangedEvent IsNot Nothing Then
             ' With a Target, handlers run later on its thread through BeginInvoke, and the caller
             ' does not wait for them.
             Me.Target.BeginInvoke(PropertyChangedEvent, New Object() {Me, e})
@@ -117,7 +117,7 @@ Public Class Dispositivo
         Dim e As New System.EventArgs
         If Target Is Nothing Then
             RaiseEvent VarChanged(Me, e)
-        Else
+        ElseIf VarChangedEvent IsNot Nothing Then
             Me.Target.BeginInvoke(VarChangedEvent, New Object() {Me, e})
         End If
     End Sub
@@ -126,7 +126,7 @@ Public Class Dispositivo
     Friend Sub RaiseObjectListReaded(ByVal current As Integer)
         If Target Is Nothing Then
             RaiseEvent ObjectListReaded(Me, mObjectList.Count, current)
-        Else
+        ElseIf ObjectListReadedEvent IsNot Nothing Then
             Me.Target.BeginInvoke(ObjectListReadedEvent, New Object() {Me, mObjectList.Count, current})
         End If
     End Sub
@@ -137,7 +137,7 @@ Public Class Dispositivo
         Dim e As System.EventArgs = System.EventArgs.Empty
         If Target Is Nothing Then
             RaiseEvent Changed(Me, e)
-        Else
+        ElseIf ChangedEvent IsNot Nothing Then
             Me.Target.BeginInvoke(ChangedEvent, New Object() {Me, e})
         End If
     End Sub

@@ -172,7 +172,7 @@ Partial Public Class ServerOPC
 
         Me.ServerRate = serverRate
         _SetVendorInfo(Configurazione.App.Azienda)
-        Dim initResult As Integer = _InitWTOPCsvr(Configurazione.App.GUID.ToByteArray()(0), serverRate)
+        Dim initResult As Integer = _InitWTOPCsvr(Configurazione.App.GUID.ToByteArray()(0), Me.ServerRate)
 
         ' The delegate fields, not fresh AddressOf expressions, are passed. A temporary delegate
         ' could be collected while native code still calls it.

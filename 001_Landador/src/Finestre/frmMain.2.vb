@@ -712,8 +712,9 @@ Partial Friend Class frmMain
     Private Sub msEditTaglia_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msEditTaglia.Click, cmTaglia.Click
         ' faccio il check su control corrente
         ' taglia = copia + elimina
+        Dim kind As SelectedControlKind = getSelectedControl()
         Dim cr1 As CellRange = Me.grdVariabili.Selection
-        If cr1.IsValid Then
+        If kind <> SelectedControlKind.Nessuno AndAlso (kind <> SelectedControlKind.GrigliaVariabili OrElse cr1.IsValid) Then
             msEditCopia_Click(Nothing, Nothing)
             msEditElimina_Click(Nothing, Nothing)
         End If

@@ -60,8 +60,8 @@ Namespace Finestre
 
             dispositivo = Nothing
 
-            ' Filling the controls fires anyValueChanged, which sets bModificato; this call only
-            ' disables Apply and never clears that flag.
+            ' Filling the controls fires anyValueChanged, which sets bModificato; this call clears
+            ' that flag and disables Apply.
             setModificato(False)
 
         End Sub
@@ -91,13 +91,10 @@ Namespace Finestre
 
 
         ''' <summary>
-        ''' Only a True argument writes bModificato, so once set it stays True for the dialog's
-        ''' life; the argument alone drives Apply.
+        ''' The argument is the new value of bModificato and drives Apply.
         ''' </summary>
         Private Sub setModificato(ByVal modificato As Boolean)
-            If modificato Then
-                bModificato = modificato
-            End If
+            bModificato = modificato
 
             Dim bValido As Boolean = True
             BtnOk.Enabled = bValido
