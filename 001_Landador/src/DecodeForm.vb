@@ -40,7 +40,8 @@ Partial Friend NotInheritable Class DecodeForm
             OutputTextBox.Text = sX
             With My.Computer.Clipboard
                 .Clear()
-                .SetText(sX)
+                ' SetText refuses an empty text: an empty box only clears the clipboard.
+                If sX.Length > 0 Then .SetText(sX)
             End With
 
         Catch ex As Exception
