@@ -1,5 +1,5 @@
 ' Stand-in for ComponentOne's C1.Win.C1FlexGrid grid control (see README, "Stand-ins"), which no
-' package registry serves. Written from part 001's callers (notes/gui.md 1.3); only the members
+' package registry serves. Written from part 001's callers; only the members
 ' they use. A UserControl hosting a DataGridView, so that Form.ActiveControl is the grid itself.
 ' Numbering as the callers expect: row 0 is the header row, data item k is row k+1; column 0 is
 ' the first column of the layout. The columns come from ColumnLayout, set through the form's

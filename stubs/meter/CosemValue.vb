@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): the A-XDR data values of the meter's COSEM objects,
+' Stand-in for a real meter: the A-XDR data values of the meter's COSEM objects,
 ' with the text form the data file uses (type:value, {structure}, [array]).
 
 Imports System.Globalization

@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): the DLMS/COSEM application layer (AARQ/AARE for
+' Stand-in for a real meter: the DLMS/COSEM application layer (AARQ/AARE for
 ' LN and SN referencing, GET normal/with-list/next with block transfer, SET normal, SN READ and
 ' WRITE, RLRQ/RLRE) over the meter's objects and the association object lists.
 

@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): the HDLC link layer of IEC 62056-46 (frame
+' Stand-in for a real meter: the HDLC link layer of IEC 62056-46 (frame
 ' format type 3, SNRM/UA with parameter negotiation, I-frames with segmentation, RR, DISC/UA/DM).
 
 ''' <summary>

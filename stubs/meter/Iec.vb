@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): IEC 62056-21 protocol mode C (sign-on,
+' Stand-in for a real meter: IEC 62056-21 protocol mode C (sign-on,
 ' identification, option select, data readout, programming mode P0/P1/R1/W1/B0 with BCC).
 
 Imports System.Text

@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): a meter on loopback TCP for runs and tests. It
+' Stand-in for a real meter: a meter on loopback TCP for runs and tests. It
 ' listens on 127.0.0.1 only, answers IEC 62056-21 and DLMS/COSEM over HDLC from its data file and
 ' keeps in memory what the driver writes.
 

@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): the meter's data, read from the data file whose
+' Stand-in for a real meter: the meter's data, read from the data file whose
 ' format is described at the top of meter.txt.
 
 Imports System.Globalization

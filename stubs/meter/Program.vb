@@ -1,4 +1,4 @@
-' Stand-in for a real meter (DESIGN.md section 4): the console start.
+' Stand-in for a real meter: the console start.
 '     mono MeterStandIn.exe <port> <datafile>
 ' listens on 127.0.0.1:<port> (0 = a free port, printed at start) and runs until Enter or SIGTERM.
 
