@@ -7,7 +7,7 @@
 ''' the negotiated information field.
 ''' </summary>
 Friend NotInheritable Class HdlcLink
-    Private Const Flag As Byte = &H7E
+    Friend Const Flag As Byte = &H7E
     Private Const CtrlSNRM As Byte = &H93
     Private Const CtrlDISC As Byte = &H53
     Private Const CtrlUA As Byte = &H73

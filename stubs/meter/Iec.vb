@@ -41,11 +41,11 @@ Friend NotInheritable Class IecProtocol
         answer = Nothing
         ' Discard what cannot start a message (line noise, a stray CR/LF); an HDLC flag is left
         ' for the caller, which then goes on in HDLC.
-        While buffer.Count > 0 AndAlso buffer(0) <> &H7E AndAlso Not IsStart(buffer(0) And &H7F)
+        While buffer.Count > 0 AndAlso buffer(0) <> HdlcLink.Flag AndAlso Not IsStart(buffer(0) And &H7F)
             buffer.RemoveAt(0)
         End While
         If buffer.Count = 0 Then Return False
-        If buffer(0) = &H7E Then Return True
+        If buffer(0) = HdlcLink.Flag Then Return True
         Dim first As Integer = buffer(0) And &H7F
         Dim length As Integer
         If first = Asc("/"c) OrElse first = ACK Then
@@ -118,13 +118,13 @@ Friend NotInheritable Class IecProtocol
                 Return ErrorMessage()
             Case "R1"
                 If Not mLoggedIn Then Return ErrorMessage()
-                Dim address As String = AddressOf_(data)
+                Dim address As String = AddressPart(data)
                 Dim value As String = mMeter.ReadIec(address)
                 If value Is Nothing Then Return ErrorMessage()
                 Return Block(STX, "(" & value & ")")
             Case "W1"
                 If Not mLoggedIn Then Return ErrorMessage()
-                Dim address As String = AddressOf_(data)
+                Dim address As String = AddressPart(data)
                 If Not mMeter.WriteIec(address, Between(data)) Then Return ErrorMessage()
                 Return New Byte() {ACK}
             Case Else
@@ -184,7 +184,7 @@ Friend NotInheritable Class IecProtocol
         Return data.Substring(o + 1, c - o - 1)
     End Function
 
-    Private Shared Function AddressOf_(data As String) As String
+    Private Shared Function AddressPart(data As String) As String
         Dim o As Integer = data.IndexOf("("c)
         Return If(o < 0, data, data.Substring(0, o)).Trim
     End Function

@@ -178,7 +178,7 @@ Public Class Meter
                     Continue While
                 End If
                 Do While buffer.Count > 0
-                    If hdlc Is Nothing AndAlso buffer(0) = &H7E Then hdlc = New HdlcLink(Me)
+                    If hdlc Is Nothing AndAlso buffer(0) = HdlcLink.Flag Then hdlc = New HdlcLink(Me)
                     If hdlc IsNot Nothing AndAlso (buffer(0) And &H7F) = Asc("/"c) Then hdlc = Nothing ' back to IEC sign-on
                     If hdlc IsNot Nothing Then
                         Dim answers As New List(Of Byte())
