@@ -29,10 +29,10 @@ Friend Class frmMain
         Get
             Dim imp As New ImpostazioniFinestra
             With imp
-                .Left = Me.mLeft2
-                .Top = Me.mTop2
-                .Width = Me.mWidth2
-                .Height = Me.mHeight2
+                .Left = Me.mLeft
+                .Top = Me.mTop
+                .Width = Me.mWidth
+                .Height = Me.mHeight
                 .WindowState = Me.WindowState
                 .LoggerColumnsWidths.Clear()
                 For t As Integer = 0 To LogServizio.Columns.Count - 1
@@ -73,10 +73,10 @@ Friend Class frmMain
 
     Private mEP As New ErrorProvider
 
-    Private mLeft2 As Integer
-    Private mTop2 As Integer
-    Private mWidth2 As Integer
-    Private mHeight2 As Integer
+    Private mLeft As Integer
+    Private mTop As Integer
+    Private mWidth As Integer
+    Private mHeight As Integer
 
     Private mColor As Color = System.Drawing.Color.AliceBlue
 
@@ -84,10 +84,10 @@ Friend Class frmMain
     Private Sub dimensioni_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move, Me.Resize
 
         If Me.WindowState = FormWindowState.Normal Then
-            mLeft2 = Me.Left
-            mTop2 = Me.Top
-            mWidth2 = Me.Width
-            mHeight2 = Me.Height
+            mLeft = Me.Left
+            mTop = Me.Top
+            mWidth = Me.Width
+            mHeight = Me.Height
         End If
     End Sub
 #End Region
