@@ -581,16 +581,16 @@ Friend Class frmMain
     End Sub
 
     Private Sub btnOpenProjectFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenProjectFile.Click
-        Dim openfiledialog1 As New OpenFileDialog()
+        Dim dlg As New OpenFileDialog()
 
-        openfiledialog1.Filter = "File MosX (*.mosX)|*.mosX"
-        openfiledialog1.FilterIndex = 1
-        openfiledialog1.RestoreDirectory = True
-        openfiledialog1.CheckFileExists = True
+        dlg.Filter = "File MosX (*.mosX)|*.mosX"
+        dlg.FilterIndex = 1
+        dlg.RestoreDirectory = True
+        dlg.CheckFileExists = True
 
-        If openfiledialog1.ShowDialog() = DialogResult.OK Then
-            Me.mServiceSetting.ProjectFile = openfiledialog1.FileName
-            Me.lblProjectFile.Text = openfiledialog1.FileName
+        If dlg.ShowDialog() = DialogResult.OK Then
+            Me.mServiceSetting.ProjectFile = dlg.FileName
+            Me.lblProjectFile.Text = dlg.FileName
             Me.mModificato = True
             Me.UpdateUI()
         End If
@@ -652,16 +652,16 @@ Friend Class frmMain
     End Sub
 
     Private Sub btnServiceFilePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnServiceFilePath.Click
-        Dim openfiledialog1 As New OpenFileDialog()
+        Dim dlg As New OpenFileDialog()
 
-        openfiledialog1.Filter = "Servizio OPC (Dlms.exe)|Dlms.exe"
-        openfiledialog1.FilterIndex = 1
-        openfiledialog1.RestoreDirectory = True
-        openfiledialog1.CheckFileExists = True
+        dlg.Filter = "Servizio OPC (Dlms.exe)|Dlms.exe"
+        dlg.FilterIndex = 1
+        dlg.RestoreDirectory = True
+        dlg.CheckFileExists = True
 
-        If openfiledialog1.ShowDialog() = DialogResult.OK Then
-            Setting.ServiceFilePath = openfiledialog1.FileName
-            Me.lblServiceFilePath.Text = openfiledialog1.FileName
+        If dlg.ShowDialog() = DialogResult.OK Then
+            Setting.ServiceFilePath = dlg.FileName
+            Me.lblServiceFilePath.Text = dlg.FileName
         End If
     End Sub
 
