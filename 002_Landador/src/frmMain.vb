@@ -500,16 +500,8 @@ Friend Class frmMain
         Dim esito As DialogResult
         Dim frm As New Landador.McLog.Log("Log del servizio", False)
 
-        Dim opzione1, opzione2, opzione3, opzione4, opzione5, opzione6 As Boolean
-        opzione1 = True
-        opzione2 = True
-        opzione3 = True
-        opzione4 = True
-        opzione5 = True
-        opzione6 = True
-
         frm.Impostazioni = Me.mServiceSetting.SettingsServiceLog
-        esito = frm.ShowSettingForm(Me.Icon, Nothing, opzione1, opzione2, opzione3, opzione4, opzione5, opzione6)
+        esito = frm.ShowSettingForm(Me.Icon, Nothing, True, True, True, True, True, True)
 
         If esito = DialogResult.OK Then
             Me.mServiceSetting.SettingsServiceLog = frm.Impostazioni
