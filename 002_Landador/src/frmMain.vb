@@ -498,18 +498,18 @@ Friend Class frmMain
 
     Private Sub btnServiceLogOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnServiceLogOptions.Click
         Dim esito As DialogResult
-        Dim frm As New Landador.McLog.Log("Log del servizio", False)
+        Dim serviceLog As New Landador.McLog.Log("Log del servizio", False)
 
-        frm.Impostazioni = Me.mServiceSetting.SettingsServiceLog
-        esito = frm.ShowSettingForm(Me.Icon, Nothing, True, True, True, True, True, True)
+        serviceLog.Impostazioni = Me.mServiceSetting.SettingsServiceLog
+        esito = serviceLog.ShowSettingForm(Me.Icon, Nothing, True, True, True, True, True, True)
 
         If esito = DialogResult.OK Then
-            Me.mServiceSetting.SettingsServiceLog = frm.Impostazioni
+            Me.mServiceSetting.SettingsServiceLog = serviceLog.Impostazioni
             Me.mModificato = True
             Me.UpdateUI()
         End If
 
-        frm.Dispose()
+        serviceLog.Dispose()
     End Sub
 
 
