@@ -24,8 +24,8 @@ Friend Class RegistryOPC
     ''' Category identifiers, created as empty subkeys under Implemented Categories of the class
     ''' key.
     ''' </summary>
-    Private Const OPC_10 As String = "{63D5F430-CFE4-11D1-B2C8-0060083BA1FB}"
-    Private Const OPC_20 As String = "{63D5F432-CFE4-11D1-B2C8-0060083BA1FB}"
+    Private Const CATID_OPCDAServer10 As String = "{63D5F430-CFE4-11D1-B2C8-0060083BA1FB}"
+    Private Const CATID_OPCDAServer20 As String = "{63D5F432-CFE4-11D1-B2C8-0060083BA1FB}"
 
     ''' <summary>
     ''' The same GUID names the CLSID key, the AppID key and the AppID value, which links the class
@@ -85,11 +85,11 @@ Friend Class RegistryOPC
 
         ' "Implemented Categories" Subkey.
         key3 = key2.CreateSubKey(IMPLEMENTED_CATEGORIES)
-        key4 = key3.CreateSubKey(OPC_10)
+        key4 = key3.CreateSubKey(CATID_OPCDAServer10)
         ' Default Value
         key4.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
         key4.Close()
-        key4 = key3.CreateSubKey(OPC_20)
+        key4 = key3.CreateSubKey(CATID_OPCDAServer20)
         ' Default Value
         key4.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
         key4.Close()
