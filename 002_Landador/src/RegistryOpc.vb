@@ -61,121 +61,121 @@ Friend Class RegistryOPC
     ''' <param name="isService">Se true aggiunge le entries per l'esecuzione in modalita' servizio</param>
     Public Sub AggiungiRegistrazioni(ByVal isService As Boolean)
 
-        Dim key1 As RegistryKey = Nothing
-        Dim key2 As RegistryKey = Nothing
-        Dim key3 As RegistryKey = Nothing
-        Dim key4 As RegistryKey = Nothing
+        Dim parentKey As RegistryKey = Nothing
+        Dim key As RegistryKey = Nothing
+        Dim subKey As RegistryKey = Nothing
+        Dim categoryKey As RegistryKey = Nothing
 
         '-----------------------------------------------------------------------------------
         ' Add a CLSID. Requires opening the CLSID key in readwrite mode.
         '-----------------------------------------------------------------------------------
-        key1 = Registry.ClassesRoot.OpenSubKey(CLSID, True)
+        parentKey = Registry.ClassesRoot.OpenSubKey(CLSID, True)
         ' CreateSubKey opens the key if it already exists, so registering again overwrites the
-        ' values instead of failing. The parent can be closed at once because key2 is a separate
+        ' values instead of failing. The parent can be closed at once because key is a separate
         ' handle.
-        key2 = key1.CreateSubKey(mGUID)
-        key1.Close()
+        key = parentKey.CreateSubKey(mGUID)
+        parentKey.Close()
 
         ' Key Description
-        key2.SetValue(String.Empty, mName, RegistryValueKind.String)
+        key.SetValue(String.Empty, mName, RegistryValueKind.String)
 
 
         ' AppID Value
-        key2.SetValue(APP_ID, mGUID, RegistryValueKind.String)
+        key.SetValue(APP_ID, mGUID, RegistryValueKind.String)
 
         ' "Implemented Categories" Subkey.
-        key3 = key2.CreateSubKey(IMPLEMENTED_CATEGORIES)
-        key4 = key3.CreateSubKey(CATID_OPCDAServer10)
+        subKey = key.CreateSubKey(IMPLEMENTED_CATEGORIES)
+        categoryKey = subKey.CreateSubKey(CATID_OPCDAServer10)
         ' Default Value
-        key4.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
-        key4.Close()
-        key4 = key3.CreateSubKey(CATID_OPCDAServer20)
+        categoryKey.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
+        categoryKey.Close()
+        categoryKey = subKey.CreateSubKey(CATID_OPCDAServer20)
         ' Default Value
-        key4.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
-        key4.Close()
-        key3.Close()
+        categoryKey.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
+        categoryKey.Close()
+        subKey.Close()
 
         ' In service mode no LocalServer32 path is written; the AppID gets LocalService instead,
         ' so exactly one launch method is registered.
         If Not isService Then
             ' "LocalServer32" Subkey.
             ' Default Value
-            key3 = key2.CreateSubKey(LOCAL_SERVER_32)
-            key3.SetValue(String.Empty, mPath, RegistryValueKind.String)
-            key3.Close()
+            subKey = key.CreateSubKey(LOCAL_SERVER_32)
+            subKey.SetValue(String.Empty, mPath, RegistryValueKind.String)
+            subKey.Close()
         End If
 
         ' "ProgID" Subkey.
-        key3 = key2.CreateSubKey(PROG_ID)
+        subKey = key.CreateSubKey(PROG_ID)
 
         ' Default Value
-        key3.SetValue(String.Empty, mOPCName, RegistryValueKind.String)
+        subKey.SetValue(String.Empty, mOPCName, RegistryValueKind.String)
 
-        key3.Close()
+        subKey.Close()
 
-        key2.Close()
+        key.Close()
 
         '-----------------------------------------------------------------------------------
         ' Add a "OPCName" Key
         '-----------------------------------------------------------------------------------
-        key1 = Registry.ClassesRoot.CreateSubKey(mOPCName)
+        parentKey = Registry.ClassesRoot.CreateSubKey(mOPCName)
 
         ' Description Value
-        key1.SetValue(String.Empty, mName, RegistryValueKind.String)
+        parentKey.SetValue(String.Empty, mName, RegistryValueKind.String)
 
 
         ' "CLSID" Subkey.
-        key2 = key1.CreateSubKey(CLSID)
+        key = parentKey.CreateSubKey(CLSID)
 
         ' Default Value
-        key2.SetValue(String.Empty, mGUID, RegistryValueKind.String)
+        key.SetValue(String.Empty, mGUID, RegistryValueKind.String)
 
-        key2.Close()
+        key.Close()
 
         ' Add an "OPC" Subkey under "OPCName"
-        key2 = key1.CreateSubKey(OPC)
+        key = parentKey.CreateSubKey(OPC)
 
         ' Default Value  - Null String
-        key2.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
+        key.SetValue(String.Empty, String.Empty, RegistryValueKind.String)
 
-        key2.Close()
+        key.Close()
 
-        key1.Close()
+        parentKey.Close()
 
         'ADD AN AppID under root with The Project Name.
-        key1 = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
+        parentKey = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
         ' A second AppID entry is keyed by the server name and points to the GUID.
-        key2 = key1.CreateSubKey(mName)
-        key1.Close()
-        key2.SetValue(String.Empty, mName, RegistryValueKind.String)
-        key2.SetValue(APP_ID, mGUID, RegistryValueKind.String)
-        key2.Close()
+        key = parentKey.CreateSubKey(mName)
+        parentKey.Close()
+        key.SetValue(String.Empty, mName, RegistryValueKind.String)
+        key.SetValue(APP_ID, mGUID, RegistryValueKind.String)
+        key.Close()
 
         '-----------------------------------------------------------
         ' Add a new AppID
         '-----------------------------------------------------------
-        key1 = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
-        key2 = key1.CreateSubKey(mGUID)
-        key1.Close()
+        parentKey = Registry.ClassesRoot.OpenSubKey(APP_ID, True)
+        key = parentKey.CreateSubKey(mGUID)
+        parentKey.Close()
 
 
         ' Description Value
-        key2.SetValue(String.Empty, mName, RegistryValueKind.String)
+        key.SetValue(String.Empty, mName, RegistryValueKind.String)
         ' The Authentication Level is set low to avoid an RPC error while
         ' connecting with DCOM across the network.
         ' The DWORD value is written from an Int32.
-        key2.SetValue(AUTHENTICATION_LEVEL, 1, RegistryValueKind.DWord)
+        key.SetValue(AUTHENTICATION_LEVEL, 1, RegistryValueKind.DWord)
 
         'Controlla se va aggiunta o meno la chiave per l'avvio come servizio
         If isService Then
             ' Service mode names the service to run under; otherwise the server runs as the
             ' interactive user.
-            key2.SetValue(LOCAL_SERVICE, mServiceName, RegistryValueKind.String)
+            key.SetValue(LOCAL_SERVICE, mServiceName, RegistryValueKind.String)
         Else
-            key2.SetValue(RUN_AS, INTERACTIVE_USER, RegistryValueKind.String)
+            key.SetValue(RUN_AS, INTERACTIVE_USER, RegistryValueKind.String)
         End If
 
-        key2.Close()
+        key.Close()
 
 
     End Sub
