@@ -547,8 +547,7 @@ Friend Class frmMain
 
     Public Sub UpdateUI()
         If Me.InvokeRequired Then
-            Dim d As New UpdateUIDel(AddressOf UpdateUI)
-            Me.BeginInvoke(d)
+            Me.BeginInvoke(New UpdateUIDel(AddressOf UpdateUI))
             Return
         End If
 
