@@ -29,10 +29,10 @@ Friend Class frmMain
         Get
             Dim imp As New ImpostazioniFinestra
             With imp
-                .Left = Me.mLeft2
-                .Top = Me.mTop2
-                .Width = Me.mWidth2
-                .Height = Me.mHeight2
+                .Left = Me.mLeft
+                .Top = Me.mTop
+                .Width = Me.mWidth
+                .Height = Me.mHeight
                 .WindowState = Me.WindowState
                 .LoggerColumnsWidths.Clear()
                 For t As Integer = 0 To LogServizio.Columns.Count - 1
@@ -73,10 +73,10 @@ Friend Class frmMain
 
     Private mEP As New ErrorProvider
 
-    Private mLeft2 As Integer
-    Private mTop2 As Integer
-    Private mWidth2 As Integer
-    Private mHeight2 As Integer
+    Private mLeft As Integer
+    Private mTop As Integer
+    Private mWidth As Integer
+    Private mHeight As Integer
 
     Private mColor As Color = System.Drawing.Color.AliceBlue
 
@@ -84,10 +84,10 @@ Friend Class frmMain
     Private Sub dimensioni_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Move, Me.Resize
 
         If Me.WindowState = FormWindowState.Normal Then
-            mLeft2 = Me.Left
-            mTop2 = Me.Top
-            mWidth2 = Me.Width
-            mHeight2 = Me.Height
+            mLeft = Me.Left
+            mTop = Me.Top
+            mWidth = Me.Width
+            mHeight = Me.Height
         End If
     End Sub
 #End Region
@@ -498,26 +498,18 @@ Friend Class frmMain
 
     Private Sub btnServiceLogOptions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnServiceLogOptions.Click
         Dim esito As DialogResult
-        Dim frm As New Landador.McLog.Log("Log del servizio", False)
+        Dim serviceLog As New Landador.McLog.Log("Log del servizio", False)
 
-        Dim opzione1, opzione2, opzione3, opzione4, opzione5, opzione6 As Boolean
-        opzione1 = True
-        opzione2 = True
-        opzione3 = True
-        opzione4 = True
-        opzione5 = True
-        opzione6 = True
-
-        frm.Impostazioni = Me.mServiceSetting.SettingsServiceLog
-        esito = frm.ShowSettingForm(Me.Icon, Nothing, opzione1, opzione2, opzione3, opzione4, opzione5, opzione6)
+        serviceLog.Impostazioni = Me.mServiceSetting.SettingsServiceLog
+        esito = serviceLog.ShowSettingForm(Me.Icon, Nothing, True, True, True, True, True, True)
 
         If esito = DialogResult.OK Then
-            Me.mServiceSetting.SettingsServiceLog = frm.Impostazioni
+            Me.mServiceSetting.SettingsServiceLog = serviceLog.Impostazioni
             Me.mModificato = True
             Me.UpdateUI()
         End If
 
-        frm.Dispose()
+        serviceLog.Dispose()
     End Sub
 
 
@@ -555,8 +547,7 @@ Friend Class frmMain
 
     Public Sub UpdateUI()
         If Me.InvokeRequired Then
-            Dim d As New UpdateUIDel(AddressOf UpdateUI)
-            Me.BeginInvoke(d)
+            Me.BeginInvoke(New UpdateUIDel(AddressOf UpdateUI))
             Return
         End If
 
@@ -581,16 +572,16 @@ Friend Class frmMain
     End Sub
 
     Private Sub btnOpenProjectFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOpenProjectFile.Click
-        Dim openfiledialog1 As New OpenFileDialog()
+        Dim dlg As New OpenFileDialog()
 
-        openfiledialog1.Filter = "File MosX (*.mosX)|*.mosX"
-        openfiledialog1.FilterIndex = 1
-        openfiledialog1.RestoreDirectory = True
-        openfiledialog1.CheckFileExists = True
+        dlg.Filter = "File MosX (*.mosX)|*.mosX"
+        dlg.FilterIndex = 1
+        dlg.RestoreDirectory = True
+        dlg.CheckFileExists = True
 
-        If openfiledialog1.ShowDialog() = DialogResult.OK Then
-            Me.mServiceSetting.ProjectFile = openfiledialog1.FileName
-            Me.lblProjectFile.Text = openfiledialog1.FileName
+        If dlg.ShowDialog() = DialogResult.OK Then
+            Me.mServiceSetting.ProjectFile = dlg.FileName
+            Me.lblProjectFile.Text = dlg.FileName
             Me.mModificato = True
             Me.UpdateUI()
         End If
@@ -652,16 +643,16 @@ Friend Class frmMain
     End Sub
 
     Private Sub btnServiceFilePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnServiceFilePath.Click
-        Dim openfiledialog1 As New OpenFileDialog()
+        Dim dlg As New OpenFileDialog()
 
-        openfiledialog1.Filter = "Servizio OPC (Dlms.exe)|Dlms.exe"
-        openfiledialog1.FilterIndex = 1
-        openfiledialog1.RestoreDirectory = True
-        openfiledialog1.CheckFileExists = True
+        dlg.Filter = "Servizio OPC (Dlms.exe)|Dlms.exe"
+        dlg.FilterIndex = 1
+        dlg.RestoreDirectory = True
+        dlg.CheckFileExists = True
 
-        If openfiledialog1.ShowDialog() = DialogResult.OK Then
-            Setting.ServiceFilePath = openfiledialog1.FileName
-            Me.lblServiceFilePath.Text = openfiledialog1.FileName
+        If dlg.ShowDialog() = DialogResult.OK Then
+            Setting.ServiceFilePath = dlg.FileName
+            Me.lblServiceFilePath.Text = dlg.FileName
         End If
     End Sub
 
