@@ -155,7 +155,7 @@ Namespace Finestre
             Me.MinimizeBox = False
             Me.Name = "frmOpzioniIEC"
             Me.ShowInTaskbar = False
-            Me.Tag = CtrlUNVBinaryFormatter.Guid
+            Me.Tag = GuidaOpzioniIEC.Argomento
             Me.TipProvider.SetToolTip(Me, resources.GetString("$this.ToolTip"))
             CType(Me.TxtDelayBetweenMessages, System.ComponentModel.ISupportInitialize).EndInit()
             Me.ResumeLayout(False)

@@ -4,12 +4,12 @@ Namespace Controlli
     ''' Chiave fissa dell'argomento della guida delle opzioni IEC: frmOpzioniIEC la mette nel Tag e
     ''' il pulsante Aiuto la passa a VisualizzaTopic.
     ''' </summary>
-    Public NotInheritable Class CtrlUNVBinaryFormatter
+    Public NotInheritable Class GuidaOpzioniIEC
 
         Private Sub New()
         End Sub
 
-        Public Shared ReadOnly Property Guid() As String
+        Public Shared ReadOnly Property Argomento() As String
             Get
                 Return "HMNU_Dlms_Opzioni_IEC"
             End Get
