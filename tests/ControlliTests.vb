@@ -3,8 +3,8 @@ Imports System.IO
 Public Class ControlliTests
 
     <Fact>
-    Public Sub RegExTextBox2_ValidaIlTestoConIlPatternDelTipo()
-        Using tb As New Landador.Controlli.RegExTextBox2()
+    Public Sub RegExTextBox_ValidaIlTestoConIlPatternDelTipo()
+        Using tb As New Landador.Controlli.RegExTextBox()
             tb.RegExType = Landador.RegularExpressions.RegExp.Patterns.UrlRegExp
             tb.Text = "127.0.0.1:8000"
             Assert.True(tb.IsValid)

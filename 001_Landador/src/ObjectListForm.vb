@@ -108,7 +108,7 @@ Friend NotInheritable Class ObjectListForm
     End Sub
 
     Private Sub MaskedTextBox_Validating(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim mtxt As RegExTextBox2 = CType(sender, RegExTextBox2)
+        Dim mtxt As RegExTextBox = CType(sender, RegExTextBox)
         'Si controlla la validità del dato.
         If mtxt.IsValid Then
             mErrorProvider.SetError(mtxt, String.Empty)
@@ -214,7 +214,7 @@ Friend NotInheritable Class ObjectListForm
     Private Sub Select_All(ByVal c As Object)
         If c Is Nothing Then
             Exit Sub
-        ElseIf c.GetType Is GetType(TextBox) OrElse c.GetType Is GetType(RegExTextBox2) Then
+        ElseIf c.GetType Is GetType(TextBox) OrElse c.GetType Is GetType(RegExTextBox) Then
             CType(c, TextBox).SelectAll()
         ElseIf c.GetType Is GetType(NumericUpDown) Then
             Dim nud As NumericUpDown = CType(c, NumericUpDown)

@@ -92,7 +92,7 @@ Partial Friend NotInheritable Class ProfileReadForm
     End Sub
 
     Private Sub Controllo_Validated(sender As Object, e As EventArgs)
-        Dim t As Landador.Controlli.RegExTextBox2 = sender
+        Dim t As Landador.Controlli.RegExTextBox = sender
         If t.IsValid Then
             myErrProv.SetError(t, String.Empty)
         Else
@@ -181,7 +181,7 @@ Partial Friend NotInheritable Class ProfileReadForm
         End If
 
         ' Exact type comparison, so other types derived from TextBox are not selected.
-        If ctrl.GetType() Is GetType(TextBox) OrElse ctrl.GetType() Is GetType(Landador.Controlli.RegExTextBox2) Then
+        If ctrl.GetType() Is GetType(TextBox) OrElse ctrl.GetType() Is GetType(Landador.Controlli.RegExTextBox) Then
             DirectCast(ctrl, TextBox).SelectAll()
         Else
 

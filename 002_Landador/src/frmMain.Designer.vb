@@ -60,7 +60,7 @@ Partial Class frmMain
         Me.btnConnetti = New C1.Win.C1Input.C1Button
         Me.lblServer = New System.Windows.Forms.Label
         Me.btnDisconnetti = New C1.Win.C1Input.C1Button
-        Me.txtServer = New Landador.Controlli.RegExTextBox2
+        Me.txtServer = New Landador.Controlli.RegExTextBox
         Me.gbApplicazione = New System.Windows.Forms.GroupBox
         Me.lblStatoApplicazione = New System.Windows.Forms.Label
         Me.btnAppLogOptions = New C1.Win.C1Input.C1Button
@@ -725,7 +725,7 @@ Partial Class frmMain
     Friend WithEvents btnServiceStop As C1.Win.C1Input.C1Button
     Friend WithEvents btnServiceStart As C1.Win.C1Input.C1Button
     Friend WithEvents btnDisinstalla As C1.Win.C1Input.C1Button
-    Friend WithEvents txtServer As Landador.Controlli.RegExTextBox2
+    Friend WithEvents txtServer As Landador.Controlli.RegExTextBox
     Friend WithEvents lblServer As System.Windows.Forms.Label
     Friend WithEvents gbConnessione As System.Windows.Forms.GroupBox
     Friend WithEvents btnServiceFilePath As C1.Win.C1Input.C1Button

@@ -641,7 +641,7 @@ Friend Class frmMain
     End Sub
 
     Private Sub txtServer_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtServer.TextChanged
-        Dim tb As Controlli.RegExTextBox2 = sender
+        Dim tb As Controlli.RegExTextBox = sender
         If tb.IsValid Then
             mEP.SetError(tb, String.Empty)
             Setting.Server = Me.txtServer.Text

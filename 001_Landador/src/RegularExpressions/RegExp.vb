@@ -1,7 +1,7 @@
 Namespace RegularExpressions
 
     ''' <summary>
-    ''' Espressioni regolari predefinite dei controlli di input (RegExTextBox2).
+    ''' Espressioni regolari predefinite dei controlli di input (RegExTextBox).
     ''' </summary>
     Public NotInheritable Class RegExp
 

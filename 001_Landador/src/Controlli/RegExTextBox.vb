@@ -8,7 +8,7 @@ Namespace Controlli
     ''' TextBox il cui testo, tutto intero, deve corrispondere a Pattern. RegExType imposta Pattern
     ''' con un'espressione predefinita; RegExMsgType sceglie il messaggio di GetErrorMessage.
     ''' </summary>
-    Public Class RegExTextBox2
+    Public Class RegExTextBox
         Inherits TextBox
 
 #Region " Campi "
