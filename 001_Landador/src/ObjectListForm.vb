@@ -15,7 +15,7 @@ Friend NotInheritable Class ObjectListForm
     Private Shared w As Integer = -1
     Private mDispositivo As Dispositivo
     Private mConnessione As Connessione
-    Private mf As DeviceTreeNode
+    Private mNodoDispositivo As DeviceTreeNode
     Private mParent As ConnectionTreeNode
     Private IsSelezioneCambiata As Boolean
     Private mCaricamentoCompletato As Boolean
@@ -23,14 +23,14 @@ Friend NotInheritable Class ObjectListForm
     Private mListaObjElment As List(Of ObjectListElement) = New List(Of ObjectListElement)
 #End Region
 
-    Public Sub New(ByVal F As ConnectionTreeNode, ByVal fs As DeviceTreeNode)
+    Public Sub New(ByVal nodoConn As ConnectionTreeNode, ByVal nodoDisp As DeviceTreeNode)
         InitializeComponent()
-        mParent = F
+        mParent = nodoConn
         mConnessione = mParent.GetConnection()
-        mf = fs
-        ' fs may be Nothing. The device then stays unset and the grid stays empty.
-        If fs IsNot Nothing Then
-            mDispositivo = mf.GetDevice()
+        mNodoDispositivo = nodoDisp
+        ' nodoDisp may be Nothing. The device then stays unset and the grid stays empty.
+        If nodoDisp IsNot Nothing Then
+            mDispositivo = mNodoDispositivo.GetDevice()
         End If
         Init()
     End Sub
@@ -102,7 +102,6 @@ Friend NotInheritable Class ObjectListForm
         End If
     End Sub 'Form_KeyDown
     Private Sub SelezioneDispositivo(ByVal Indice As Integer)
-        Dim InStack As Boolean = IsSelezioneCambiata
         mDispositivo = mConnessione.Dispositivi(Indice)
         RestoreDataInControlli()
     End Sub
@@ -201,8 +200,6 @@ Friend NotInheritable Class ObjectListForm
         IsSelezioneCambiata = blDirty
         mCaricamentoCompletato = True
         BtnOK.Enabled = True
-        Dim pos As Integer = mConnessione.Dispositivi.IndexOf(mDispositivo)
-        Dim nb As Integer = mConnessione.Dispositivi.Count
         LblNumeroElementi.Text = mListaObjElment.Count.ToString
     End Sub
 
@@ -255,7 +252,7 @@ Friend NotInheritable Class ObjectListForm
                         ' cambio id
                         .Element.AttributeID = Ix + 2
                         ' propongo il nome come Logicalname + il nomee dell'attrabuto associato 
-                        Dim NomeAttributo As String = Application2.ObisConfig.ObisDS.DLMS.GetAttribute(CInt(.Element.ClassID), Ix + 2).AttributeName
+                        Dim NomeAttributo As String = Application2.ObisConfig.ObisDS.DLMS.GetAttribute(.Element.ClassID, Ix + 2).AttributeName
                         ' Hyphens become underscores and colons are dropped, so "A-B:C name"
                         ' becomes "A_BC name".
                         Dim NomeCompleto As String = (.Element.LogicalName.ToStringDec & " " & NomeAttributo).Replace("-"c, "_"c).Replace(":", String.Empty)
@@ -265,7 +262,7 @@ Friend NotInheritable Class ObjectListForm
                         ' Enum types always get code 17; every other type stores its DataType
                         ' value cast to a byte.
                         If .Element.DataType = Landador.Driver.Cosem.Data.DataType.TypeEnum Then
-                            .TipoDati = 17
+                            .TipoDati = ProtocolDataType.TypeUnsigned8
                         Else
                             .TipoDati = CByte(.Element.DataType)
                         End If
