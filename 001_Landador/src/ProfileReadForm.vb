@@ -14,14 +14,14 @@ Partial Friend NotInheritable Class ProfileReadForm
     Private Shared _H As Integer = -1
     Private _device As Dispositivo
     Private _conn As Connessione
-    Private _connectionDlg As DeviceTreeNode
+    Private _deviceNode As DeviceTreeNode
     Private myParent As ConnectionTreeNode
     Private _processingValueChanged As Boolean
     Private _canCheck As Boolean
     Private myErrProv As New System.Windows.Forms.ErrorProvider
     Private _pg As New List(Of ProfileGeneric)
 
-    Public Sub New(conn As ConnectionTreeNode, ByVal conn_dlg As DeviceTreeNode)
+    Public Sub New(conn As ConnectionTreeNode, ByVal deviceNode As DeviceTreeNode)
 
         ' Chiamata richiesta da Progettazione Windows Form.
         InitializeComponent()
@@ -29,10 +29,10 @@ Partial Friend NotInheritable Class ProfileReadForm
         ' Aggiungere le eventuali istruzioni di inizializzazione nel punto seguente alla chiamata InitializeComponent().
         myParent = conn
         _conn = myParent.GetConnection()
-        _connectionDlg = conn_dlg
+        _deviceNode = deviceNode
 
-        If conn_dlg IsNot Nothing Then
-            _device = _connectionDlg.GetDevice()
+        If deviceNode IsNot Nothing Then
+            _device = _deviceNode.GetDevice()
         End If
         Init()
 
@@ -168,9 +168,6 @@ Partial Friend NotInheritable Class ProfileReadForm
 
         _canCheck = True
         OkButton.Enabled = True
-
-        Dim idx As Integer = _conn.Dispositivi.IndexOf(_device)
-        Dim cnt As Integer = _conn.Dispositivi.Count
 
     End Sub
 
