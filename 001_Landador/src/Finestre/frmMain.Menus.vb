@@ -75,17 +75,17 @@ Partial Friend Class frmMain
             msFileProgettiRecenti.DropDownItems.Item(i).Text = StringResolver.ResolveString(-1299193710) & (i + 1).ToString & msFileProgettiRecenti.DropDownItems.Item(i).Text.Substring(2)
         Next
         ' se sono 10, eliminare l'ultimo
-        If msFileProgettiRecenti.DropDownItems.Count = 10 Then
+        If msFileProgettiRecenti.DropDownItems.Count = MAX_FILE_RECENTI + 1 Then
             ' elimino il più vecchio
-            RemoveHandler msFileProgettiRecenti.DropDownItems.Item(9).Click, mEventHandlerFileRecenti
-            msFileProgettiRecenti.DropDownItems.RemoveAt(9)
+            RemoveHandler msFileProgettiRecenti.DropDownItems.Item(MAX_FILE_RECENTI).Click, mEventHandlerFileRecenti
+            msFileProgettiRecenti.DropDownItems.RemoveAt(MAX_FILE_RECENTI)
         End If
 
     End Sub
 
     Private Sub msFileRecentiClick(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim m As ToolStripMenuItem = sender
-        fileApri(CStr(m.Text.Substring(3)))
+        fileApri(m.Text.Substring(3))
     End Sub
 
 #End Region
@@ -118,8 +118,7 @@ Partial Friend Class frmMain
             Return ret
         End Get
         Set(ByVal value As ImpostazioniFinestra)
-            Dim prefs As ImpostazioniFinestra = value
-            With prefs
+            With value
                 MyClass.WindowState = .WindowState
                 Me.SetBounds(.Left, .Top, .Width, .Height)
                 Splitter.SplitPosition = .PosSplitter
@@ -382,14 +381,13 @@ Partial Friend Class frmMain
 #Region " Help "
 
     Private Sub msAiutoGuida_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAiutoGuida.Click
-        Dim tp As String = StringResolver.ResolveString(-1299193604)
-        Application2.HelpDocument.VisualizzaTopic(tp, Nothing)
+        Application2.HelpDocument.VisualizzaTopic(StringResolver.ResolveString(-1299193604), Nothing)
     End Sub
 
     Private Sub msAiutoAbout_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles msAiutoAbout.Click
         Dim fa As New frmAbout
         With fa
-            .LogoImage = CType(AppSettingsModule.LogoAzienda(), Image)
+            .LogoImage = AppSettingsModule.LogoAzienda()
             .Web = Res.CommonRes.CompanyWEB
             .Email = Res.CommonRes.CompanyEmail
             .ApplicationName = Configurazione.App.Descrizione
@@ -579,8 +577,7 @@ Partial Friend Class frmMain
     Private Function leggiFileConfigurazione(ByVal file As String) As Boolean
         Try
             ' leggo dei progetti
-            Dim h As Project = Project.Restore(file)
-            Application2.SetProject(h)
+            Application2.SetProject(Project.Restore(file))
             ' mNomeFile changes only after Restore succeeds, so a failed load never points later
             ' saves at the bad file.
             mNomeFile = file
@@ -713,8 +710,7 @@ Partial Friend Class frmMain
         ' faccio il check su control corrente
         ' taglia = copia + elimina
         Dim kind As SelectedControlKind = getSelectedControl()
-        Dim cr1 As CellRange = Me.grdVariabili.Selection
-        If kind <> SelectedControlKind.Nessuno AndAlso (kind <> SelectedControlKind.GrigliaVariabili OrElse cr1.IsValid) Then
+        If kind <> SelectedControlKind.Nessuno AndAlso (kind <> SelectedControlKind.GrigliaVariabili OrElse Me.grdVariabili.Selection.IsValid) Then
             msEditCopia_Click(Nothing, Nothing)
             msEditElimina_Click(Nothing, Nothing)
         End If
