@@ -201,8 +201,7 @@ Namespace Finestre
         .Save(Application2.SettingsFilePath)
       End With
 
-      Dim clCount As Integer = 0
-      clCount = Application2.GetServerOpc().ClientConnections
+      Dim clCount As Integer = Application2.GetServerOpc().ClientConnections
       ' With no clients and polling stopped, the application exits at once.
       If clCount = 0 AndAlso Application2.IsTagWriteEnabled() = False Then
         mUscita = True
@@ -569,8 +568,7 @@ Namespace Finestre
 
         With nodoDisp.GetDevice()
           If .ObjectList.Count = 0 Then
-            Dim StrVariables As String = My.Resources.TestiDlms.BadObjectList
-            MsgBox(StrVariables, MsgBoxStyle.OkOnly, StringResolver.ResolveString(-1299193386))
+            MsgBox(My.Resources.TestiDlms.BadObjectList, MsgBoxStyle.OkOnly, StringResolver.ResolveString(-1299193386))
           Else
             ShowObjectList()
           End If
@@ -663,8 +661,7 @@ Namespace Finestre
             Application2.SetRunning(True)
             AggiornaGrids()
           Else
-            Dim StrVariables As String = My.Resources.TestiDlms.BadReadout
-            MsgBox(StrVariables, MsgBoxStyle.OkOnly, StringResolver.ResolveString(-1299193492))
+            MsgBox(My.Resources.TestiDlms.BadReadout, MsgBoxStyle.OkOnly, StringResolver.ResolveString(-1299193492))
           End If
         End With
       End If
