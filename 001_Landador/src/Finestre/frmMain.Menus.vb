@@ -100,10 +100,10 @@ Partial Friend Class frmMain
                 .WindowState = mStatoFinestra
                 ' The stored bounds are the last ones seen in Normal state, so a maximized window
                 ' saves the size it returns to on restore.
-                .Left = mLeft2
-                .Top = mTop2
-                .Width = mWidth2
-                .Height = mHeight2
+                .Left = mLeft
+                .Top = mTop
+                .Width = mWidth
+                .Height = mHeight
                 .PosSplitter = Splitter.SplitPosition
                 ' le larghezze delle colonne in grids
                 .LogColumnsWidths.Clear()
@@ -138,13 +138,13 @@ Partial Friend Class frmMain
             ' -32000 is the position Windows reports for a minimized window; it is not stored, so
             ' a later restore keeps the last real position.
             If Left <> -32000 Then
-                mLeft2 = Left
+                mLeft = Left
             End If
             If Top <> -32000 Then
-                mTop2 = Top
+                mTop = Top
             End If
-            mWidth2 = Width
-            mHeight2 = Height
+            mWidth = Width
+            mHeight = Height
         End If
         ' Minimizing sends the window to the tray. The early return leaves mStatoFinestra at the
         ' last non-minimized state, which is what NI_DoubleClick restores.

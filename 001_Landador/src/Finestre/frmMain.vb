@@ -88,14 +88,14 @@ Partial Friend Class frmMain
     Private mEventHandlerFileRecenti As New EventHandler(AddressOf msFileRecentiClick)
 
     '-- Grandezze per il resize del form.
-    Private mLeft2 As Integer
+    Private mLeft As Integer
     ''' <summary>
-    ''' mLeft2, mTop2, mWidth2 and mHeight2 together hold one saved form rectangle, so they are
+    ''' mLeft, mTop, mWidth and mHeight together hold one saved form rectangle, so they are
     ''' meant to be read and written as a set.
     ''' </summary>
-    Private mTop2 As Integer
-    Private mWidth2 As Integer
-    Private mHeight2 As Integer
+    Private mTop As Integer
+    Private mWidth As Integer
+    Private mHeight As Integer
 
     '-- Indica se è stato iniziato il recupero dei dati salvati.
     Private mSettingsReaded As Boolean = False
