@@ -1,7 +1,7 @@
 Imports Landador.Finestre
 
 ''' <summary>
-''' Avvio da desktop: i punti di Application2 che DLMSService usa per preparare lo stato del modulo
+''' Avvio da desktop: i punti di Application2 che DesktopLauncher usa per preparare lo stato del modulo
 ''' prima che frmMain venga creata e caricata.
 ''' </summary>
 Partial Friend Module Application2

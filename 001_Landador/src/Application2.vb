@@ -257,9 +257,9 @@ Friend Module Application2
             If Deserialize() Then Exit Sub
 
             Try
-                Dim service As DLMSService = New DLMSService
+                Dim launcher As DesktopLauncher = New DesktopLauncher
 
-                service.Run(Environment.GetCommandLineArgs())
+                launcher.Run(Environment.GetCommandLineArgs())
             Catch ex As Exception
                 If Log() IsNot Nothing Then
                     Log().WriteException(ex.ToString)

@@ -18,8 +18,8 @@ Partial Friend Module ServiceBootstrap
             ServiceBase.Run(GetOpcService())
         Else
             Try
-                Dim service As DLMSService = New DLMSService
-                service.Run(args)
+                Dim launcher As DesktopLauncher = New DesktopLauncher
+                launcher.Run(args)
             Catch ex As Exception
                 If Application2.Log() IsNot Nothing Then
                     Application2.Log().WriteException(ex.ToString)

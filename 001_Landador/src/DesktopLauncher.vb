@@ -7,7 +7,7 @@ Imports Landador.Configurazione
 ''' Avvio da desktop del driver: prepara lo stato di Application2 nell'ordine in cui il Load di
 ''' frmMain lo legge (impostazioni, log, licenza, lingua), crea la finestra principale e la esegue.
 ''' </summary>
-Friend Class DLMSService
+Friend Class DesktopLauncher
 
     ''' <summary>
     ''' Esegue il driver con la finestra principale e ritorna quando la finestra si chiude.
