@@ -464,7 +464,7 @@ Namespace Finestre
     ''' <summary>Registers the OPC server (COM registration) with the values part 002 uses.</summary>
     Private Sub msStrumentiConfigServer_Click(ByVal sender As Object, ByVal e As EventArgs) Handles msStrumentiConfigServer.Click
       Try
-        Dim reg As New FileAssociationRegistrar("Landador OPC Server Dlms", "{E776B3CE-AF93-40B8-861E-B01947CF412D}", "Landador.DLMS.1", App.Path, "DlmsService")
+        Dim reg As New OpcServerRegistrar("Landador OPC Server Dlms", "{E776B3CE-AF93-40B8-861E-B01947CF412D}", "Landador.DLMS.1", App.Path, "DlmsService")
         reg.Unregister()
         reg.Register(True)
         Application2.Log.WriteInfo(My.Resources.TestiCommon.OPC_Register_OK)

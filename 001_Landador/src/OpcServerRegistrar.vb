@@ -1,6 +1,6 @@
 Imports Microsoft.Win32
 
-Friend NotInheritable Class FileAssociationRegistrar
+Friend NotInheritable Class OpcServerRegistrar
 
 #Region "Declarations"
 
