@@ -212,7 +212,7 @@ Public Class ProjectTests
     Public Sub Readout_StorageNumbersGiveDistinctPositiveNames()
         ' Historical values *02 and *01 of one register: the offset is the highest storage number.
         Dim items As New List(Of DataItem) From {DataItem.Parse("1.8.0*02(000120.0*kWh)"), DataItem.Parse("1.8.0*01(000110.0*kWh)"), DataItem.Parse("1.8.0(000130.0*kWh)")}
-        Dim offset As Integer = DataItemHelper.MaxNameLength(items)
+        Dim offset As Integer = DataItemHelper.MaxStorageNumber(items)
         Assert.Equal(2, offset)
         Dim separator As String = StringResolver.ResolveString(-1299208882)
         Dim names As String() = items.Select(Function(i) i.FormatName(offset)).ToArray()
@@ -227,9 +227,9 @@ Public Class ProjectTests
         d.DateTimeFormat = "yy-MM-dd HH:mm:ss"
         Dim found As Date
         ' A demand maximum's time comes without seconds: the device's short format reads it.
-        Assert.True(d.Variabili(0).IsPlainType("23-01-15 10:30", found))
+        Assert.True(d.Variabili(0).IsQualifierTimestamp("23-01-15 10:30", found))
         Assert.Equal(New Date(2023, 1, 15, 10, 30, 0), found)
-        Assert.False(d.Variabili(0).IsPlainType("kWh", found))
+        Assert.False(d.Variabili(0).IsQualifierTimestamp("kWh", found))
     End Sub
 
 End Class

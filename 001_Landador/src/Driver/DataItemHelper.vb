@@ -10,7 +10,7 @@ Namespace Driver
         ''' diventano così nome_1 (la memorizzazione più recente, il numero più alto) ... nome_N,
         ''' senza numeri negativi.
         ''' </summary>
-        Public Function MaxNameLength(ByVal list As List(Of DataItem)) As Integer
+        Public Function MaxStorageNumber(ByVal list As List(Of DataItem)) As Integer
             Dim massimo As Integer = 0
             If list Is Nothing Then Return massimo
             For Each item As DataItem In list

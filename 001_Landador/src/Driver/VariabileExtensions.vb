@@ -9,7 +9,7 @@ Namespace Driver
         ''' trovata torna in found. Senza dispositivo o con un qualificatore vuoto restituisce False.
         ''' </summary>
         <Extension()>
-        Public Function IsPlainType(ByVal v As Variabile, ByVal qualifier As String, ByRef found As Date) As Boolean
+        Public Function IsQualifierTimestamp(ByVal v As Variabile, ByVal qualifier As String, ByRef found As Date) As Boolean
             found = Nothing
             If v Is Nothing OrElse v.Dispositivo Is Nothing OrElse String.IsNullOrEmpty(qualifier) Then Return False
             Dim d As Dispositivo = v.Dispositivo

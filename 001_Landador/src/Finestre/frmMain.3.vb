@@ -637,7 +637,7 @@ Namespace Finestre
             ' A readout replaces every variable of the device. For a repeated address only the
             ' first item is kept. Names are padded to the longest name in the list.
             disp.Variabili.Clear()
-            Dim lunghezzaMassimaNome As Integer = DataItemHelper.MaxNameLength(.GetConnection().ReadoutObjectList)
+            Dim lunghezzaMassimaNome As Integer = DataItemHelper.MaxStorageNumber(.GetConnection().ReadoutObjectList)
             For Each obj As DataItem In .GetConnection().ReadoutObjectList
               With obj
 
@@ -656,7 +656,7 @@ Namespace Finestre
 
                   Dim readoutDate As Date
                   ' Only added variables get a timestamp flag. The date found is not kept.
-                  v.HasTimestamp = v.IsPlainType(.Qualifier, readoutDate)
+                  v.HasTimestamp = v.IsQualifierTimestamp(.Qualifier, readoutDate)
                 End If
               End With
             Next
