@@ -940,9 +940,9 @@ Namespace Driver
             End SyncLock
             If raw Is Nothing OrElse raw.Length < 3 Then Return False
             Select Case raw(0)
-                Case &HC5
+                Case Pdu.PduType.SetResponse
                     Return raw.Length >= 4 AndAlso raw(1) = SetTypeEnum.Normal AndAlso raw(3) = 0
-                Case &HD
+                Case Pdu.PduType.WriteResponse
                     Return raw(2) = 0
                 Case Else
                     Return False

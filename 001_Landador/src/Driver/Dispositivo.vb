@@ -820,7 +820,7 @@ Public Class Dispositivo
         ' an entry's ClassInstance is not a ProfileGeneric.
         Me.mGenericProfileList.Clear()
         For Each oe As Landador.Driver.CosemIC.ObjectListElement In mObjectList
-            If oe.ClassID = 7 Then
+            If oe.ClassID = CosemIC.ClassID.ProfileGeneric Then
                 Me.mGenericProfileList.Add(DirectCast(oe.ClassInstance, Landador.Driver.CosemIC.ProfileGeneric))
             End If
         Next
