@@ -999,9 +999,7 @@ Public Class Dispositivo
         Dim s As New XmlSerializer(Me.GetType())
         s.Serialize(ms, Me)
         ms.Position = 0
-        Dim v As Dispositivo
-        v = CType(s.Deserialize(ms), Dispositivo)
-        Return v
+        Return CType(s.Deserialize(ms), Dispositivo)
     End Function
 
     'Ottiene la prima variabile da scrivere fra tutte le tipologie

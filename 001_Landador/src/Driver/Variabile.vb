@@ -127,8 +127,7 @@ Namespace Driver
             formatter = New System.Xml.Serialization.XmlSerializer(Me.GetType())
             formatter.Serialize(stream, Me)
             stream.Position = 0
-            Dim clone As Variabile = DirectCast(formatter.Deserialize(stream), Variabile)
-            Return clone
+            Return DirectCast(formatter.Deserialize(stream), Variabile)
         End Function
 
         ''' <summary>
@@ -201,7 +200,7 @@ Namespace Driver
         <System.Xml.Serialization.XmlIgnore()> _
         Public Property Value() As Object Implements IVariable.Value
             Set(ByVal value As Object)
-                GetValore(value)
+                SetValore(value)
             End Set
             Get
                 Return mValue
@@ -210,7 +209,7 @@ Namespace Driver
 
         ''' <summary>
         ''' mValue must not be Nothing, because every branch calls GetType or ToString on it. Date
-        ''' and time values that GetValore could not parse stay as bytes or text and are shown as
+        ''' and time values that SetValore could not parse stay as bytes or text and are shown as
         ''' such.
         ''' </summary>
         Public ReadOnly Property ValoreToString() As String
@@ -287,7 +286,7 @@ Namespace Driver
         ''' from text. COSEM values are decoded by the element's data type. Anything not handled
         ''' earlier falls through to scaling at the end. With no device, every value is only scaled.
         ''' </summary>
-        Private Sub GetValore(ByVal braw As Object)
+        Private Sub SetValore(ByVal braw As Object)
             Dim v As Object = braw
 
             'Controllo tipo dati
@@ -731,9 +730,7 @@ Namespace Driver
         ''' </summary>
         Private Sub AllineaTipoDatiScaling()
             Dim defaultValue As Object
-            Dim dt As ProtocolDataType
-            dt = CType(mTipoDati, ProtocolDataType)
-            Select Case dt
+            Select Case CType(mTipoDati, ProtocolDataType)
                 Case ProtocolDataType.TypeBoolean
                     defaultValue = False
                 Case ProtocolDataType.TypeInteger8
