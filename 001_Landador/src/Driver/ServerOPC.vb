@@ -83,10 +83,9 @@ Partial Public Class ServerOPC
     ''' <summary>
     ''' The event is raised with Nothing as sender, so handlers cannot use it to find the server.
     ''' </summary>
-    Private Sub Timer_Disconnect()
+    Private Sub RaiseDisconnect()
 
-        Dim x As New System.EventArgs
-        RaiseEvent Disconnect(Nothing, x)
+        RaiseEvent Disconnect(Nothing, New System.EventArgs)
 
     End Sub
 
@@ -322,7 +321,7 @@ Partial Public Class ServerOPC
 
     Private Sub DisconnectCallBack(ByVal clientId As Integer)
         mLogger.WriteTrace(TestiCommon.OPC_disconnect)
-        Timer_Disconnect()
+        RaiseDisconnect()
     End Sub
 
     Private Sub EventMsgCallBack(ByVal Msg As String)
