@@ -199,7 +199,7 @@ Public Class ServiceTests
         ServiceBootstrap.ForwardLogToClients(appLog)
         Application2.SetLog(appLog)
         Application2.SetLicenceSettings(New LicenceSettings)
-        If Application2.TagClientCount() Is Nothing Then
+        If Application2.TagConnected() Is Nothing Then
             Application2.GetServerOpc().Initialize(500, Application2.Log(), Not Application2.CheckLicence())
             Application2.RegisterTags()
         End If

@@ -232,7 +232,7 @@ Public Class TaskTests
     <Fact>
     Public Sub OpcClientWriteReachesMeterOnNextPoll()
         ' As the desktop and service starts do, in the demo mode the licence stand-ins leave.
-        If Application2.TagClientCount() Is Nothing Then
+        If Application2.TagConnected() Is Nothing Then
             Application2.GetServerOpc().Initialize(500, Application2.Log(), True)
             Application2.RegisterTags()
         End If

@@ -29,9 +29,9 @@ Friend Module Application2
     Private mCommonAppDataDir As String = String.Empty
 
     Private mVarConnexOk As VarInternal
-    Private mVarServerTag As VarInternal
-    Private mVarServerNumNodes As VarInternal
-    Private mVarServerTagList As VarInternal
+    Private mVarProjectFile As VarInternal
+    Private mVarDeviceLimit As VarInternal
+    Private mVarDeviceCount As VarInternal
     Private mExitWithNoClient As Boolean = False
     Private WithEvents mServerOPC As ServerOPC = New ServerOPC
 
@@ -283,13 +283,13 @@ Friend Module Application2
     ''' </summary>
     Public Sub RegisterTags()
         mVarConnexOk = New VarInternal(DriverStrings.ServerConnex, String.Empty, False, False, Nothing, True)
-        mVarServerTag = New VarInternal(DriverStrings.ServerListTag, String.Empty, False, String.Empty, Nothing, True)
-        mVarServerNumNodes = New VarInternal(DriverStrings.ServerNumTag, String.Empty, False, -1, Nothing, True)
-        mVarServerTagList = New VarInternal(DriverStrings.ServerNumConnexTag, String.Empty, False, -1, Nothing, True)
+        mVarProjectFile = New VarInternal(DriverStrings.ServerListTag, String.Empty, False, String.Empty, Nothing, True)
+        mVarDeviceLimit = New VarInternal(DriverStrings.ServerNumTag, String.Empty, False, -1, Nothing, True)
+        mVarDeviceCount = New VarInternal(DriverStrings.ServerNumConnexTag, String.Empty, False, -1, Nothing, True)
         mServerOPC.AddTag(mVarConnexOk, Quality.Good)
-        mServerOPC.AddTag(mVarServerTag, Quality.Good)
-        mServerOPC.AddTag(mVarServerNumNodes, Quality.Good)
-        mServerOPC.AddTag(mVarServerTagList, Quality.Good)
+        mServerOPC.AddTag(mVarProjectFile, Quality.Good)
+        mServerOPC.AddTag(mVarDeviceLimit, Quality.Good)
+        mServerOPC.AddTag(mVarDeviceCount, Quality.Good)
     End Sub
 
     ''' <summary>
@@ -338,19 +338,19 @@ Friend Module Application2
         Return CommonDataFolder() & App.Assembly & ".csv"
     End Function
 
-    Public Function TagClientCount() As VarInternal
+    Public Function TagConnected() As VarInternal
         Return mVarConnexOk
     End Function
 
-    Public Function TagClientName() As VarInternal
-        Return mVarServerTag
+    Public Function TagProjectFile() As VarInternal
+        Return mVarProjectFile
     End Function
 
-    Public Function TagDeviceCount() As VarInternal
-        Return mVarServerNumNodes
-    End Function
     Public Function TagDeviceLimit() As VarInternal
-        Return mVarServerTagList
+        Return mVarDeviceLimit
+    End Function
+    Public Function TagDeviceCount() As VarInternal
+        Return mVarDeviceCount
     End Function
 
     ''' <summary>
@@ -358,10 +358,10 @@ Friend Module Application2
     ''' value differs.
     ''' </summary>
     Public Sub UpdateTags()
-        If TagDeviceLimit() IsNot Nothing Then
+        If TagDeviceCount() IsNot Nothing Then
             Dim tag As Integer = CountDevices()
-            If tag <> CType(TagDeviceLimit().Value, Integer) Then
-                TagDeviceLimit().Value = tag
+            If tag <> CType(TagDeviceCount().Value, Integer) Then
+                TagDeviceCount().Value = tag
             End If
 
             Dim nodes As Integer
@@ -384,8 +384,8 @@ Friend Module Application2
             If nodes = 0 Then nodes = Integer.MaxValue 'massimo valore possibile
             If nodes = -1 Then nodes = 0 'senza licenza legge 0
 
-            If nodes <> CType(TagDeviceCount().Value, Integer) Then
-                TagDeviceCount().Value = nodes
+            If nodes <> CType(TagDeviceLimit().Value, Integer) Then
+                TagDeviceLimit().Value = nodes
             End If
         End If
     End Sub

@@ -487,7 +487,7 @@ Partial Friend Class frmMain
         If Not checkModificato() Then Return
         Application2.Project.Connessioni.RemoveAll()
         mNomeFile = StringResolver.ResolveString(-1299197006)
-        Application2.TagClientName.Value = My.Resources.TestiCommon.SenzaNome
+        Application2.TagProjectFile.Value = My.Resources.TestiCommon.SenzaNome
         Me.TV.Nodes.Clear()
         AggiornaGrids()
         Application2.SetProject(New Project)
@@ -528,7 +528,7 @@ Partial Friend Class frmMain
             ' The name, flag and recent list change only after Save succeeds; on failure the error
             ' is logged, shown, and False returned.
             Application2.Project.Save(file)
-            Application2.TagClientName.Value = file
+            Application2.TagProjectFile.Value = file
             Application2.SetRunning(False)
             ' inserisco nei file recenti
             aggiornaFileRecenti(file)
@@ -584,7 +584,7 @@ Partial Friend Class frmMain
             ' mNomeFile changes only after Restore succeeds, so a failed load never points later
             ' saves at the bad file.
             mNomeFile = file
-            Application2.TagClientName.Value = file
+            Application2.TagProjectFile.Value = file
             Application2.SetRunning(False)
             ' inserisco nei file recenti
             aggiornaFileRecenti(file)
