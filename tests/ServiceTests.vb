@@ -115,7 +115,7 @@ Public Class ServiceTests
             ' Stopping the host asks the client to leave; it answers with Disconnect, then the host
             ' closes.
             AttendiChiusuraHost()
-            Assert.Null(ServiceBootstrap.GetHostChannel())
+            Assert.Null(ServiceBootstrap.GetServiceHost())
             Assert.Empty(ServiceChannel.ServiceChannels)
         Finally
             CType(client, ICommunicationObject).Abort()
@@ -164,7 +164,7 @@ Public Class ServiceTests
 
             ' The host still closes once the remaining client answers the shutdown request.
             AttendiChiusuraHost()
-            Assert.Null(ServiceBootstrap.GetHostChannel())
+            Assert.Null(ServiceBootstrap.GetServiceHost())
         Finally
             CType(cVivo, ICommunicationObject).Abort()
             fVivo.Abort()
@@ -228,7 +228,7 @@ Public Class ServiceTests
     Private Shared Sub AttendiChiusuraHost()
         If ServiceBootstrap.StopServiceHost() Then Return
         Dim limite As DateTime = DateTime.Now + Attesa
-        Do While ServiceBootstrap.GetHostChannel() IsNot Nothing AndAlso DateTime.Now < limite
+        Do While ServiceBootstrap.GetServiceHost() IsNot Nothing AndAlso DateTime.Now < limite
             Threading.Thread.Sleep(50)
         Loop
     End Sub

@@ -66,7 +66,7 @@ Public Class OpcService
         While Not chiuso AndAlso attesa < AttesaChiusuraCanale
             Threading.Thread.Sleep(100)
             attesa += 1
-            chiuso = ServiceBootstrap.GetHostChannel() Is Nothing
+            chiuso = ServiceBootstrap.GetServiceHost() Is Nothing
         End While
 
         ServiceBootstrap.SaveServiceSettings()

@@ -162,7 +162,7 @@ Module ServiceBootstrap
         ' ====================================================================================
         '   CARICA il PROJECT.XML
         ' ====================================================================================
-        Dim LastProjectErr As String = String.Empty
+        Dim LastProjectFile As String = String.Empty
         Dim bError As Boolean = False
         Try
             ' The old project's connections are removed before the project is replaced.
@@ -176,13 +176,13 @@ Module ServiceBootstrap
             Else
                 ' This holds the loaded path. It stays empty when no file was used, and the log
                 ' line below records it either way.
-                LastProjectErr = Impostazioni.ProjectFile
-                Application2.SetProject(Driver.Project.Restore(LastProjectErr))
+                LastProjectFile = Impostazioni.ProjectFile
+                Application2.SetProject(Driver.Project.Restore(LastProjectFile))
                 ' The server rate is taken from the project only when the project came from a
                 ' file.
                 Application2.GetServerOpc().ServerRate = Application2.Project().OpzioniProgetto.OPCServerRate
             End If
-            Application2.Log().WriteInfo(My.Resources.TestiCommon.ProjectLoadFormat(LastProjectErr))
+            Application2.Log().WriteInfo(My.Resources.TestiCommon.ProjectLoadFormat(LastProjectFile))
         Catch ex As Exception
             Application2.Log().WriteError(ex.ToString)
             bError = True
@@ -210,7 +210,7 @@ Module ServiceBootstrap
     End Function
 
 #Region "ServerChannel"
-    Public Function GetHostChannel() As ServiceHost
+    Public Function GetServiceHost() As ServiceHost
         Return mServiceHost
     End Function
 
@@ -305,7 +305,7 @@ Module ServiceBootstrap
         ' ====================================================================================
 
         mTimer.Stop()
-        If GetHostChannel() Is Nothing Then
+        If GetServiceHost() Is Nothing Then
             Return True
         Else
             If ServiceChannel.ServiceChannels.Count > 0 Then
