@@ -341,10 +341,10 @@ Public Class Dispositivo
     ''' <summary>
     ''' Kept in a Friend field with no public property, so XmlSerializer does not save it.
     ''' </summary>
-    Friend Function GetCachedText() As String
+    Friend Function GetStringaW5() As String
         Return mStringaW5
     End Function
-    Friend Sub SetCachedText(ByVal value As String)
+    Friend Sub SetStringaW5(ByVal value As String)
         mStringaW5 = value
     End Sub
     Public Property TimeFormat() As String
