@@ -169,7 +169,7 @@ Friend NotInheritable Class DataItem
 
     Private m_Code As String
     Private m_Value As String
-    Private m_Title As String
+    Private m_Unit As String
     Private m_Qualifier As String
     Private m_DataType As Landador.Driver.ProtocolDataType
     Private m_Class As String
@@ -186,7 +186,7 @@ Friend NotInheritable Class DataItem
     Public Sub New()
         m_Code = String.Empty
         m_Value = String.Empty
-        m_Title = String.Empty
+        m_Unit = String.Empty
         m_Qualifier = String.Empty
         m_DataType = Landador.Driver.ProtocolDataType.VisibleString
         m_Class = String.Empty
@@ -201,12 +201,12 @@ Friend NotInheritable Class DataItem
 
 #Region "Public Properties"
 
-    Public Function Title() As String
-        Return Me.m_Title
+    Public Function Unit() As String
+        Return Me.m_Unit
     End Function
 
-    Public Sub Title(value As String)
-        Me.m_Title = value
+    Public Sub Unit(value As String)
+        Me.m_Unit = value
     End Sub
 
     Public Function Value() As String
@@ -459,7 +459,7 @@ Friend NotInheritable Class DataItem
                     ' falls back to the string.
                     .m_DataType = Landador.Driver.ProtocolDataType.TypeFloat32
                     .Value(content.Substring(0, openPos))
-                    .Title(content.Substring(openPos + 1, content.Length - openPos - 1))
+                    .Unit(content.Substring(openPos + 1, content.Length - openPos - 1))
                 End If
                 If line.Length > 2 Then
                     ' Drops the first and last characters, so "(abc)" gives "abc". Two characters

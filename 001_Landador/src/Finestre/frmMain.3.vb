@@ -647,7 +647,7 @@ Namespace Finestre
                 v.TipoDati = .DataType
                 v.Description = .LookupDescription()
                 ' An empty looked-up description falls back to the item's title.
-                If String.IsNullOrEmpty(v.Description) Then v.Description = .Title
+                If String.IsNullOrEmpty(v.Description) Then v.Description = .Unit
                 v.Attivo = True
                 v.Subscribed = False
 
