@@ -17,7 +17,7 @@ Friend Module Application2
     Private mHelp As HTMLHelp
     Private mSettings As Settings
     Private mLicenceSettings As LicenceSettings
-    Private mLanguage As ResourceDataLoader
+    Private mLanguageSetup As ResourceDataLoader
     Private mConfig_Obis As ConfigObis
     Private mProject As Project = New Project
     Private mClientNotifyEnabled As Boolean = False
@@ -97,11 +97,11 @@ Friend Module Application2
     End Sub
 
     Public Function LanguageSetup() As ResourceDataLoader
-        Return mLanguage
+        Return mLanguageSetup
     End Function
 
     Public Sub SetLanguageSetup(ByVal l As ResourceDataLoader)
-        mLanguage = l
+        mLanguageSetup = l
     End Sub
 
     Public Function IsClientNotifyEnabled() As Boolean
@@ -230,7 +230,7 @@ Friend Module Application2
 
         SetHelpForLanguage(mSettings.Language)
 
-        mLanguage = New ResourceDataLoader
+        mLanguageSetup = New ResourceDataLoader
     End Sub
 
     Friend Sub SetHelpForLanguage(ByVal lang As Lingue)
