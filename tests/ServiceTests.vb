@@ -115,7 +115,7 @@ Public Class ServiceTests
             ' Stopping the host asks the client to leave; it answers with Disconnect, then the host
             ' closes.
             AttendiChiusuraHost()
-            Assert.Null(ServiceBootstrap.GetHostChannel())
+            Assert.Null(ServiceBootstrap.GetServiceHost())
             Assert.Empty(ServiceChannel.ServiceChannels)
         Finally
             CType(client, ICommunicationObject).Abort()
@@ -164,7 +164,7 @@ Public Class ServiceTests
 
             ' The host still closes once the remaining client answers the shutdown request.
             AttendiChiusuraHost()
-            Assert.Null(ServiceBootstrap.GetHostChannel())
+            Assert.Null(ServiceBootstrap.GetServiceHost())
         Finally
             CType(cVivo, ICommunicationObject).Abort()
             fVivo.Abort()
@@ -199,7 +199,7 @@ Public Class ServiceTests
         ServiceBootstrap.ForwardLogToClients(appLog)
         Application2.SetLog(appLog)
         Application2.SetLicenceSettings(New LicenceSettings)
-        If Application2.TagClientCount() Is Nothing Then
+        If Application2.TagConnected() Is Nothing Then
             Application2.GetServerOpc().Initialize(500, Application2.Log(), Not Application2.CheckLicence())
             Application2.RegisterTags()
         End If
@@ -228,7 +228,7 @@ Public Class ServiceTests
     Private Shared Sub AttendiChiusuraHost()
         If ServiceBootstrap.StopServiceHost() Then Return
         Dim limite As DateTime = DateTime.Now + Attesa
-        Do While ServiceBootstrap.GetHostChannel() IsNot Nothing AndAlso DateTime.Now < limite
+        Do While ServiceBootstrap.GetServiceHost() IsNot Nothing AndAlso DateTime.Now < limite
             Threading.Thread.Sleep(50)
         Loop
     End Sub

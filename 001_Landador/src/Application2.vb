@@ -17,7 +17,7 @@ Friend Module Application2
     Private mHelp As HTMLHelp
     Private mSettings As Settings
     Private mLicenceSettings As LicenceSettings
-    Private mLanguage As ResourceDataLoader
+    Private mLanguageSetup As ResourceDataLoader
     Private mConfig_Obis As ConfigObis
     Private mProject As Project = New Project
     Private mClientNotifyEnabled As Boolean = False
@@ -29,9 +29,9 @@ Friend Module Application2
     Private mCommonAppDataDir As String = String.Empty
 
     Private mVarConnexOk As VarInternal
-    Private mVarServerTag As VarInternal
-    Private mVarServerNumNodes As VarInternal
-    Private mVarServerTagList As VarInternal
+    Private mVarProjectFile As VarInternal
+    Private mVarDeviceLimit As VarInternal
+    Private mVarDeviceCount As VarInternal
     Private mExitWithNoClient As Boolean = False
     Private WithEvents mServerOPC As ServerOPC = New ServerOPC
 
@@ -97,11 +97,11 @@ Friend Module Application2
     End Sub
 
     Public Function LanguageSetup() As ResourceDataLoader
-        Return mLanguage
+        Return mLanguageSetup
     End Function
 
     Public Sub SetLanguageSetup(ByVal l As ResourceDataLoader)
-        mLanguage = l
+        mLanguageSetup = l
     End Sub
 
     Public Function IsClientNotifyEnabled() As Boolean
@@ -230,7 +230,7 @@ Friend Module Application2
 
         SetHelpForLanguage(mSettings.Language)
 
-        mLanguage = New ResourceDataLoader
+        mLanguageSetup = New ResourceDataLoader
     End Sub
 
     Friend Sub SetHelpForLanguage(ByVal lang As Lingue)
@@ -257,9 +257,9 @@ Friend Module Application2
             If Deserialize() Then Exit Sub
 
             Try
-                Dim service As DLMSService = New DLMSService
+                Dim launcher As DesktopLauncher = New DesktopLauncher
 
-                service.Run(Environment.GetCommandLineArgs())
+                launcher.Run(Environment.GetCommandLineArgs())
             Catch ex As Exception
                 If Log() IsNot Nothing Then
                     Log().WriteException(ex.ToString)
@@ -283,13 +283,13 @@ Friend Module Application2
     ''' </summary>
     Public Sub RegisterTags()
         mVarConnexOk = New VarInternal(DriverStrings.ServerConnex, String.Empty, False, False, Nothing, True)
-        mVarServerTag = New VarInternal(DriverStrings.ServerListTag, String.Empty, False, String.Empty, Nothing, True)
-        mVarServerNumNodes = New VarInternal(DriverStrings.ServerNumTag, String.Empty, False, -1, Nothing, True)
-        mVarServerTagList = New VarInternal(DriverStrings.ServerNumConnexTag, String.Empty, False, -1, Nothing, True)
+        mVarProjectFile = New VarInternal(DriverStrings.ServerListTag, String.Empty, False, String.Empty, Nothing, True)
+        mVarDeviceLimit = New VarInternal(DriverStrings.ServerNumTag, String.Empty, False, -1, Nothing, True)
+        mVarDeviceCount = New VarInternal(DriverStrings.ServerNumConnexTag, String.Empty, False, -1, Nothing, True)
         mServerOPC.AddTag(mVarConnexOk, Quality.Good)
-        mServerOPC.AddTag(mVarServerTag, Quality.Good)
-        mServerOPC.AddTag(mVarServerNumNodes, Quality.Good)
-        mServerOPC.AddTag(mVarServerTagList, Quality.Good)
+        mServerOPC.AddTag(mVarProjectFile, Quality.Good)
+        mServerOPC.AddTag(mVarDeviceLimit, Quality.Good)
+        mServerOPC.AddTag(mVarDeviceCount, Quality.Good)
     End Sub
 
     ''' <summary>
@@ -338,19 +338,19 @@ Friend Module Application2
         Return CommonDataFolder() & App.Assembly & ".csv"
     End Function
 
-    Public Function TagClientCount() As VarInternal
+    Public Function TagConnected() As VarInternal
         Return mVarConnexOk
     End Function
 
-    Public Function TagClientName() As VarInternal
-        Return mVarServerTag
+    Public Function TagProjectFile() As VarInternal
+        Return mVarProjectFile
     End Function
 
-    Public Function TagDeviceCount() As VarInternal
-        Return mVarServerNumNodes
-    End Function
     Public Function TagDeviceLimit() As VarInternal
-        Return mVarServerTagList
+        Return mVarDeviceLimit
+    End Function
+    Public Function TagDeviceCount() As VarInternal
+        Return mVarDeviceCount
     End Function
 
     ''' <summary>
@@ -358,10 +358,10 @@ Friend Module Application2
     ''' value differs.
     ''' </summary>
     Public Sub UpdateTags()
-        If TagDeviceLimit() IsNot Nothing Then
+        If TagDeviceCount() IsNot Nothing Then
             Dim tag As Integer = CountDevices()
-            If tag <> CType(TagDeviceLimit().Value, Integer) Then
-                TagDeviceLimit().Value = tag
+            If tag <> CType(TagDeviceCount().Value, Integer) Then
+                TagDeviceCount().Value = tag
             End If
 
             Dim nodes As Integer
@@ -384,8 +384,8 @@ Friend Module Application2
             If nodes = 0 Then nodes = Integer.MaxValue 'massimo valore possibile
             If nodes = -1 Then nodes = 0 'senza licenza legge 0
 
-            If nodes <> CType(TagDeviceCount().Value, Integer) Then
-                TagDeviceCount().Value = nodes
+            If nodes <> CType(TagDeviceLimit().Value, Integer) Then
+                TagDeviceLimit().Value = nodes
             End If
         End If
     End Sub

@@ -341,10 +341,10 @@ Public Class Dispositivo
     ''' <summary>
     ''' Kept in a Friend field with no public property, so XmlSerializer does not save it.
     ''' </summary>
-    Friend Function GetCachedText() As String
+    Friend Function GetStringaW5() As String
         Return mStringaW5
     End Function
-    Friend Sub SetCachedText(ByVal value As String)
+    Friend Sub SetStringaW5(ByVal value As String)
         mStringaW5 = value
     End Sub
     Public Property TimeFormat() As String
@@ -820,7 +820,7 @@ Public Class Dispositivo
         ' an entry's ClassInstance is not a ProfileGeneric.
         Me.mGenericProfileList.Clear()
         For Each oe As Landador.Driver.CosemIC.ObjectListElement In mObjectList
-            If oe.ClassID = 7 Then
+            If oe.ClassID = CosemIC.ClassID.ProfileGeneric Then
                 Me.mGenericProfileList.Add(DirectCast(oe.ClassInstance, Landador.Driver.CosemIC.ProfileGeneric))
             End If
         Next
@@ -999,9 +999,7 @@ Public Class Dispositivo
         Dim s As New XmlSerializer(Me.GetType())
         s.Serialize(ms, Me)
         ms.Position = 0
-        Dim v As Dispositivo
-        v = CType(s.Deserialize(ms), Dispositivo)
-        Return v
+        Return CType(s.Deserialize(ms), Dispositivo)
     End Function
 
     'Ottiene la prima variabile da scrivere fra tutte le tipologie
