@@ -633,18 +633,18 @@ Namespace Finestre
             bsVariabile.DataSource = Nothing
 
             ' A readout replaces every variable of the device. For a repeated address only the
-            ' first item is kept. Names are padded to the longest name in the list.
+            ' first item is kept. Names are numbered from the highest storage number in the list.
             disp.Variabili.Clear()
-            Dim lunghezzaMassimaNome As Integer = DataItemHelper.MaxStorageNumber(.GetConnection().ReadoutObjectList)
+            Dim memorizzazioneMassima As Integer = DataItemHelper.MaxStorageNumber(.GetConnection().ReadoutObjectList)
             For Each obj As DataItem In .GetConnection().ReadoutObjectList
               With obj
 
                 Dim v As New Variabile
-                v.Name = obj.FormatName(lunghezzaMassimaNome)
+                v.Name = obj.FormatName(memorizzazioneMassima)
                 v.Indirizzo = .Code
                 v.TipoDati = .DataType
                 v.Description = .LookupDescription()
-                ' An empty looked-up description falls back to the item's title.
+                ' An empty looked-up description falls back to the item's unit.
                 If String.IsNullOrEmpty(v.Description) Then v.Description = .Unit
                 v.Attivo = True
                 v.Subscribed = False

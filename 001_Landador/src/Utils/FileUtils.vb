@@ -8,7 +8,7 @@ Namespace Utils
 
         ''' <summary>
         ''' Piattaforma hardware indicata nel nibble alto del penultimo byte di un file di readout
-        ''' (ReadoutFrame accetta i valori da 0 a 5). I nomi originali non sono noti.
+        ''' (ReadoutFrame accetta i valori da 0 a 5).
         ''' </summary>
         Public Enum Platforms
             Nessuna = 0
