@@ -32,28 +32,14 @@ Friend Module AppSettingsModule
     End Sub
 End Module
 
-Friend Module StubModule
-    ''' <summary>
-    ''' Hexadecimal text to bytes (ByteUtils.HexToBytes).
-    ''' </summary>
-    Public Function kc(ByVal text As String) As Byte()
-        Return ByteUtils.HexToBytes(text)
-    End Function
-
+Friend Module ReadoutFrameModule
     ''' <summary>
     ''' The payload of a readout frame: the bytes as they are, Nothing when there are fewer than
     ''' the two (platform/version and checksum) that ReadoutFrame reads.
     ''' </summary>
-    Public Function chh(ByVal data As Byte()) As Byte()
+    Public Function ReadoutPayload(ByVal data As Byte()) As Byte()
         If data Is Nothing OrElse data.Length < 2 Then Return Nothing
         Return data
-    End Function
-
-    ''' <summary>
-    ''' Bytes to hexadecimal text (ByteUtils.BytesToHex).
-    ''' </summary>
-    Public Function kb(ByVal data As Byte()) As String
-        Return ByteUtils.BytesToHex(data)
     End Function
 End Module
 

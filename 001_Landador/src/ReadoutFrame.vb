@@ -3,15 +3,15 @@ Friend NotInheritable Class ReadoutFrame
 
     Sub New(ByVal s As String)
         MANomeFileOriginale = s
-        ' When chh returns Nothing, every field gets its empty value: blank texts, -1 numbers,
+        ' When ReadoutPayload returns Nothing, every field gets its empty value: blank texts, -1 numbers,
         ' platform 0 and no payload.
-        Dim Data As Byte() = StubModule.chh(StubModule.kc(s))
+        Dim Data As Byte() = ReadoutFrameModule.ReadoutPayload(ByteUtils.HexToBytes(s))
 
         If Data IsNot Nothing Then
             _payload = Data
-            ' IdText is characters 1 to 8 of kb(Data), and CodeText is characters 9 to 16.
-            MAStr_Readout = Left(StubModule.kb(Data), 8)
-            MAStr_MeterSN = Mid(StubModule.kb(Data), 9, 8)
+            ' IdText is characters 1 to 8 of BytesToHex(Data), and CodeText is characters 9 to 16.
+            MAStr_Readout = Left(ByteUtils.BytesToHex(Data), 8)
+            MAStr_MeterSN = Mid(ByteUtils.BytesToHex(Data), 9, 8)
 
             ' Data needs at least two bytes. The next-to-last byte packs the platform in its high
             ' nibble and Version in its low nibble, so 0x23 gives platform 2 and Version 3.
