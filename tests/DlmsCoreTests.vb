@@ -46,7 +46,7 @@ Public Class DlmsCoreTests
     Public Sub AarqSnWithLowLevelPasswordHasTheStandardBytes()
         Dim aarq As New AssociationRequest
         aarq.SetAuthenticationIdentifier(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
-        aarq.SetCallingAuthenticationValue(New AuthenticationValue2("12345678"))
+        aarq.SetCallingAuthenticationValue(New AuthenticationValue("12345678"))
         aarq.SetSenderAcseRequirements(New SingleBitString)
         aarq.GetSenderAcseRequirements().SetFirstBit(True)
         Dim conf As New Conformance(24)

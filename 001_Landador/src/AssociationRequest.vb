@@ -10,7 +10,7 @@ Friend NotInheritable Class AssociationRequest
     Private _applicationContextName As ObjectIdentifierBytes
     Private _calledApTitle As OctetStringBuffer
     Private _callingApTitle As OctetStringBuffer
-    Private _callingAuthenticationValue As AuthenticationValue2
+    Private _callingAuthenticationValue As AuthenticationValue
     Private _authenticationIdentifier As AuthenticationIdentifier
     Private _protocolVersion As ProtocolVersion
 
@@ -79,7 +79,7 @@ Friend NotInheritable Class AssociationRequest
                     data.RemoveAt(0)
                     If innerTag <> &H80 Then Throw New PduException(StringResolver.ResolveString(-1299211843) & innerTag.ToString)
 
-                    _callingAuthenticationValue = New AuthenticationValue2(data)
+                    _callingAuthenticationValue = New AuthenticationValue(data)
 
                 ' User information is an octet string, tag 04, holding an encoded PDU. Anything
                 ' other than an initiate request is rejected.
@@ -130,11 +130,11 @@ Friend NotInheritable Class AssociationRequest
         _callingApTitle = value
     End Sub
 
-    Public Function GetCallingAuthenticationValue() As AuthenticationValue2
+    Public Function GetCallingAuthenticationValue() As AuthenticationValue
         Return _callingAuthenticationValue
     End Function
 
-    Public Sub SetCallingAuthenticationValue(ByVal value As AuthenticationValue2)
+    Public Sub SetCallingAuthenticationValue(ByVal value As AuthenticationValue)
         _callingAuthenticationValue = value
     End Sub
 

@@ -15,7 +15,7 @@ Friend NotInheritable Class AssociationResponsePdu
     Private field_protocol_version As ProtocolVersion
     Private field_acse_requirements As SingleBitString
     Private field_responding_ap_title As OctetStringBuffer
-    Private field_authentication_value As AuthenticationValue2
+    Private field_authentication_value As AuthenticationValue
     Private field_result_source_diagnostic As ResultSourceDiagnostic
     Private field_initiate_response As InitiateResponsePdu
     Private field_confirmed_service_error As ConfirmedServiceError
@@ -79,7 +79,7 @@ Friend NotInheritable Class AssociationResponsePdu
                     innerTag = data(0)
                     data.RemoveAt(0)
                     If innerTag <> &H80 Then Throw New PduException(DriverStrings.ProtocolDLMS_AssociateResultSize & innerTag.ToString)
-                    field_authentication_value = New AuthenticationValue2(data)
+                    field_authentication_value = New AuthenticationValue(data)
                 Case &HBE 'User Information
                     ' The inner 0x04 wraps an encoded PDU. Only an initiate response or a
                     ' confirmed service error is accepted.
@@ -163,11 +163,11 @@ Friend NotInheritable Class AssociationResponsePdu
         Me.field_responding_ap_title = value
     End Sub
 
-    Public Function ResponseTag() As AuthenticationValue2
+    Public Function ResponseTag() As AuthenticationValue
         Return Me.field_authentication_value
     End Function
 
-    Public Sub SetResponseTag(ByVal value As AuthenticationValue2)
+    Public Sub SetResponseTag(ByVal value As AuthenticationValue)
         Me.field_authentication_value = value
     End Sub
 

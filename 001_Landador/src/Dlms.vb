@@ -118,9 +118,6 @@ Friend NotInheritable Class VariabileComparer
     End Function
 End Class
 
-Friend NotInheritable Class EmptyHolder
-End Class
-
 Friend NotInheritable Class SingleBitString
     Inherits BerBitStr
 
@@ -311,7 +308,7 @@ Friend NotInheritable Class AssociationClient
             ' no password.
             If logging = AuthenticationType.LOW_SECURITY Then
                 .SetAuthenticationIdentifier(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
-                .SetCallingAuthenticationValue(New AuthenticationValue2(password))
+                .SetCallingAuthenticationValue(New AuthenticationValue(password))
                 .SetSenderAcseRequirements(New SingleBitString)
                 .GetSenderAcseRequirements().SetFirstBit(True)
             End If

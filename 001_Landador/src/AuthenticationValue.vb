@@ -8,7 +8,7 @@ Imports Landador.Driver.Cosem
 ''' Authentication value held as an octet string and tagged with the AuthenticationValue sub-PDU
 ''' type.
 ''' </summary>
-Friend NotInheritable Class AuthenticationValue2
+Friend NotInheritable Class AuthenticationValue
     Inherits OctetString
 
     Public Sub New()
@@ -33,8 +33,7 @@ Friend NotInheritable Class AuthenticationValue2
 
         Me.New()
 
-        Dim tmpDouble As New OctetString(data)
-        Me.Value = tmpDouble.Value
+        Me.Value = New OctetString(data).Value
 
     End Sub
 
