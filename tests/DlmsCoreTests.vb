@@ -254,9 +254,9 @@ Public Class DlmsCoreTests
     <InlineData(128, "81 80")>
     <InlineData(256, "82 01 00")>
     Public Sub AxdrLengthLongFormsRoundTrip(ByVal length As Integer, ByVal wire As String)
-        Assert.Equal(wire, ToHex(TextFormatter.ToText(length)))
+        Assert.Equal(wire, ToHex(TextFormatter.EncodeLength(length)))
         Dim bytes = Hex(wire & " AA")
-        Assert.Equal(length, TextFormatter.ToText(bytes))
+        Assert.Equal(length, TextFormatter.ReadLength(bytes))
         Assert.Equal("AA", ToHex(bytes))
     End Sub
 

@@ -8,7 +8,7 @@ Friend NotInheritable Class AccessEntryList
     Public Sub New(ByVal raw As List(Of Byte))
         Me.New()
         ' The leading count decides how many entries are built from raw; zero parses none.
-        Dim len = TextFormatter.ToText(raw) 'Length
+        Dim len = TextFormatter.ReadLength(raw) 'Length
         Entries.Clear()
         For index As Integer = 0 To len - 1
             Entries.Add(New GetDataResultPdu(raw))
@@ -23,7 +23,7 @@ Friend NotInheritable Class AccessEntryList
         Dim result As New List(Of Byte)
         With result
             ' Writes the count before the entries so the raw constructor can read it back.
-            .AddRange(TextFormatter.ToText(Entries.Count))
+            .AddRange(TextFormatter.EncodeLength(Entries.Count))
             For index As Integer = 0 To Entries.Count - 1
                 .AddRange(Entries(index).Bytes)
             Next

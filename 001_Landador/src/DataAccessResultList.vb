@@ -11,7 +11,7 @@ Friend NotInheritable Class DataAccessResultList
         Me.New()
         ' The count read first sets how many results are parsed from raw; zero leaves the list
         ' empty.
-        Dim len = TextFormatter.ToText(raw) 'Length
+        Dim len = TextFormatter.ReadLength(raw) 'Length
         Results.Clear()
         For index As Integer = 0 To len - 1
             Results.Add(New DataAccessResult(raw))
@@ -31,7 +31,7 @@ Friend NotInheritable Class DataAccessResultList
     Public Function ToBytes() As List(Of Byte)
         Dim result As New List(Of Byte)
         With result
-            .AddRange(TextFormatter.ToText(Results.Count))
+            .AddRange(TextFormatter.EncodeLength(Results.Count))
             For index As Integer = 0 To Results.Count - 1
                 .AddRange(Results(index).Bytes)
             Next

@@ -11,7 +11,7 @@ Friend NotInheritable Class DataCollection
   Sub New(ByVal bytes As List(Of Byte))
     MyClass.New()
     Dim i As Integer
-    Dim count As Integer = TextFormatter.ToText(bytes)
+    Dim count As Integer = TextFormatter.ReadLength(bytes)
     _items.Clear()
     For i = 0 To count - 1
       _items.Add(New Landador.Driver.Cosem.Data(bytes))
@@ -26,7 +26,7 @@ Friend NotInheritable Class DataCollection
     Dim res As New List(Of Byte)
     Dim i As Integer
     With res
-      .AddRange(TextFormatter.ToText(_items.Count))
+      .AddRange(TextFormatter.EncodeLength(_items.Count))
       For i = 0 To _items.Count - 1
         .AddRange(_items(i).Bytes)
       Next

@@ -11,7 +11,7 @@ Friend NotInheritable Class EntryCollection
   Sub New(ByVal bytes As List(Of Byte))
     MyClass.New()
     Dim i As Integer
-    Dim count As Integer = TextFormatter.ToText(bytes)
+    Dim count As Integer = TextFormatter.ReadLength(bytes)
     _entries.Clear()
     For i = 0 To count - 1
       _entries.Add(New AttributeAccess(bytes))
@@ -26,7 +26,7 @@ Friend NotInheritable Class EntryCollection
     Dim res As New List(Of Byte)
     Dim i As Integer
     With res
-      .AddRange(TextFormatter.ToText(_entries.Count))
+      .AddRange(TextFormatter.EncodeLength(_entries.Count))
       For i = 0 To _entries.Count - 1
         .AddRange(_entries(i).SelectorBytes())
       Next

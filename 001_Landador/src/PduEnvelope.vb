@@ -25,7 +25,7 @@ Friend NotInheritable Class PduEnvelope
         Dim length As Integer
         With Me
             ' The prefix is read first, and Pdu.Decode is then given the rest of the list.
-            length = TextFormatter.ToText(data)
+            length = TextFormatter.ReadLength(data)
             .field_pdu = Global.Landador.Pdu.Decode(data)
         End With
     End Sub
@@ -45,7 +45,7 @@ Friend NotInheritable Class PduEnvelope
             .AddRange(field_pdu.ToBytes())
             ' The prefix is inserted after encoding, so it counts only the PDU bytes and not
             ' itself.
-            .InsertRange(0, TextFormatter.ToText(.Count))
+            .InsertRange(0, TextFormatter.EncodeLength(.Count))
         End With
 
         Return ris

@@ -38,7 +38,7 @@ Friend NotInheritable Class ReleaseReader
     ''' Consumes the whole PDU body and returns the reason byte, or Nothing when it is absent.
     ''' </summary>
     Public Shared Function ReadReason(ByVal bytes As List(Of Byte)) As Byte?
-        Dim length As Integer = TextFormatter.ToText(bytes)
+        Dim length As Integer = TextFormatter.ReadLength(bytes)
         If bytes.Count < length Then Throw New PduException("RLRQ/RLRE: length " & length.ToString & " > " & bytes.Count.ToString)
         Dim content As List(Of Byte) = bytes.GetRange(0, length)
         bytes.RemoveRange(0, length)
@@ -46,7 +46,7 @@ Friend NotInheritable Class ReleaseReader
         While content.Count > 0
             Dim tag As Byte = content(0)
             content.RemoveAt(0)
-            Dim l As Integer = TextFormatter.ToText(content)
+            Dim l As Integer = TextFormatter.ReadLength(content)
             If content.Count < l Then Throw New PduException("RLRQ/RLRE: element truncated")
             If tag = &H80 AndAlso l = 1 Then reason = content(0)
             content.RemoveRange(0, l)

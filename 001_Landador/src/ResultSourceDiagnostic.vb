@@ -18,7 +18,7 @@ Friend NotInheritable Class ResultSourceDiagnostic
     End Sub
 
     Public Sub New(ByVal data As List(Of Byte))
-        Dim length As Integer = TextFormatter.ToText(data)
+        Dim length As Integer = TextFormatter.ReadLength(data)
         If data.Count < length OrElse length < 5 Then Throw New PduException("result-source-diagnostic: length " & length.ToString)
         Dim choice As Byte = data(0)
         ' Drops the choice tag, its length and the INTEGER tag; the user or provider reads the

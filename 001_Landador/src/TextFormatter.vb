@@ -4,9 +4,8 @@ Imports Landador.Driver.Cosem
 
 ''' <summary>
 ''' Text helpers of the protocol code, and the A-XDR length field. ToText is one name for several
-''' jobs: label lines and indented blocks for the PDU texts that are logged, the A-XDR/BER length
-''' or count (decode: ToText(List(Of Byte)) As Integer; encode: ToText(Integer) As List(Of Byte)),
-''' and the display text of values.
+''' jobs: label lines and indented blocks for the PDU texts that are logged, and the display text
+''' of values.
 ''' </summary>
 Friend NotInheritable Class TextFormatter
 
@@ -48,7 +47,7 @@ Friend NotInheritable Class TextFormatter
     ''' first byte below 0x80 is the value; 0x81 to 0x84 give the number of big-endian bytes that
     ''' follow (0x81 0x80 = 128, 0x82 0x01 0x00 = 256).
     ''' </summary>
-    Public Shared Function ToText(ByVal bytes As List(Of Byte)) As Integer
+    Public Shared Function ReadLength(ByVal bytes As List(Of Byte)) As Integer
         If bytes Is Nothing OrElse bytes.Count = 0 Then Throw New PduException("A-XDR: length missing")
         Dim first As Byte = bytes(0)
         If first < &H80 Then
@@ -71,7 +70,7 @@ Friend NotInheritable Class TextFormatter
     ''' Writes an A-XDR/BER length: one byte below 128, otherwise 0x81 to 0x84 followed by the
     ''' value in as few big-endian bytes as it needs.
     ''' </summary>
-    Public Shared Function ToText(ByVal count As Integer) As List(Of Byte)
+    Public Shared Function EncodeLength(ByVal count As Integer) As List(Of Byte)
         If count < 0 Then Throw New ArgumentOutOfRangeException("count")
         Dim result As New List(Of Byte)
         If count < &H80 Then

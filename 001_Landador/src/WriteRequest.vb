@@ -127,7 +127,7 @@ Friend Class WriteRequest
         Dim i As Integer
         Dim count As Integer
 
-        count = TextFormatter.ToText(Bytes)
+        count = TextFormatter.ReadLength(Bytes)
 
         _accessRequests.Clear()
 
@@ -135,7 +135,7 @@ Friend Class WriteRequest
             _accessRequests.Add(New AccessRequest(Bytes))
         Next
 
-        count = TextFormatter.ToText(Bytes)
+        count = TextFormatter.ReadLength(Bytes)
 
         _dataItems.Clear()
 
@@ -157,13 +157,13 @@ Friend Class WriteRequest
         Dim i As Integer
 
         With Bytes
-            .AddRange(TextFormatter.ToText(_accessRequests.Count))
+            .AddRange(TextFormatter.EncodeLength(_accessRequests.Count))
 
             For i = 0 To _accessRequests.Count - 1
                 .AddRange(_accessRequests.Item(i).ToBytes)
             Next
 
-            .AddRange(TextFormatter.ToText(_dataItems.Count))
+            .AddRange(TextFormatter.EncodeLength(_dataItems.Count))
 
             For i = 0 To _dataItems.Count - 1
                 .AddRange(_dataItems.Item(i).Bytes)
@@ -192,7 +192,7 @@ Friend Class WriteResponse
         Dim i As Integer
         Dim count As Integer
 
-        count = TextFormatter.ToText(Bytes)
+        count = TextFormatter.ReadLength(Bytes)
 
         _resultItems.Clear()
 
@@ -210,7 +210,7 @@ Friend Class WriteResponse
         Dim i As Integer
 
         With Bytes
-            .AddRange(TextFormatter.ToText(_resultItems.Count))
+            .AddRange(TextFormatter.EncodeLength(_resultItems.Count))
 
             For i = 0 To _resultItems.Count - 1
                 .AddRange(_resultItems.Item(i).Bytes)

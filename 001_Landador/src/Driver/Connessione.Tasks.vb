@@ -914,9 +914,9 @@ Namespace Driver
                     ' write-request: tag 6, one variable-access-specification, one data.
                     apdu = New List(Of Byte)
                     apdu.Add(CByte(Pdu.PduType.WriteRequest))
-                    apdu.AddRange(TextFormatter.ToText(1))
+                    apdu.AddRange(TextFormatter.EncodeLength(1))
                     apdu.AddRange(New AccessRequest(el.ClassInstance(el.AttributeID)).ToBytes())
-                    apdu.AddRange(TextFormatter.ToText(1))
+                    apdu.AddRange(TextFormatter.EncodeLength(1))
                     apdu.AddRange(data.Bytes)
                 End If
                 If DlmsSendForResult(d, apdu.ToArray()) Then Return Nothing

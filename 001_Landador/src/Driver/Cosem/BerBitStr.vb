@@ -17,7 +17,7 @@ Public Class BerBitStr
         Dim value As Integer
         ' The length at the front counts the fill-bit byte as well, so one less gives the number
         ' of data bytes.
-        Dim bitLenght As Integer = TextFormatter.ToText(bytes) - 1
+        Dim bitLenght As Integer = TextFormatter.ReadLength(bytes) - 1
         Dim numFillBits As Integer = bytes(0)
         bytes.RemoveAt(0)
         Dim bitstring As New System.Text.StringBuilder
@@ -111,7 +111,7 @@ Public Class BerBitStr
                 Next
 
                 'inserisce il numero di byte
-                .InsertRange(0, TextFormatter.ToText(result.Count))
+                .InsertRange(0, TextFormatter.EncodeLength(result.Count))
             End With
             Return result
         End Get

@@ -15,7 +15,7 @@ Public Class BitStr
     Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
         Dim value As Integer
-        Dim numBits As Integer = TextFormatter.ToText(bytes)
+        Dim numBits As Integer = TextFormatter.ReadLength(bytes)
         ' Example: 10 bits give (10 + 7) \ 8 = 2 bytes and (8 - 2) Mod 8 = 6 fill bits; 16 bits
         ' give 2 bytes and 0 fill bits.
         Dim numBytes As Integer = (numBits + 7) \ 8
@@ -102,7 +102,7 @@ Public Class BitStr
                     .Add(byteValue)
                 Next
 
-                .InsertRange(0, TextFormatter.ToText(mBits.Count))
+                .InsertRange(0, TextFormatter.EncodeLength(mBits.Count))
             End With
             Return result
         End Get

@@ -222,7 +222,7 @@ Namespace Driver.Cosem
         ''' Reads the count, then that many items with readItem, from the front of the shared list.
         ''' </summary>
         Public Shared Sub Read(Of T)(ByVal bytes As List(Of Byte), ByVal items As List(Of T), ByVal readItem As Func(Of List(Of Byte), T))
-            Dim count As Integer = TextFormatter.ToText(bytes)
+            Dim count As Integer = TextFormatter.ReadLength(bytes)
             For i As Integer = 0 To count - 1
                 items.Add(readItem(bytes))
             Next
@@ -232,7 +232,7 @@ Namespace Driver.Cosem
         ''' Appends the count, then the encoding of each item.
         ''' </summary>
         Public Shared Sub Write(Of T)(ByVal result As List(Of Byte), ByVal items As List(Of T), ByVal itemBytes As Func(Of T, List(Of Byte)))
-            result.AddRange(TextFormatter.ToText(items.Count))
+            result.AddRange(TextFormatter.EncodeLength(items.Count))
             For Each item As T In items
                 result.AddRange(itemBytes(item))
             Next
@@ -373,7 +373,7 @@ Namespace Driver.Cosem
                     .AddRange(mFromValue.Bytes)
                     .AddRange(mToValue.Bytes)
                     .Add(CByte(Data.DataType.SequenceArray))
-                    .AddRange(TextFormatter.ToText(mSelectedValues.Count))
+                    .AddRange(TextFormatter.EncodeLength(mSelectedValues.Count))
                     For Each co As CaptureObject In mSelectedValues
                         .Add(CByte(Data.DataType.SequenceStructure))
                         .AddRange(co.Bytes)

@@ -23,7 +23,7 @@ Namespace Driver.Cosem
         ''' </summary>
         Public Sub New(ByVal bytes As List(Of Byte))
             Me.New()
-            Dim count As Integer = TextFormatter.ToText(bytes)
+            Dim count As Integer = TextFormatter.ReadLength(bytes)
             If count > bytes.Count Then
                 Throw New PduException("OctetString: " & count.ToString & " > " & bytes.Count.ToString)
             End If
@@ -68,7 +68,7 @@ Namespace Driver.Cosem
             Get
                 Dim result As New List(Of Byte)
                 With result
-                    .AddRange(TextFormatter.ToText(mValue.Length))
+                    .AddRange(TextFormatter.EncodeLength(mValue.Length))
                     .AddRange(mValue)
                 End With
                 Return result
