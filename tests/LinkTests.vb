@@ -195,7 +195,7 @@ Public Class LinkTests
 
         ' SNRM proposing 128/128 bytes and window 1/1.
         Dim ch As New RecordingChannel
-        Dim options As New LinkOptions With {._settingA = 128, ._settingB = 128, ._settingC = 1, ._settingD = 1}
+        Dim options As New LinkOptions With {.MaxInfoTransmit = 128, .MaxInfoReceive = 128, .WindowTransmit = 1, .WindowReceive = 1}
         Call New TransportLayer(ch, 1, 0, 1, 16, options).Connect()
         Assert.Equal(Hex("7EA01E032193CD3B818012050180060180070400000001080400000001533B7E"), ch.Sent(0))
 

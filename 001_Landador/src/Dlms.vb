@@ -178,7 +178,7 @@ Friend NotInheritable Class AssociationClient
     Private mState As ClientState = ClientState.Idle
     Private mStage As ClientStage = ClientStage.Idle
     Private mDataBlockGResult As New List(Of Byte)
-    Private mNextInvokeId As Integer
+    Private mNextDescriptorIndex As Integer
     Private mAttributeDescriptorList As List(Of AttributeDescriptor)
     Private mDaPortareValori As New List(Of GetDataResultPdu)
     Private mSingleBlock As Boolean
@@ -324,11 +324,11 @@ Friend NotInheritable Class AssociationClient
         mTransport.SendApdu(aarq.ToBytes().ToArray)
     End Sub
 
-    Public Sub Release(ByVal afirmativo As Boolean)
+    Public Sub Release(ByVal sendRequest As Boolean)
         If mState <> ClientState.AssociationOpened OrElse mTransport.GetState() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
         ' False ends the association locally: nothing is sent, and the Disconnected handler runs
         ' at once.
-        If afirmativo Then
+        If sendRequest Then
             ' The release reply takes the client back to Idle in DataArrived.
             mState = ClientState.AssociationClosing
             mStage = ClientStage.ReleaseRequested
@@ -379,9 +379,8 @@ Friend NotInheritable Class AssociationClient
                     .SetInvokeId(New InvokeIdAndPriority(1, True, False))
                     .SetTargetAttribute(mAttributeDescriptorList(0))
                 End With
-                ' mNextInvokeId is the index of the descriptor to request next. Every request
-                ' built in this class uses the same InvokeIdAndPriority(1, True, False).
-                mNextInvokeId = 0
+                ' Every request built in this class uses the same InvokeIdAndPriority(1, True, False).
+                mNextDescriptorIndex = 0
                 .SetRequestType(GetTypeEnum.Normal)
                 .SetSubRequest(getNormal)
             Else
@@ -453,7 +452,7 @@ Friend NotInheritable Class AssociationClient
                                 Select Case gets.GetSelector()
                                     Case GetTypeEnum.Normal
                                         mDaPortareValori.Add(CType(gets.GetPayload(), GetResponseNormalPdu).Result())
-                                        mNextInvokeId += 1
+                                        mNextDescriptorIndex += 1
                                         ' The value list grows by one for each Normal reply. For
                                         ' example, with 3 descriptors, replies 1 and 2 each
                                         ' request the next descriptor, and reply 3 makes the count
@@ -465,15 +464,15 @@ Friend NotInheritable Class AssociationClient
                                             OnDataReceived(mDaPortareValori)
                                             Return
                                         End If
-                                        Dim getnextInvokeId As New GetRequestPdu
-                                        With getnextInvokeId
-                                            Dim normalNextInvoke As New GetRequestNormal
-                                            With normalNextInvoke
+                                        Dim nextGetRequest As New GetRequestPdu
+                                        With nextGetRequest
+                                            Dim nextNormalRequest As New GetRequestNormal
+                                            With nextNormalRequest
                                                 .SetInvokeId(New InvokeIdAndPriority(1, True, False))
-                                                .SetTargetAttribute(mAttributeDescriptorList(mNextInvokeId))
+                                                .SetTargetAttribute(mAttributeDescriptorList(mNextDescriptorIndex))
                                             End With
                                             .SetRequestType(GetTypeEnum.Normal)
-                                            .SetSubRequest(normalNextInvoke)
+                                            .SetSubRequest(nextNormalRequest)
                                             mStage = ClientStage.GetRequested
                                             OnLog(.ToString, True)
                                             mTransport.SendApdu(.ToBytes().ToArray)
@@ -503,7 +502,7 @@ Friend NotInheritable Class AssociationClient
                                             result.SetResultKind(GetDataResultPdu.GetDataResultType.Data)
                                             result.SetDataValue(fullData)
                                             mDaPortareValori.Add(result)
-                                            mNextInvokeId += 1
+                                            mNextDescriptorIndex += 1
                                             If mDaPortareValori.Count = mAttributeDescriptorList.Count Then
                                                 OnDataReceived(mDaPortareValori)
                                                 Return
@@ -511,7 +510,7 @@ Friend NotInheritable Class AssociationClient
                                             Dim nextAttribute As New GetRequestPdu
                                             Dim nextNormal As New GetRequestNormal
                                             nextNormal.SetInvokeId(New InvokeIdAndPriority(1, True, False))
-                                            nextNormal.SetTargetAttribute(mAttributeDescriptorList(mNextInvokeId))
+                                            nextNormal.SetTargetAttribute(mAttributeDescriptorList(mNextDescriptorIndex))
                                             nextAttribute.SetRequestType(GetTypeEnum.Normal)
                                             nextAttribute.SetSubRequest(nextNormal)
                                             OnLog(nextAttribute.ToString, True)
@@ -562,19 +561,19 @@ Friend NotInheritable Class AcseProviderPdu
     Public Sub New()
     End Sub
 
-    Public Sub New(ByVal somme As List(Of Byte))
+    Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
         ' Expects the tag 1 followed by the reason byte. The two bytes are removed from the shared
         ' list only after both checks pass.
-        Dim tag As Integer = somme(0)
+        Dim tag As Integer = bytes(0)
         If tag <> 1 Then Throw New PduException("tag or length not recognized:" & tag.ToString)
-        Dim acseServiceProviderInteger As Integer = somme(1)
+        Dim acseServiceProviderInteger As Integer = bytes(1)
         If System.Enum.IsDefined(GetType(AcseServiceProviderValues), acseServiceProviderInteger) Then
             mAcseServiceProviderValues = CType(acseServiceProviderInteger, AcseServiceProviderValues)
         Else
             Throw New PduException("tag or length not recognized:" & acseServiceProviderInteger.ToString)
         End If
-        somme.RemoveRange(0, 2)
+        bytes.RemoveRange(0, 2)
     End Sub
 
     Public Enum AcseServiceProviderValues
@@ -623,19 +622,19 @@ Friend NotInheritable Class AcseUserPdu
     Public Sub New()
     End Sub
 
-    Public Sub New(ByVal somme As List(Of Byte))
+    Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
         ' Expects the tag 1 followed by the reason byte. The two bytes are removed only after both
         ' checks pass.
-        Dim tag As Integer = somme(0)
+        Dim tag As Integer = bytes(0)
         If tag <> 1 Then Throw New PduException("tag or length not recognized" & tag.ToString)
-        Dim acseServiceUserInteger As Integer = somme(1)
+        Dim acseServiceUserInteger As Integer = bytes(1)
         If System.Enum.IsDefined(GetType(AcseServiceUserValues), acseServiceUserInteger) Then
             mAcseServiceUserValues = CType(acseServiceUserInteger, AcseServiceUserValues)
         Else
             Throw New PduException("tag or length not recognized" & acseServiceUserInteger.ToString)
         End If
-        somme.RemoveRange(0, 2)
+        bytes.RemoveRange(0, 2)
     End Sub
 
     Public Enum AcseServiceUserValues
@@ -675,10 +674,10 @@ Friend NotInheritable Class AcseUserPdu
 End Class
 
 Friend NotInheritable Class LinkOptions
-    Public _settingA As UInt16
-    Public _settingB As Integer
-    Public _settingC As UInt16
-    Public _settingD As UInt16
+    Public MaxInfoTransmit As UInt16
+    Public MaxInfoReceive As Integer
+    Public WindowTransmit As UInt16
+    Public WindowReceive As UInt16
 End Class
 
 Friend NotInheritable Class OctetStringBuffer

@@ -203,7 +203,7 @@ Friend NotInheritable Class TransportLayer
     ''' </summary>
     Private Function SnrmParameters() As List(Of Byte)
         If mOptions Is Nothing Then Return Nothing
-        Dim values As Long() = {mOptions._settingA, mOptions._settingB, mOptions._settingC, mOptions._settingD}
+        Dim values As Long() = {mOptions.MaxInfoTransmit, mOptions.MaxInfoReceive, mOptions.WindowTransmit, mOptions.WindowReceive}
         Dim items As New List(Of Byte)
         For i As Integer = 0 To 3
             If values(i) <= 0 Then Continue For
@@ -380,7 +380,7 @@ Friend NotInheritable Class TransportLayer
     ''' </summary>
     Private Sub ApplyUaParameters(ByVal information As List(Of Byte))
         mMaxInfoTransmit = DefaultMaxInfoLength
-        If mOptions IsNot Nothing AndAlso mOptions._settingA > 0 Then mMaxInfoTransmit = mOptions._settingA
+        If mOptions IsNot Nothing AndAlso mOptions.MaxInfoTransmit > 0 Then mMaxInfoTransmit = mOptions.MaxInfoTransmit
         If information Is Nothing OrElse information.Count < 3 OrElse information(0) <> &H81 OrElse information(1) <> &H80 Then Return
         Dim i As Integer = 3
         Do While i + 1 < information.Count
