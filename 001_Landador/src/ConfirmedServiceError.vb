@@ -221,31 +221,31 @@ Friend NotInheritable Class ConfirmedServiceError
 
         ' Int32 is used because Enum.IsDefined throws ArgumentException when the value's type
         ' differs from the enum's underlying Integer type.
-        Dim Enuminsideformat As Int32 = b(0)
+        Dim code As Int32 = b(0)
 
         b.RemoveAt(0)
 
         ' The byte is removed before it is checked, so if this throws, b has already lost it.
-        If ([Enum].IsDefined(GetType(ConfirmedServiceErrorValues), Enuminsideformat) = False) Then
+        If ([Enum].IsDefined(GetType(ConfirmedServiceErrorValues), code) = False) Then
 
-            Throw New PduException(StringResolver.ResolveString(-1299214263) + Enuminsideformat.ToString())
+            Throw New PduException(StringResolver.ResolveString(-1299214263) + code.ToString())
         Else
-            Me.mConfirmedServiceErrorValue = DirectCast(CType(Enuminsideformat, ConfirmedServiceErrorValues), ConfirmedServiceErrorValues)
+            Me.mConfirmedServiceErrorValue = CType(code, ConfirmedServiceErrorValues)
 
             ' The category byte is read only after the service byte has passed validation.
-            Enuminsideformat = b(0)
+            code = b(0)
 
             b.RemoveAt(0)
 
 
-            If ([Enum].IsDefined(GetType(ServiceErrorValues), Enuminsideformat) = False) Then
-                Throw New PduException(StringResolver.ResolveString(-1299214218) + Enuminsideformat.ToString())
+            If ([Enum].IsDefined(GetType(ServiceErrorValues), code) = False) Then
+                Throw New PduException(StringResolver.ResolveString(-1299214218) + code.ToString())
             Else
 
-                Me.mServiceErrorValue = DirectCast(CType(Enuminsideformat, ServiceErrorValues), ServiceErrorValues)
+                Me.mServiceErrorValue = CType(code, ServiceErrorValues)
 
                 ' The detail byte is removed for every category, including OtherError.
-                Enuminsideformat = b(0)
+                code = b(0)
 
                 b.RemoveAt(0)
 
@@ -255,83 +255,83 @@ Friend NotInheritable Class ConfirmedServiceError
 
                     Case ServiceErrorValues.ApplicationReference
 
-                        If ([Enum].IsDefined(GetType(ApplicationReferenceValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299210264) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(ApplicationReferenceValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299210264) + code.ToString())
                         Else
-                            Me.mApplicationReferenceValue = DirectCast(CType(Enuminsideformat, ApplicationReferenceValues), ApplicationReferenceValues)
+                            Me.mApplicationReferenceValue = CType(code, ApplicationReferenceValues)
                         End If
 
                     Case ServiceErrorValues.HardwareResource
 
-                        If ([Enum].IsDefined(GetType(HardwareResourceValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299210437) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(HardwareResourceValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299210437) + code.ToString())
                         Else
-                            Me.mHardwareResourceValue = DirectCast(CType(Enuminsideformat, HardwareResourceValues), HardwareResourceValues)
+                            Me.mHardwareResourceValue = CType(code, HardwareResourceValues)
 
                         End If
 
                     Case ServiceErrorValues.VdeStateError
 
-                        If ([Enum].IsDefined(GetType(VdeStateErrorValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299210486) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(VdeStateErrorValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299210486) + code.ToString())
                         Else
-                            Me.mVdeStateErrorValue = DirectCast(CType(Enuminsideformat, VdeStateErrorValues), VdeStateErrorValues)
+                            Me.mVdeStateErrorValue = CType(code, VdeStateErrorValues)
 
                         End If
 
                     Case ServiceErrorValues.Service
 
-                        If ([Enum].IsDefined(GetType(ServiceValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299210402) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(ServiceValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299210402) + code.ToString())
                         Else
-                            Me.mServiceValue = DirectCast(CType(Enuminsideformat, ServiceValues), ServiceValues)
+                            Me.mServiceValue = CType(code, ServiceValues)
                         End If
 
                     Case ServiceErrorValues.Definition
 
-                        If ([Enum].IsDefined(GetType(DefinitionValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299214156) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(DefinitionValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299214156) + code.ToString())
                         Else
-                            Me.mDefinitionValue = DirectCast(CType(Enuminsideformat, DefinitionValues), DefinitionValues)
+                            Me.mDefinitionValue = CType(code, DefinitionValues)
                         End If
 
                     Case ServiceErrorValues.Access
 
-                        If ([Enum].IsDefined(GetType(AccessValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299214195) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(AccessValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299214195) + code.ToString())
                         Else
-                            Me.mAccessValue = DirectCast(CType(Enuminsideformat, AccessValues), AccessValues)
+                            Me.mAccessValue = CType(code, AccessValues)
                         End If
 
                     Case ServiceErrorValues.Initiate
 
-                        If ([Enum].IsDefined(GetType(InitiateValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299214102) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(InitiateValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299214102) + code.ToString())
                         Else
-                            Me.mInitiateValue = DirectCast(CType(Enuminsideformat, InitiateValues), InitiateValues)
+                            Me.mInitiateValue = CType(code, InitiateValues)
 
                         End If
 
                     Case ServiceErrorValues.LoadDataSet
 
-                        If ([Enum].IsDefined(GetType(LoadDataSetValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299214143) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(LoadDataSetValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299214143) + code.ToString())
                         Else
-                            Me.mLoadDataSetValue = DirectCast(CType(Enuminsideformat, LoadDataSetValues), LoadDataSetValues)
+                            Me.mLoadDataSetValue = CType(code, LoadDataSetValues)
 
                         End If
 
                     Case ServiceErrorValues.Task
 
-                        If ([Enum].IsDefined(GetType(TaskValues), Enuminsideformat) = False) Then
-                            Throw New PduException(StringResolver.ResolveString(-1299214309) + Enuminsideformat.ToString())
+                        If ([Enum].IsDefined(GetType(TaskValues), code) = False) Then
+                            Throw New PduException(StringResolver.ResolveString(-1299214309) + code.ToString())
                         Else
-                            Me.mTaskValue = DirectCast(CType(Enuminsideformat, TaskValues), TaskValues)
+                            Me.mTaskValue = CType(code, TaskValues)
                         End If
 
                     Case ServiceErrorValues.OtherError
                         ' This byte is not validated and is stored as it stands.
-                        Me.mOtherValue = CType(Enuminsideformat, Byte)
+                        Me.mOtherValue = CType(code, Byte)
 
                 End Select
             End If

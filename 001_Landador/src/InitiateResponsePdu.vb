@@ -7,8 +7,8 @@ Friend NotInheritable Class InitiateResponsePdu
   Private _negotiatedQualityOfService As TypeInteger8
   Private _negotiatedDlms_version_number As TypeUnsigned8
   Private _negotiatedConformance As Conformance
-  Private _serverMaxPreceivePduSize As TypeUnsigned16
-  Private _vAarAssociated_LogicalName As ObjectName
+  Private _serverMaxReceivePduSize As TypeUnsigned16
+  Private _vaaName As ObjectName
 
   Sub New()
     MyBase._pduType = PduType.InitiateResponse
@@ -23,8 +23,8 @@ Friend NotInheritable Class InitiateResponsePdu
     End If
     Me._negotiatedDlms_version_number = New TypeUnsigned8(req)
     Me._negotiatedConformance = New Conformance(req)
-    Me._serverMaxPreceivePduSize = New TypeUnsigned16(req)
-    Me._vAarAssociated_LogicalName = New ObjectName(req)
+    Me._serverMaxReceivePduSize = New TypeUnsigned16(req)
+    Me._vaaName = New ObjectName(req)
   End Sub
 
 
@@ -41,10 +41,10 @@ Friend NotInheritable Class InitiateResponsePdu
     Me._negotiatedDlms_version_number = value
   End Sub
   Public Function GetMaxReceivePduSize() As TypeUnsigned16
-    Return Me._serverMaxPreceivePduSize
+    Return Me._serverMaxReceivePduSize
   End Function
   Public Sub SetMaxReceivePduSize(ByVal value As TypeUnsigned16)
-    Me._serverMaxPreceivePduSize = value
+    Me._serverMaxReceivePduSize = value
   End Sub
   Public Function GetQualityOfService() As TypeInteger8
     Return Me._negotiatedQualityOfService
@@ -53,10 +53,10 @@ Friend NotInheritable Class InitiateResponsePdu
     Me._negotiatedQualityOfService = value
   End Sub
   Public Function GetVaaName() As ObjectName
-    Return Me._vAarAssociated_LogicalName
+    Return Me._vaaName
   End Function
   Public Sub SetVaaName(ByVal value As ObjectName)
-    Me._vAarAssociated_LogicalName = value
+    Me._vaaName = value
   End Sub
 
   Public Overrides Function ToBytes() As List(Of Byte)
@@ -71,8 +71,8 @@ Friend NotInheritable Class InitiateResponsePdu
       End If
       .AddRange(_negotiatedDlms_version_number.Bytes)
       .AddRange(_negotiatedConformance.Bytes)
-      .AddRange(_serverMaxPreceivePduSize.Bytes)
-      .AddRange(_vAarAssociated_LogicalName.Bytes)
+      .AddRange(_serverMaxReceivePduSize.Bytes)
+      .AddRange(_vaaName.Bytes)
     End With
     Return res
   End Function
@@ -83,8 +83,8 @@ Friend NotInheritable Class InitiateResponsePdu
       .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299207990), _negotiatedQualityOfService))
       .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299208149), _negotiatedDlms_version_number))
       .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299208187), _negotiatedConformance))
-      .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299208087), _serverMaxPreceivePduSize))
-      .Append(TextFormatter.ToText(StringResolver.ResolveString(-1299208116), _vAarAssociated_LogicalName))
+      .AppendLine(TextFormatter.ToText(StringResolver.ResolveString(-1299208087), _serverMaxReceivePduSize))
+      .Append(TextFormatter.ToText(StringResolver.ResolveString(-1299208116), _vaaName))
     End With
     Return res.ToString
   End Function

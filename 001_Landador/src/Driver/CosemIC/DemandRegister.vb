@@ -11,8 +11,8 @@ Public Class DemandRegister
         mClassID = ClassID.DemandRegister
     End Sub
 
-    Private _cVal As SubPDU
-    Private _lVal As SubPDU
+    Private _currentAverageValue As SubPDU
+    Private _lastAverageValue As SubPDU
     ''' <summary>
     ''' Created once with the object and never reassigned, so it is never Nothing and changes go to
     ''' this same instance. Both average values stay Nothing until assigned.
@@ -21,19 +21,19 @@ Public Class DemandRegister
 
     Public Property CurrentAverageValue() As SubPDU
         Get
-            Return _cVal
+            Return _currentAverageValue
         End Get
         Set(ByVal value As SubPDU)
-            _cVal = value
+            _currentAverageValue = value
         End Set
     End Property
 
     Public Property LastAverageValue() As SubPDU
         Get
-            Return _lVal
+            Return _lastAverageValue
         End Get
         Set(ByVal value As SubPDU)
-            _lVal = value
+            _lastAverageValue = value
         End Set
     End Property
 
