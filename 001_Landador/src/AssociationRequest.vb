@@ -186,7 +186,7 @@ Friend NotInheritable Class AssociationRequest
     Public Overrides Function ToBytes() As List(Of Byte)
         Dim a As New List(Of Byte)
         With a
-            .Add(&H60)
+            .Add(PduType.AssociationRequest)
             ' Placeholder for the total length, patched once every element has been appended.
             .Add(&H0)
 

@@ -229,7 +229,7 @@ Friend NotInheritable Class AssociationResponsePdu
         Dim ris As New List(Of Byte)
 
         With ris
-            .Add(&H61)
+            .Add(PduType.AssociationResponse)
             ' Placeholder for the total length, patched once all elements are written.
             .Add(0)
 

@@ -479,9 +479,9 @@ Friend NotInheritable Class ConfirmedServiceError
         Dim result As New List(Of Byte)
         With result
 
-            ' The tag 14 is written as a literal, not taken from _pduType. The parsing constructor
+            ' The tag is written from the enum, not taken from _pduType. The parsing constructor
             ' never reads it, so the bytes passed there start after it.
-            .Add(CType(14, Byte))
+            .Add(CByte(Pdu.PduType.ConfirmedServiceError))
 
             .Add(CType(Me.mConfirmedServiceErrorValue, Byte))
 

@@ -30,7 +30,7 @@ Public Class CaptureObject
                 If .Elements(0).Type = Data.DataType.TypeUnsigned16 Then
                     mClassID = DirectCast(.Elements(0).Value.GetValue, UShort)
                 Else
-                    Throw New PduException(StringResolver.ResolveString(-1299210532) & CType(.Elements(0).Type, System.Enum).ToString)
+                    Throw New PduException(StringResolver.ResolveString(-1299210532) & .Elements(0).Type.ToString)
                 End If
 
                 'logical-name
@@ -38,21 +38,21 @@ Public Class CaptureObject
                     ' Through LogicalName, so a decoded entry gets its Description too.
                     LogicalName = CType(.Elements(1).Value, OctetString)
                 Else
-                    Throw New PduException(StringResolver.ResolveString(-1299210708) & CType(.Elements(1).Type, System.Enum).ToString)
+                    Throw New PduException(StringResolver.ResolveString(-1299210708) & .Elements(1).Type.ToString)
                 End If
 
                 'attribute-index 
                 If .Elements(2).Type = Data.DataType.TypeInteger8 Then
                     mAttributeIndex = DirectCast(.Elements(2).Value.GetValue, SByte)
                 Else
-                    Throw New PduException(StringResolver.ResolveString(-1299210628) & CType(.Elements(2).Type, System.Enum).ToString)
+                    Throw New PduException(StringResolver.ResolveString(-1299210628) & .Elements(2).Type.ToString)
                 End If
 
                 'data-index
                 If .Elements(3).Type = Data.DataType.TypeUnsigned16 Then
                     mDataIndex = DirectCast(.Elements(3).Value.GetValue, UShort)
                 Else
-                    Throw New PduException(StringResolver.ResolveString(-1299210676) & CType(.Elements(3).Type, System.Enum).ToString)
+                    Throw New PduException(StringResolver.ResolveString(-1299210676) & .Elements(3).Type.ToString)
                 End If
             Else
                 Throw New PduException(StringResolver.ResolveString(-1299210340) & .Elements.Count)
