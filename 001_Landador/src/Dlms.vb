@@ -259,36 +259,31 @@ Friend NotInheritable Class AssociationClient
 
     Protected Sub OnDataReceived(ByVal values As List(Of GetDataResultPdu))
         If mDataHandler IsNot Nothing Then
-            Dim args As New DataReceivedArgs(values)
-            mDataHandler.Invoke(Me, args)
+            mDataHandler.Invoke(Me, New DataReceivedArgs(values))
         End If
     End Sub
 
     Protected Sub OnMessage(ByVal message As String)
         If mMessageHandler IsNot Nothing Then
-            Dim args As New MsgEventArgs(message)
-            mMessageHandler.Invoke(Me, args)
+            mMessageHandler.Invoke(Me, New MsgEventArgs(message))
         End If
     End Sub
 
     Protected Sub OnConnected()
         If mConnectedHandler IsNot Nothing Then
-            Dim e As EventArgs = EventArgs.Empty
-            mConnectedHandler.Invoke(Me, e)
+            mConnectedHandler.Invoke(Me, EventArgs.Empty)
         End If
     End Sub
 
     Protected Sub OnDisconnected()
         If mDisconnectedHandler IsNot Nothing Then
-            Dim e As EventArgs = EventArgs.Empty
-            mDisconnectedHandler.Invoke(Me, e)
+            mDisconnectedHandler.Invoke(Me, EventArgs.Empty)
         End If
     End Sub
 
     Protected Sub OnLog(ByVal message As String, ByVal outGoing As Boolean)
         If mLogHandler IsNot Nothing Then
-            Dim args As New LogMsgEventArgs(message, outGoing)
-            mLogHandler.Invoke(Me, args)
+            mLogHandler.Invoke(Me, New LogMsgEventArgs(message, outGoing))
         End If
     End Sub
 

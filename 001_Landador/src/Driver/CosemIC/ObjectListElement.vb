@@ -526,8 +526,7 @@ Public Class ObjectListElement
             Dim ler As ExtendedRegister = CType(m_ClassInstance, ExtendedRegister)
             Dim ldat As New List(Of Byte)
             ldat.AddRange(ls.Value)
-            Dim lt As New TypeDateTime(ldat)
-            ler.CaptureTime = lt.Value
+            ler.CaptureTime = New TypeDateTime(ldat).Value
         Catch ex As Exception
 
         End Try
