@@ -115,11 +115,11 @@ Friend NotInheritable Class AssociationResponsePdu
         End While
     End Sub
 
-    Public Function AssociationRequest2() As ObjectIdentifierBytes
+    Public Function GetApplicationContextName() As ObjectIdentifierBytes
         Return Me.field_application_context_name
     End Function
 
-    Public Sub SetAssociationRequest(ByVal value As ObjectIdentifierBytes)
+    Public Sub SetApplicationContextName(ByVal value As ObjectIdentifierBytes)
         Me.field_application_context_name = value
     End Sub
 
@@ -131,51 +131,51 @@ Friend NotInheritable Class AssociationResponsePdu
         Me.field_result = value
     End Sub
 
-    Public Function ResponseField() As AuthenticationIdentifier
+    Public Function GetAuthenticationIdentifier() As AuthenticationIdentifier
         Return Me.field_mechanism_name
     End Function
 
-    Public Sub SetResponseField(ByVal value As AuthenticationIdentifier)
+    Public Sub SetAuthenticationIdentifier(ByVal value As AuthenticationIdentifier)
         Me.field_mechanism_name = value
     End Sub
 
-    Public Function UserInformation() As ProtocolVersion
+    Public Function GetProtocolVersion() As ProtocolVersion
         Return Me.field_protocol_version
     End Function
 
-    Public Sub SetUserInformation(ByVal value As ProtocolVersion)
+    Public Sub SetProtocolVersion(ByVal value As ProtocolVersion)
         Me.field_protocol_version = value
     End Sub
 
-    Public Function ResponseNotice() As SingleBitString
+    Public Function GetResponderAcseRequirements() As SingleBitString
         Return Me.field_acse_requirements
     End Function
 
-    Public Sub SetResponseNotice(ByVal value As SingleBitString)
+    Public Sub SetResponderAcseRequirements(ByVal value As SingleBitString)
         Me.field_acse_requirements = value
     End Sub
 
-    Public Function ResponseStatus() As OctetStringBuffer
+    Public Function GetRespondingApTitle() As OctetStringBuffer
         Return Me.field_responding_ap_title
     End Function
 
-    Public Sub SetResponseStatus(ByVal value As OctetStringBuffer)
+    Public Sub SetRespondingApTitle(ByVal value As OctetStringBuffer)
         Me.field_responding_ap_title = value
     End Sub
 
-    Public Function ResponseTag() As AuthenticationValue
+    Public Function GetRespondingAuthenticationValue() As AuthenticationValue
         Return Me.field_authentication_value
     End Function
 
-    Public Sub SetResponseTag(ByVal value As AuthenticationValue)
+    Public Sub SetRespondingAuthenticationValue(ByVal value As AuthenticationValue)
         Me.field_authentication_value = value
     End Sub
 
-    Public Function ResponseBody() As ResultSourceDiagnostic
+    Public Function GetResultSourceDiagnostic() As ResultSourceDiagnostic
         Return Me.field_result_source_diagnostic
     End Function
 
-    Public Sub SetResponseBody(ByVal value As ResultSourceDiagnostic)
+    Public Sub SetResultSourceDiagnostic(ByVal value As ResultSourceDiagnostic)
         Me.field_result_source_diagnostic = value
     End Sub
 
@@ -183,7 +183,7 @@ Friend NotInheritable Class AssociationResponsePdu
     ''' Builds a new envelope on each call. If both variants are set, the initiate response wins; if
     ''' neither is set it returns Nothing, which ToBytes rejects.
     ''' </summary>
-    Public Function InvokeEnvelope() As PduEnvelope
+    Public Function GetUserInformation() As PduEnvelope
         If field_initiate_response IsNot Nothing Then
             Return New PduEnvelope(field_initiate_response)
         End If
@@ -193,7 +193,7 @@ Friend NotInheritable Class AssociationResponsePdu
         Return Nothing
     End Function
 
-    Public Function GetResponse2() As InitiateResponsePdu
+    Public Function GetInitiateResponse() As InitiateResponsePdu
         Return Me.field_initiate_response
     End Function
 
@@ -208,7 +208,7 @@ Friend NotInheritable Class AssociationResponsePdu
         End If
     End Sub
 
-    Public Function ActionResponse2() As ConfirmedServiceError
+    Public Function GetConfirmedServiceError() As ConfirmedServiceError
         Return Me.field_confirmed_service_error
     End Function
 
@@ -286,13 +286,13 @@ Friend NotInheritable Class AssociationResponsePdu
                 .AddRange(field_authentication_value.Bytes)
             End If
 
-            If InvokeEnvelope() Is Nothing Then
+            If GetUserInformation() Is Nothing Then
                 Throw New PduException(DriverStrings.ProtocolDLMS_UserInformationMissing)
             End If
             .Add(&HBE)
-            .Add(CByte(InvokeEnvelope().PduBytes().Count + 1))
+            .Add(CByte(GetUserInformation().PduBytes().Count + 1))
             .Add(&H4)
-            .AddRange(InvokeEnvelope().PduBytes())
+            .AddRange(GetUserInformation().PduBytes())
 
             ' The total excludes the 0x61 tag and the length byte itself: a 40-byte list gets
             ' length 38.
@@ -320,7 +320,7 @@ Friend NotInheritable Class AssociationResponsePdu
             .AppendLine(TextFormatter.ToText(DriverStrings.ProtocolDLMS_AcseRequirementsToString, field_acse_requirements))
             .AppendLine(TextFormatter.ToText(DriverStrings.ProtocolDLMS_MechanismNameToString, field_mechanism_name))
             .AppendLine(TextFormatter.ToText(DriverStrings.ProtocolDLMS_AuthenticationValueToString, field_authentication_value))
-            .Append(TextFormatter.ToText(DriverStrings.ProtocolDLMS_UserInformationToString, InvokeEnvelope()))
+            .Append(TextFormatter.ToText(DriverStrings.ProtocolDLMS_UserInformationToString, GetUserInformation()))
         End With
 
         Return sb.ToString
