@@ -395,7 +395,7 @@ Friend NotInheritable Class AssociationClient
         End With
     End Sub
 
-    Private Sub ThrowForiegnException(ByVal message As String)
+    Private Sub ThrowClientException(ByVal message As String)
         Throw New ClientException(message)
     End Sub
 
@@ -419,11 +419,11 @@ Friend NotInheritable Class AssociationClient
                             ' called again; the rejection text reaches the driver through
                             ' OnMessage.
                             mState = ClientState.Idle
-                            ThrowForiegnException(ar.ToString)
+                            ThrowClientException(ar.ToString)
                         End If
                     Else
                         mState = ClientState.Idle
-                        ThrowForiegnException("AssociazionResponse non è presente")
+                        ThrowClientException("AssociazionResponse non è presente")
                     End If
                 Case ClientState.AssociationOpened
                     ' An exception response is reported as a message in any stage, and the pending
@@ -439,7 +439,7 @@ Friend NotInheritable Class AssociationClient
                                 Dim rq As ReadResponse = CType(received, ReadResponse)
                                 OnDataReceived(rq.GetResultItems())
                             Else
-                                ThrowForiegnException("La primitiva ricevuta non è attesa")
+                                ThrowClientException("La primitiva ricevuta non è attesa")
                             End If
                         Case ClientStage.GetRequested
                             If TypeOf received Is GetResponse Then
@@ -526,13 +526,13 @@ Friend NotInheritable Class AssociationClient
                                         End If
                                 End Select
                             Else
-                                ThrowForiegnException("La primitiva ricevuta non è attesa")
+                                ThrowClientException("La primitiva ricevuta non è attesa")
                             End If
                         ' Replies that arrive in the Idle or ReleaseRequested stage while the
                         ' association is open are logged and reported as unexpected. In states
                         ' other than opening, opened and closing, replies are only logged.
                         Case Else
-                            ThrowForiegnException("La primitiva ricevuta non è attesa")
+                            ThrowClientException("La primitiva ricevuta non è attesa")
                     End Select
                 Case ClientState.AssociationClosing
                     If TypeOf received Is ReleaseResponse Then
@@ -543,7 +543,7 @@ Friend NotInheritable Class AssociationClient
             End Select
         Catch ex As Exception
             ' Every failure in this handler ends here, including the ClientException from
-            ' ThrowForiegnException, so nothing reaches the transport. The raw frame is appended
+            ' ThrowClientException, so nothing reaches the transport. The raw frame is appended
             ' as hex; for example, bytes C4 01 appear as ">>C4-01<<".
             OnMessage(ex.Message & ">>" & BitConverter.ToString(ev.Bytes) & "<<")
         End Try
