@@ -11,7 +11,7 @@ Friend NotInheritable Class AccessSelector
     ''' Wire form is the selector immediately followed by its access data, with no presence byte of
     ''' its own. The byte that marks an optional selector belongs to the enclosing request.
     ''' </summary>
-    Private _setRequestElement As TypeUnsigned8
+    Private _selector As TypeUnsigned8
     Private _data As Landador.Driver.Cosem.Data
 
     Public Sub New()
@@ -25,7 +25,7 @@ Friend NotInheritable Class AccessSelector
     Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
 
-        Me._setRequestElement = New TypeUnsigned8(bytes)
+        Me._selector = New TypeUnsigned8(bytes)
         Me._data = New Landador.Driver.Cosem.Data(bytes)
     End Sub
 
@@ -34,11 +34,11 @@ Friend NotInheritable Class AccessSelector
 #Region "Properties"
 
     Public Function GetSelector() As TypeUnsigned8
-        Return Me._setRequestElement
+        Return Me._selector
     End Function
 
     Public Sub SetSelector(ByVal element As TypeUnsigned8)
-        Me._setRequestElement = element
+        Me._selector = element
     End Sub
 
     Public Function GetSelectedData() As Landador.Driver.Cosem.Data
@@ -55,7 +55,7 @@ Friend NotInheritable Class AccessSelector
     Public Function ToByteList() As List(Of Byte)
         Dim bytes As New List(Of Byte)()
         With bytes
-            .AddRange(Me._setRequestElement.Bytes)
+            .AddRange(Me._selector.Bytes)
             .AddRange(Me._data.Bytes)
         End With
 
@@ -69,7 +69,7 @@ Friend NotInheritable Class AccessSelector
     Public Overrides Function ToString() As String
         Dim strBuilder As New System.Text.StringBuilder()
         With strBuilder
-            .AppendLine(TextFormatter.ToText("SetRequestElement: ", _setRequestElement))
+            .AppendLine(TextFormatter.ToText("SetRequestElement: ", _selector))
             .AppendLine(TextFormatter.ToText("Data: ", _data))
         End With
 
@@ -88,8 +88,8 @@ Friend NotInheritable Class NormalSetRequest
 
     Private _invokeIdAndPriority As InvokeIdAndPriority
     Private _attributeDescriptor As AttributeDescriptor
-    Private _sequenceOfSetRequestElement As AccessSelector
-    Private _sequenceOfSetRequestValue As Landador.Driver.Cosem.Data
+    Private _accessSelector As AccessSelector
+    Private _value As Landador.Driver.Cosem.Data
 
 
     Public Sub New()
@@ -116,11 +116,11 @@ Friend NotInheritable Class NormalSetRequest
         bytes.RemoveAt(0)
 
         If accessType <> 0 Then
-            Me._sequenceOfSetRequestElement = New AccessSelector(bytes)
+            Me._accessSelector = New AccessSelector(bytes)
         End If
 
         ' data
-        Me._sequenceOfSetRequestValue = New Landador.Driver.Cosem.Data(bytes)
+        Me._value = New Landador.Driver.Cosem.Data(bytes)
     End Sub
 
 #End Region
@@ -144,19 +144,19 @@ Friend NotInheritable Class NormalSetRequest
     End Sub
 
     Public Function GetAccessSelector() As AccessSelector
-        Return Me._sequenceOfSetRequestElement
+        Return Me._accessSelector
     End Function
 
     Public Sub SetAccessSelector(ByVal value As AccessSelector)
-        Me._sequenceOfSetRequestElement = value
+        Me._accessSelector = value
     End Sub
 
     Public Function GetData() As Landador.Driver.Cosem.Data
-        Return Me._sequenceOfSetRequestValue
+        Return Me._value
     End Function
 
     Public Sub SetData(ByVal value As Landador.Driver.Cosem.Data)
-        Me._sequenceOfSetRequestValue = value
+        Me._value = value
     End Sub
 
     ''' <summary>
@@ -169,14 +169,14 @@ Friend NotInheritable Class NormalSetRequest
             With byteList
                 .AddRange(Me._invokeIdAndPriority.Bytes)
                 .AddRange(Me._attributeDescriptor.Bytes)
-                If Not (Me._sequenceOfSetRequestElement Is Nothing) Then
+                If Not (Me._accessSelector Is Nothing) Then
                     .Add(CType(1, Byte))
-                    .AddRange(Me._sequenceOfSetRequestElement.ToByteList())
+                    .AddRange(Me._accessSelector.ToByteList())
                 Else
                     .Add(CType(0, Byte))
                 End If
 
-                .AddRange(Me._sequenceOfSetRequestValue.Bytes)
+                .AddRange(Me._value.Bytes)
             End With
 
             Return byteList
@@ -192,8 +192,8 @@ Friend NotInheritable Class NormalSetRequest
         With strBuilder
             .AppendLine(TextFormatter.ToText("InvokeIdAndPriority: ", _invokeIdAndPriority))
             .AppendLine(TextFormatter.ToText("AttributeDescriptor: ", _attributeDescriptor))
-            .AppendLine(TextFormatter.ToText("SequenceOfGetRequestElement: ", _sequenceOfSetRequestElement))
-            .AppendLine(TextFormatter.ToText("SequenceOfSetRequestValue: ", _sequenceOfSetRequestValue))
+            .AppendLine(TextFormatter.ToText("SequenceOfGetRequestElement: ", _accessSelector))
+            .AppendLine(TextFormatter.ToText("SequenceOfSetRequestValue: ", _value))
         End With
 
         Return strBuilder.ToString()
@@ -382,7 +382,7 @@ Friend NotInheritable Class WithFirstDataBlockSetRequest
 
     Private _invokeIdAndPriority As InvokeIdAndPriority
     Private _attributeDescriptor As AttributeDescriptor
-    Private _sequenceOfSetRequestElement As AccessSelector
+    Private _accessSelector As AccessSelector
     Private _dataBlock As DataBlockSubPdu
 
     Public Sub New()
@@ -407,7 +407,7 @@ Friend NotInheritable Class WithFirstDataBlockSetRequest
         bytes.RemoveAt(0)
 
         If accessType <> 0 Then
-            Me._sequenceOfSetRequestElement = New AccessSelector(bytes)
+            Me._accessSelector = New AccessSelector(bytes)
         End If
 
         Me._dataBlock = New DataBlockSubPdu(bytes)
@@ -434,11 +434,11 @@ Friend NotInheritable Class WithFirstDataBlockSetRequest
     End Sub
 
     Public Function GetAccessSelector() As AccessSelector
-        Return Me._sequenceOfSetRequestElement
+        Return Me._accessSelector
     End Function
 
     Public Sub SetAccessSelector(ByVal value As AccessSelector)
-        Me._sequenceOfSetRequestElement = value
+        Me._accessSelector = value
     End Sub
 
     Public Function GetDataBlock() As DataBlockSubPdu
@@ -458,9 +458,9 @@ Friend NotInheritable Class WithFirstDataBlockSetRequest
             With byteList
                 .AddRange(Me._invokeIdAndPriority.Bytes)
                 .AddRange(Me._attributeDescriptor.Bytes)
-                If Not (Me._sequenceOfSetRequestElement Is Nothing) Then
+                If Not (Me._accessSelector Is Nothing) Then
                     .Add(CType(1, Byte))
-                    .AddRange(Me._sequenceOfSetRequestElement.ToByteList())
+                    .AddRange(Me._accessSelector.ToByteList())
                 Else
                     .Add(CType(0, Byte))
                 End If
@@ -481,7 +481,7 @@ Friend NotInheritable Class WithFirstDataBlockSetRequest
         With strBuilder
             .AppendLine(TextFormatter.ToText("InvokeIdAndPriority: ", _invokeIdAndPriority))
             .AppendLine(TextFormatter.ToText("AttributeDescriptor: ", _attributeDescriptor))
-            .AppendLine(TextFormatter.ToText("SequenceOfGetRequestElement: ", _sequenceOfSetRequestElement))
+            .AppendLine(TextFormatter.ToText("SequenceOfGetRequestElement: ", _accessSelector))
             .AppendLine(TextFormatter.ToText("DataBlock: ", _dataBlock))
         End With
 
