@@ -4,7 +4,7 @@ Imports CData = Landador.Driver.Cosem.Data
 Imports DT = Landador.Driver.Cosem.Data.DataType
 
 ''' <summary>
-''' The DLMS/COSEM protocol core (issue 4): APDUs built and read through the program's own
+''' The DLMS/COSEM protocol core: APDUs built and read through the program's own
 ''' classes, as AssociationClient joins them, checked against the encodings of the DLMS Green
 ''' Book (DLMS UA 1000-2) / IEC 62056-5-3 and -53.
 ''' </summary>
