@@ -87,7 +87,7 @@ Friend NotInheritable Class InitiateRequestPdu
   Public Overrides Function ToBytes() As List(Of Byte)
     Dim res As New List(Of Byte)
     With res
-      .Add(1)
+      .Add(PduType.InitiateRequest)
       If _dedicatedKey IsNot Nothing Then
         .Add(1)
         .AddRange(_dedicatedKey.Bytes)

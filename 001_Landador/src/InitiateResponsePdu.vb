@@ -62,7 +62,7 @@ Friend NotInheritable Class InitiateResponsePdu
   Public Overrides Function ToBytes() As List(Of Byte)
     Dim res As New List(Of Byte)
     With res
-      .Add(8)
+      .Add(PduType.InitiateResponse)
       If _negotiatedQualityOfService IsNot Nothing Then
         .Add(1)
         .AddRange(_negotiatedQualityOfService.Bytes)
