@@ -22,10 +22,9 @@ Friend NotInheritable Class PduEnvelope
     End Sub
 
     Public Sub New(ByVal data As List(Of Byte))
-        Dim length As Integer
         With Me
             ' The prefix is read first, and Pdu.Decode is then given the rest of the list.
-            length = TextFormatter.ReadLength(data)
+            TextFormatter.ReadLength(data)
             .field_pdu = Global.Landador.Pdu.Decode(data)
         End With
     End Sub
