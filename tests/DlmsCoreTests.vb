@@ -46,7 +46,7 @@ Public Class DlmsCoreTests
     Public Sub AarqSnWithLowLevelPasswordHasTheStandardBytes()
         Dim aarq As New AssociationRequest
         aarq.SetAuthenticationIdentifier(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
-        aarq.SetCallingAuthenticationValue(New AuthenticationValue2("12345678"))
+        aarq.SetCallingAuthenticationValue(New AuthenticationValue("12345678"))
         aarq.SetSenderAcseRequirements(New SingleBitString)
         aarq.GetSenderAcseRequirements().SetFirstBit(True)
         Dim conf As New Conformance(24)
@@ -71,7 +71,7 @@ Public Class DlmsCoreTests
                                   "BE 10 04 0E 08 00 06 5F 1F 04 00 00 50 1F 01 F4 00 07"))
         Dim resp = Assert.IsType(Of AssociationResponsePdu)(aare)
         Assert.Equal(AssociationResult.AssociationResultValues.Accepted, resp.AssociationResultField().ResultCode())
-        Dim ini As InitiateResponsePdu = resp.GetResponse2()
+        Dim ini As InitiateResponsePdu = resp.GetInitiateResponse()
         Assert.Equal(500, CInt(ini.GetMaxReceivePduSize().Value))
         Assert.Equal(6, CInt(ini.GetDlmsVersion().Value))
         Dim conf As Conformance = ini.GetConformance()
@@ -88,8 +88,8 @@ Public Class DlmsCoreTests
                                   "BE 06 04 04 0E 01 06 01"))
         Dim resp = Assert.IsType(Of AssociationResponsePdu)(aare)
         Assert.Equal(AssociationResult.AssociationResultValues.RejectedPermanent, resp.AssociationResultField().ResultCode())
-        Assert.Null(resp.GetResponse2())
-        Dim err As ConfirmedServiceError = resp.ActionResponse2()
+        Assert.Null(resp.GetInitiateResponse())
+        Dim err As ConfirmedServiceError = resp.GetConfirmedServiceError()
         Assert.NotNull(err)
         Assert.Equal(ConfirmedServiceError.ServiceErrorValues.Initiate, err.GetServiceError())
     End Sub
@@ -254,9 +254,9 @@ Public Class DlmsCoreTests
     <InlineData(128, "81 80")>
     <InlineData(256, "82 01 00")>
     Public Sub AxdrLengthLongFormsRoundTrip(ByVal length As Integer, ByVal wire As String)
-        Assert.Equal(wire, ToHex(TextFormatter.ToText(length)))
+        Assert.Equal(wire, ToHex(TextFormatter.EncodeLength(length)))
         Dim bytes = Hex(wire & " AA")
-        Assert.Equal(length, TextFormatter.ToText(bytes))
+        Assert.Equal(length, TextFormatter.ReadLength(bytes))
         Assert.Equal("AA", ToHex(bytes))
     End Sub
 

@@ -32,28 +32,14 @@ Friend Module AppSettingsModule
     End Sub
 End Module
 
-Friend Module StubModule
-    ''' <summary>
-    ''' Hexadecimal text to bytes (ByteUtils.HexToBytes).
-    ''' </summary>
-    Public Function kc(ByVal text As String) As Byte()
-        Return ByteUtils.HexToBytes(text)
-    End Function
-
+Friend Module ReadoutFrameModule
     ''' <summary>
     ''' The payload of a readout frame: the bytes as they are, Nothing when there are fewer than
     ''' the two (platform/version and checksum) that ReadoutFrame reads.
     ''' </summary>
-    Public Function chh(ByVal data As Byte()) As Byte()
+    Public Function ReadoutPayload(ByVal data As Byte()) As Byte()
         If data Is Nothing OrElse data.Length < 2 Then Return Nothing
         Return data
-    End Function
-
-    ''' <summary>
-    ''' Bytes to hexadecimal text (ByteUtils.BytesToHex).
-    ''' </summary>
-    Public Function kb(ByVal data As Byte()) As String
-        Return ByteUtils.BytesToHex(data)
     End Function
 End Module
 
@@ -132,9 +118,6 @@ Friend NotInheritable Class VariabileComparer
     End Function
 End Class
 
-Friend NotInheritable Class EmptyHolder
-End Class
-
 Friend NotInheritable Class SingleBitString
     Inherits BerBitStr
 
@@ -195,7 +178,7 @@ Friend NotInheritable Class AssociationClient
     Private mState As ClientState = ClientState.Idle
     Private mStage As ClientStage = ClientStage.Idle
     Private mDataBlockGResult As New List(Of Byte)
-    Private mNextInvokeId As Integer
+    Private mNextDescriptorIndex As Integer
     Private mAttributeDescriptorList As List(Of AttributeDescriptor)
     Private mDaPortareValori As New List(Of GetDataResultPdu)
     Private mSingleBlock As Boolean
@@ -276,36 +259,31 @@ Friend NotInheritable Class AssociationClient
 
     Protected Sub OnDataReceived(ByVal values As List(Of GetDataResultPdu))
         If mDataHandler IsNot Nothing Then
-            Dim args As New DataReceivedArgs(values)
-            mDataHandler.Invoke(Me, args)
+            mDataHandler.Invoke(Me, New DataReceivedArgs(values))
         End If
     End Sub
 
     Protected Sub OnMessage(ByVal message As String)
         If mMessageHandler IsNot Nothing Then
-            Dim args As New MsgEventArgs(message)
-            mMessageHandler.Invoke(Me, args)
+            mMessageHandler.Invoke(Me, New MsgEventArgs(message))
         End If
     End Sub
 
     Protected Sub OnConnected()
         If mConnectedHandler IsNot Nothing Then
-            Dim e As EventArgs = EventArgs.Empty
-            mConnectedHandler.Invoke(Me, e)
+            mConnectedHandler.Invoke(Me, EventArgs.Empty)
         End If
     End Sub
 
     Protected Sub OnDisconnected()
         If mDisconnectedHandler IsNot Nothing Then
-            Dim e As EventArgs = EventArgs.Empty
-            mDisconnectedHandler.Invoke(Me, e)
+            mDisconnectedHandler.Invoke(Me, EventArgs.Empty)
         End If
     End Sub
 
     Protected Sub OnLog(ByVal message As String, ByVal outGoing As Boolean)
         If mLogHandler IsNot Nothing Then
-            Dim args As New LogMsgEventArgs(message, outGoing)
-            mLogHandler.Invoke(Me, args)
+            mLogHandler.Invoke(Me, New LogMsgEventArgs(message, outGoing))
         End If
     End Sub
 
@@ -325,7 +303,7 @@ Friend NotInheritable Class AssociationClient
             ' no password.
             If logging = AuthenticationType.LOW_SECURITY Then
                 .SetAuthenticationIdentifier(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
-                .SetCallingAuthenticationValue(New AuthenticationValue2(password))
+                .SetCallingAuthenticationValue(New AuthenticationValue(password))
                 .SetSenderAcseRequirements(New SingleBitString)
                 .GetSenderAcseRequirements().SetFirstBit(True)
             End If
@@ -341,11 +319,11 @@ Friend NotInheritable Class AssociationClient
         mTransport.SendApdu(aarq.ToBytes().ToArray)
     End Sub
 
-    Public Sub Release(ByVal afirmativo As Boolean)
+    Public Sub Release(ByVal sendRequest As Boolean)
         If mState <> ClientState.AssociationOpened OrElse mTransport.GetState() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
         ' False ends the association locally: nothing is sent, and the Disconnected handler runs
         ' at once.
-        If afirmativo Then
+        If sendRequest Then
             ' The release reply takes the client back to Idle in DataArrived.
             mState = ClientState.AssociationClosing
             mStage = ClientStage.ReleaseRequested
@@ -396,9 +374,8 @@ Friend NotInheritable Class AssociationClient
                     .SetInvokeId(New InvokeIdAndPriority(1, True, False))
                     .SetTargetAttribute(mAttributeDescriptorList(0))
                 End With
-                ' mNextInvokeId is the index of the descriptor to request next. Every request
-                ' built in this class uses the same InvokeIdAndPriority(1, True, False).
-                mNextInvokeId = 0
+                ' Every request built in this class uses the same InvokeIdAndPriority(1, True, False).
+                mNextDescriptorIndex = 0
                 .SetRequestType(GetTypeEnum.Normal)
                 .SetSubRequest(getNormal)
             Else
@@ -418,7 +395,7 @@ Friend NotInheritable Class AssociationClient
         End With
     End Sub
 
-    Private Sub ThrowForiegnException(ByVal message As String)
+    Private Sub ThrowClientException(ByVal message As String)
         Throw New ClientException(message)
     End Sub
 
@@ -442,11 +419,11 @@ Friend NotInheritable Class AssociationClient
                             ' called again; the rejection text reaches the driver through
                             ' OnMessage.
                             mState = ClientState.Idle
-                            ThrowForiegnException(ar.ToString)
+                            ThrowClientException(ar.ToString)
                         End If
                     Else
                         mState = ClientState.Idle
-                        ThrowForiegnException("AssociazionResponse non è presente")
+                        ThrowClientException("AssociazionResponse non è presente")
                     End If
                 Case ClientState.AssociationOpened
                     ' An exception response is reported as a message in any stage, and the pending
@@ -462,7 +439,7 @@ Friend NotInheritable Class AssociationClient
                                 Dim rq As ReadResponse = CType(received, ReadResponse)
                                 OnDataReceived(rq.GetResultItems())
                             Else
-                                ThrowForiegnException("La primitiva ricevuta non è attesa")
+                                ThrowClientException("La primitiva ricevuta non è attesa")
                             End If
                         Case ClientStage.GetRequested
                             If TypeOf received Is GetResponse Then
@@ -470,7 +447,7 @@ Friend NotInheritable Class AssociationClient
                                 Select Case gets.GetSelector()
                                     Case GetTypeEnum.Normal
                                         mDaPortareValori.Add(CType(gets.GetPayload(), GetResponseNormalPdu).Result())
-                                        mNextInvokeId += 1
+                                        mNextDescriptorIndex += 1
                                         ' The value list grows by one for each Normal reply. For
                                         ' example, with 3 descriptors, replies 1 and 2 each
                                         ' request the next descriptor, and reply 3 makes the count
@@ -482,15 +459,15 @@ Friend NotInheritable Class AssociationClient
                                             OnDataReceived(mDaPortareValori)
                                             Return
                                         End If
-                                        Dim getnextInvokeId As New GetRequestPdu
-                                        With getnextInvokeId
-                                            Dim normalNextInvoke As New GetRequestNormal
-                                            With normalNextInvoke
+                                        Dim nextGetRequest As New GetRequestPdu
+                                        With nextGetRequest
+                                            Dim nextNormalRequest As New GetRequestNormal
+                                            With nextNormalRequest
                                                 .SetInvokeId(New InvokeIdAndPriority(1, True, False))
-                                                .SetTargetAttribute(mAttributeDescriptorList(mNextInvokeId))
+                                                .SetTargetAttribute(mAttributeDescriptorList(mNextDescriptorIndex))
                                             End With
                                             .SetRequestType(GetTypeEnum.Normal)
-                                            .SetSubRequest(normalNextInvoke)
+                                            .SetSubRequest(nextNormalRequest)
                                             mStage = ClientStage.GetRequested
                                             OnLog(.ToString, True)
                                             mTransport.SendApdu(.ToBytes().ToArray)
@@ -520,7 +497,7 @@ Friend NotInheritable Class AssociationClient
                                             result.SetResultKind(GetDataResultPdu.GetDataResultType.Data)
                                             result.SetDataValue(fullData)
                                             mDaPortareValori.Add(result)
-                                            mNextInvokeId += 1
+                                            mNextDescriptorIndex += 1
                                             If mDaPortareValori.Count = mAttributeDescriptorList.Count Then
                                                 OnDataReceived(mDaPortareValori)
                                                 Return
@@ -528,7 +505,7 @@ Friend NotInheritable Class AssociationClient
                                             Dim nextAttribute As New GetRequestPdu
                                             Dim nextNormal As New GetRequestNormal
                                             nextNormal.SetInvokeId(New InvokeIdAndPriority(1, True, False))
-                                            nextNormal.SetTargetAttribute(mAttributeDescriptorList(mNextInvokeId))
+                                            nextNormal.SetTargetAttribute(mAttributeDescriptorList(mNextDescriptorIndex))
                                             nextAttribute.SetRequestType(GetTypeEnum.Normal)
                                             nextAttribute.SetSubRequest(nextNormal)
                                             OnLog(nextAttribute.ToString, True)
@@ -549,13 +526,13 @@ Friend NotInheritable Class AssociationClient
                                         End If
                                 End Select
                             Else
-                                ThrowForiegnException("La primitiva ricevuta non è attesa")
+                                ThrowClientException("La primitiva ricevuta non è attesa")
                             End If
                         ' Replies that arrive in the Idle or ReleaseRequested stage while the
                         ' association is open are logged and reported as unexpected. In states
                         ' other than opening, opened and closing, replies are only logged.
                         Case Else
-                            ThrowForiegnException("La primitiva ricevuta non è attesa")
+                            ThrowClientException("La primitiva ricevuta non è attesa")
                     End Select
                 Case ClientState.AssociationClosing
                     If TypeOf received Is ReleaseResponse Then
@@ -566,7 +543,7 @@ Friend NotInheritable Class AssociationClient
             End Select
         Catch ex As Exception
             ' Every failure in this handler ends here, including the ClientException from
-            ' ThrowForiegnException, so nothing reaches the transport. The raw frame is appended
+            ' ThrowClientException, so nothing reaches the transport. The raw frame is appended
             ' as hex; for example, bytes C4 01 appear as ">>C4-01<<".
             OnMessage(ex.Message & ">>" & BitConverter.ToString(ev.Bytes) & "<<")
         End Try
@@ -579,19 +556,19 @@ Friend NotInheritable Class AcseProviderPdu
     Public Sub New()
     End Sub
 
-    Public Sub New(ByVal somme As List(Of Byte))
+    Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
         ' Expects the tag 1 followed by the reason byte. The two bytes are removed from the shared
         ' list only after both checks pass.
-        Dim tag As Integer = somme(0)
+        Dim tag As Integer = bytes(0)
         If tag <> 1 Then Throw New PduException("tag or length not recognized:" & tag.ToString)
-        Dim acseServiceProviderInteger As Integer = somme(1)
+        Dim acseServiceProviderInteger As Integer = bytes(1)
         If System.Enum.IsDefined(GetType(AcseServiceProviderValues), acseServiceProviderInteger) Then
             mAcseServiceProviderValues = CType(acseServiceProviderInteger, AcseServiceProviderValues)
         Else
             Throw New PduException("tag or length not recognized:" & acseServiceProviderInteger.ToString)
         End If
-        somme.RemoveRange(0, 2)
+        bytes.RemoveRange(0, 2)
     End Sub
 
     Public Enum AcseServiceProviderValues
@@ -640,19 +617,19 @@ Friend NotInheritable Class AcseUserPdu
     Public Sub New()
     End Sub
 
-    Public Sub New(ByVal somme As List(Of Byte))
+    Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
         ' Expects the tag 1 followed by the reason byte. The two bytes are removed only after both
         ' checks pass.
-        Dim tag As Integer = somme(0)
+        Dim tag As Integer = bytes(0)
         If tag <> 1 Then Throw New PduException("tag or length not recognized" & tag.ToString)
-        Dim acseServiceUserInteger As Integer = somme(1)
+        Dim acseServiceUserInteger As Integer = bytes(1)
         If System.Enum.IsDefined(GetType(AcseServiceUserValues), acseServiceUserInteger) Then
             mAcseServiceUserValues = CType(acseServiceUserInteger, AcseServiceUserValues)
         Else
             Throw New PduException("tag or length not recognized" & acseServiceUserInteger.ToString)
         End If
-        somme.RemoveRange(0, 2)
+        bytes.RemoveRange(0, 2)
     End Sub
 
     Public Enum AcseServiceUserValues
@@ -692,10 +669,10 @@ Friend NotInheritable Class AcseUserPdu
 End Class
 
 Friend NotInheritable Class LinkOptions
-    Public _settingA As UInt16
-    Public _settingB As Integer
-    Public _settingC As UInt16
-    Public _settingD As UInt16
+    Public MaxInfoTransmit As UInt16
+    Public MaxInfoReceive As Integer
+    Public WindowTransmit As UInt16
+    Public WindowReceive As UInt16
 End Class
 
 Friend NotInheritable Class OctetStringBuffer
