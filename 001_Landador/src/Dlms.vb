@@ -118,6 +118,9 @@ Friend NotInheritable Class VariabileComparer
     End Function
 End Class
 
+Friend NotInheritable Class EmptyHolder
+End Class
+
 Friend NotInheritable Class SingleBitString
     Inherits BerBitStr
 
