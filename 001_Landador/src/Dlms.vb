@@ -112,9 +112,7 @@ Friend NotInheritable Class VariabileComparer
             Case VariabileSortField.UltimaLettura
                 risultato = x.LastReadTime.CompareTo(y.LastReadTime)
         End Select
-        ' This is the negation of the result, which reverses the order; for example, 3 - 2 * 3 =
-        ' -3.
-        If mAscending Then Return risultato Else Return risultato - 2 * risultato
+        If mAscending Then Return risultato Else Return -risultato
     End Function
 End Class
 
