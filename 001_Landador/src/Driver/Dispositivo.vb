@@ -1040,7 +1040,7 @@ Public Class Dispositivo
         ' GenericProfileList is only filled by UpdateGenericProfile, so it must run after the
         ' object list is read, or this throws.
         If aProfileGeneric Is Nothing Then Throw New Exception(My.Resources.TestiDLMS.ProfilesGenericNotAvailable & aPLogical)
-        aPSeq.SetVariableName(aProfileGeneric(2))
+        aPSeq.SetVariableName(aProfileGeneric(ProfileGeneric.AttributeID_Buffer))
 
         ' Richiede l'accesso selettivo per intervallo
         aPSeq.SetSelector(ParametrisedAccess.SelectorKind.Range)

@@ -194,12 +194,12 @@ Namespace Driver.CosemIC
         ''' </summary>
         Friend Overloads Overrides Function GetSubPDUs() As List(Of AccessRequest)
             Dim ris As New List(Of AccessRequest)
-            ris.Add(New AccessRequest(ObjectNames(3)))
-            ris.Add(New AccessRequest(ObjectNames(4)))
-            ris.Add(New AccessRequest(ObjectNames(5)))
-            ris.Add(New AccessRequest(ObjectNames(6)))
-            ris.Add(New AccessRequest(ObjectNames(7)))
-            ris.Add(New AccessRequest(ObjectNames(8)))
+            ris.Add(New AccessRequest(ObjectNames(AttributeID_CaptureObjects)))
+            ris.Add(New AccessRequest(ObjectNames(AttributeID_CapturePeriod)))
+            ris.Add(New AccessRequest(ObjectNames(AttributeID_SortMethod)))
+            ris.Add(New AccessRequest(ObjectNames(AttributeID_SortObject)))
+            ris.Add(New AccessRequest(ObjectNames(AttributeID_EntriesInUse)))
+            ris.Add(New AccessRequest(ObjectNames(AttributeID_ProfileEntries)))
             Return ris
         End Function
 
@@ -207,12 +207,12 @@ Namespace Driver.CosemIC
             Dim ris As New List(Of AttributeDescriptor)
             ' Attributes 3 to 8, as GetSubPDUs, in the order ObjectListElement.ApplyValues
             ' reads them; the buffer (2) is read by the profile read.
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H3S))
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H4S))
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H5S))
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H6S))
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H7S))
-            ris.Add(New AttributeDescriptor(LogicalName, ClassID, &H8S))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, AttributeID_CaptureObjects))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, AttributeID_CapturePeriod))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, AttributeID_SortMethod))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, AttributeID_SortObject))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, AttributeID_EntriesInUse))
+            ris.Add(New AttributeDescriptor(LogicalName, ClassID, AttributeID_ProfileEntries))
             Return ris
         End Function
     End Class
