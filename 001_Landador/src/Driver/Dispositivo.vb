@@ -86,7 +86,7 @@ Public Class Dispositivo
     Private tagAttivo As VarInternal                    'Tag interno richiesta di aggiornamento
     Private tagPresenza As VarInternal                  'Tag interno attivo
     Private tagValorePresenza As VarInternal            'Tag interno richiesta esportazione profilo
-    Private tagMillisec As VarInternal                  'Tag interno nome del profilo
+    Private tagProfileName As VarInternal               'Tag interno nome del profilo
     Private tagDateFrom As VarInternal                  'Tag interno inizio profilo
     Private tagDateTo As VarInternal                    'Tag interno fine profilo
 
@@ -151,7 +151,7 @@ Public Class Dispositivo
         tagValorePresenza = New VarInternal(My.Resources.TestiCommon.PassWStatoValore, String.Empty, True, False, Me)
         ' The text of this tag is the logical name that BuildProfileRequest and
         ' ExportGenericProfile look up in GenericProfileList.
-        tagMillisec = New VarInternal(My.Resources.TestiCommon.RefreshTime, String.Empty, True, My.Resources.TestiCommon.DefRefreshTime + ".000", Me)
+        tagProfileName = New VarInternal(My.Resources.TestiCommon.RefreshTime, String.Empty, True, My.Resources.TestiCommon.DefRefreshTime + ".000", Me)
         ' The default export range runs from yesterday 00:01 to today 00:00, which covers the
         ' whole previous day.
         Dim today As New DateTime(Now.Year, Now.Month, Now.Day)
@@ -161,7 +161,7 @@ Public Class Dispositivo
         tagList.Add(tagAttivo)
         tagList.Add(tagPresenza)
         tagList.Add(tagValorePresenza)
-        tagList.Add(tagMillisec)
+        tagList.Add(tagProfileName)
         tagList.Add(tagDateFrom)
         tagList.Add(tagDateTo)
         'Imposta i valori iniziali
@@ -743,7 +743,7 @@ Public Class Dispositivo
         Return tagValorePresenza
     End Function
     Friend Function GetProfileName() As VarInternal
-        Return tagMillisec
+        Return tagProfileName
     End Function
     Friend Function GetFromDate() As VarInternal
         Return tagDateFrom
@@ -911,16 +911,16 @@ Public Class Dispositivo
             End Try
             ' An export request is refused, and the tag forced to False, while no profile name is
             ' set.
-            If String.IsNullOrEmpty(tagMillisec.Value.ToString) Then newValue = False
+            If String.IsNullOrEmpty(tagProfileName.Value.ToString) Then newValue = False
             tagValorePresenza.Value = newValue
             value = newValue
         End If
 
         'Gestione della variabile nome del profilo
-        If (r Is tagMillisec) Then
+        If (r Is tagProfileName) Then
             Dim newValue As String
             newValue = value.ToString
-            tagMillisec.Value = newValue
+            tagProfileName.Value = newValue
             value = newValue
         End If
 
@@ -1035,7 +1035,7 @@ Public Class Dispositivo
         aPSeq = New ParametrisedAccess
 
         ' Imposta il valore del logical name
-        aPLogical = tagMillisec.Value.ToString
+        aPLogical = tagProfileName.Value.ToString
         aProfileGeneric = CercaGenericProfile(aPLogical)
         ' GenericProfileList is only filled by UpdateGenericProfile, so it must run after the
         ' object list is read, or this throws.
@@ -1091,7 +1091,7 @@ Public Class Dispositivo
             tagValorePresenza.Value = False
 
             Dim aDataArray As SequenceArray = aData.Value
-            Dim aProfileName As String = tagMillisec.Value.ToString
+            Dim aProfileName As String = tagProfileName.Value.ToString
             Dim aProfileGeneric As Landador.Driver.CosemIC.ProfileGeneric = CercaGenericProfile(aProfileName)
             If aProfileGeneric Is Nothing Then Throw New Exception(My.Resources.TestiDLMS.ProfilesGenericNotAvailable & aProfileName)
 
