@@ -351,7 +351,7 @@ Partial Public Class Connessione
             Dim code As Integer = AscW(c)
             If code < 32 Then
                 sb.Append("<"c).Append(NomiControllo(code)).Append(">"c)
-                If code = 10 Then sb.Append(Environment.NewLine)
+                If code = LF Then sb.Append(Environment.NewLine)
             ElseIf code = 127 Then
                 sb.Append("<DEL>")
             Else
