@@ -49,7 +49,7 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub ClientReadsAndSavesSettingsStartsAndStopsTheApplicationAndDisconnectsOnShutdown()
-        Dim cartella As String = Path.Combine(Path.GetTempPath(), "h10-" & Guid.NewGuid().ToString("N"))
+        Dim cartella As String = Path.Combine(Path.GetTempPath(), "ServiceTests_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(cartella)
         Dim fileServizio As String = Path.Combine(cartella, "service.xml")
         Dim fileProgetto As String = Path.Combine(cartella, "project.xml")
@@ -129,7 +129,7 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub ClientGoneWithoutDisconnectLeavesTheListAtTheFirstFailedCallback()
-        Dim cartella As String = Path.Combine(Path.GetTempPath(), "h10-" & Guid.NewGuid().ToString("N"))
+        Dim cartella As String = Path.Combine(Path.GetTempPath(), "ServiceTests_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(cartella)
         PreparaServizio(cartella, Path.Combine(cartella, "service.xml"))
         Dim indirizzo As String = Nothing
