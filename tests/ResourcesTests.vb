@@ -12,7 +12,7 @@ Imports Landador.DriverIO
 Public Class ResourcesTests
 
     Private Shared Function FileTemporaneo(ByVal nome As String) As String
-        Return Path.Combine(Path.GetTempPath(), "h5-" & Guid.NewGuid().ToString("N"), nome)
+        Return Path.Combine(Path.GetTempPath(), "ResourcesTests_" & Guid.NewGuid().ToString("N"), nome)
     End Function
 
 #Region "Settings"
