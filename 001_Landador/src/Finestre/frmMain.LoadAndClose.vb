@@ -70,7 +70,7 @@ Namespace Finestre
         For i As Integer = 0 To Application2.LanguageSetup.TipoConnessioneManager.Count - 1
           ' Hashtable.Add throws on a duplicate key, so each TipoConnessione may appear only once
           ' in TipoConnessioneManager.
-          mapAllTipoConnDesc.Add(CType(Application2.LanguageSetup.TipoConnessioneManager.Item(i).TipoConnessione, TipiConnessione), Application2.LanguageSetup.TipoConnessioneManager.Item(i).TipoConnessioneDescrizione)
+          mapAllTipoConnDesc.Add(Application2.LanguageSetup.TipoConnessioneManager.Item(i).TipoConnessione, Application2.LanguageSetup.TipoConnessioneManager.Item(i).TipoConnessioneDescrizione)
         Next
 
         .DataMap = mapAllTipoConnDesc
