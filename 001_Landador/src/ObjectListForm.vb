@@ -288,9 +288,8 @@ Friend NotInheritable Class ObjectListForm
 
     Public Function GetManagedSelection() As List(Of ObjectListElement)
         Dim MyreturnList As New List(Of ObjectListElement)
-        Dim CellRange As C1.Win.C1FlexGrid.CellRange = GrdObjList.Selection
         'se il range tra le celle è valido
-        If CellRange.IsValid Then
+        If GrdObjList.Selection.IsValid Then
             ' RowRange selection is contiguous, so rows 3 to 5 give 3 objects.
             Dim totalRowsSelected As Integer = GrdObjList.Selection.BottomRow - GrdObjList.Selection.TopRow + 1
             For Ix As Integer = 0 To totalRowsSelected - 1
