@@ -15,11 +15,10 @@ Partial Friend NotInheritable Class DecodeForm
     Private Sub converti()
         Try
             Dim s As String = InputTextBox.Text.Trim
-            Dim MA_SpaceMinus As Char() = {" "c, "-"c}
 
             ' Tokens are split on space or hyphen. Empty tokens (a doubled or trailing separator,
             ' an empty box) are dropped.
-            Dim arr As String() = s.Split(MA_SpaceMinus, StringSplitOptions.RemoveEmptyEntries)
+            Dim arr As String() = s.Split(New Char() {" "c, "-"c}, StringSplitOptions.RemoveEmptyEntries)
             Dim ByteArray(arr.Length - 1) As Byte
 
             For ix As Integer = 0 To arr.Length - 1
