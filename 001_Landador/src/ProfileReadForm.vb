@@ -16,7 +16,7 @@ Partial Friend NotInheritable Class ProfileReadForm
     Private _conn As Connessione
     Private _deviceNode As DeviceTreeNode
     Private myParent As ConnectionTreeNode
-    Private _processingValueChanged As Boolean
+    Private _paramsChanged As Boolean
     Private _canCheck As Boolean
     Private myErrProv As New System.Windows.Forms.ErrorProvider
     Private _pg As New List(Of ProfileGeneric)
@@ -50,7 +50,7 @@ Partial Friend NotInheritable Class ProfileReadForm
     End Sub
     Private Sub OkButton_Click(sender As Object, e As EventArgs) Handles OkButton.Click
 
-        If _processingValueChanged Then
+        If _paramsChanged Then
             If _canCheck Then
             End If
         End If
@@ -59,7 +59,7 @@ Partial Friend NotInheritable Class ProfileReadForm
         Close()
 
     End Sub
-    Private Sub ShowHelpViaF1()
+    Private Sub SetHelpToolTip()
 
         ToolTip.SetToolTip(HelpButton, My.Resources.TestiCommon.btnHelp)
 
@@ -72,7 +72,7 @@ Partial Friend NotInheritable Class ProfileReadForm
 
         Icon = AppSettingsModule.ProfileGeneric16()
 
-        ShowHelpViaF1()
+        SetHelpToolTip()
 
         SetProfilo()
 
@@ -119,7 +119,7 @@ Partial Friend NotInheritable Class ProfileReadForm
         Application2.Settings().GenericProfileColumnsWidths.Clear()
 
         For i As Integer = 0 To GenericProfileGrid.Cols.Count - 1
-            Application2.Settings().GenericProfileColumnsWidths.Add((GenericProfileGrid.Cols(i).Width))
+            Application2.Settings().GenericProfileColumnsWidths.Add(GenericProfileGrid.Cols(i).Width)
         Next
 
     End Sub
@@ -164,7 +164,7 @@ Partial Friend NotInheritable Class ProfileReadForm
     End Sub
 
     Private Sub SetParamsChanged(ByVal b As Boolean)
-        _processingValueChanged = b
+        _paramsChanged = b
 
         _canCheck = True
         OkButton.Enabled = True
