@@ -124,10 +124,10 @@ Partial Friend Class frmMain
                 Splitter.SplitPosition = .PosSplitter
                 ' le larghezze delle colonne in grids
                 For i As Integer = 0 To Math.Min(LogOutput.Columns.Count, .LogColumnsWidths.Count) - 1
-                    LogOutput.Columns.Item(i).Width = CInt(.LogColumnsWidths.Item(i))
+                    LogOutput.Columns.Item(i).Width = .LogColumnsWidths.Item(i)
                 Next
                 For i As Integer = 0 To Math.Min(Me.grdVariabili.Cols.Count, .VarColumnsWidths.Count) - 1
-                    Me.grdVariabili.Cols.Item(i).Width = CInt(.VarColumnsWidths.Item(i))
+                    Me.grdVariabili.Cols.Item(i).Width = .VarColumnsWidths.Item(i)
                 Next
             End With
         End Set
