@@ -70,7 +70,7 @@ Public Class DlmsCoreTests
         Dim aare = Pdu.Decode(Hex("61 29 A1 09 06 07 60 85 74 05 08 01 01 A2 03 02 01 00 A3 05 A1 03 02 01 00 " &
                                   "BE 10 04 0E 08 00 06 5F 1F 04 00 00 50 1F 01 F4 00 07"))
         Dim resp = Assert.IsType(Of AssociationResponsePdu)(aare)
-        Assert.Equal(AssociationResult.AssociationResultValues.Accepted, resp.AssociationResultField().ResultCode())
+        Assert.Equal(AssociationResult.AssociationResultValues.Accepted, resp.GetAssociationResult().ResultCode())
         Dim ini As InitiateResponsePdu = resp.GetInitiateResponse()
         Assert.Equal(500, CInt(ini.GetMaxReceivePduSize().Value))
         Assert.Equal(6, CInt(ini.GetDlmsVersion().Value))
@@ -87,7 +87,7 @@ Public Class DlmsCoreTests
         Dim aare = Pdu.Decode(Hex("61 1F A1 09 06 07 60 85 74 05 08 01 01 A2 03 02 01 01 A3 05 A1 03 02 01 00 " &
                                   "BE 06 04 04 0E 01 06 01"))
         Dim resp = Assert.IsType(Of AssociationResponsePdu)(aare)
-        Assert.Equal(AssociationResult.AssociationResultValues.RejectedPermanent, resp.AssociationResultField().ResultCode())
+        Assert.Equal(AssociationResult.AssociationResultValues.RejectedPermanent, resp.GetAssociationResult().ResultCode())
         Assert.Null(resp.GetInitiateResponse())
         Dim err As ConfirmedServiceError = resp.GetConfirmedServiceError()
         Assert.NotNull(err)

@@ -123,11 +123,11 @@ Friend NotInheritable Class AssociationResponsePdu
         Me.field_application_context_name = value
     End Sub
 
-    Public Function AssociationResultField() As AssociationResult
+    Public Function GetAssociationResult() As AssociationResult
         Return Me.field_result
     End Function
 
-    Public Sub SetAssociationResultField(ByVal value As AssociationResult)
+    Public Sub SetAssociationResult(ByVal value As AssociationResult)
         Me.field_result = value
     End Sub
 

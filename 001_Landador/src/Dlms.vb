@@ -412,7 +412,7 @@ Friend NotInheritable Class AssociationClient
                 Case ClientState.AssociationOpening
                     If TypeOf received Is AssociationResponsePdu Then
                         Dim ar As AssociationResponsePdu = CType(received, AssociationResponsePdu)
-                        If ar.AssociationResultField().ResultCode() = AssociationResult.AssociationResultValues.Accepted Then
+                        If ar.GetAssociationResult().ResultCode() = AssociationResult.AssociationResultValues.Accepted Then
                             mState = ClientState.AssociationOpened
                             OnConnected()
                         Else
