@@ -49,11 +49,7 @@ Friend NotInheritable Class GetRequestPdu
 
     End Sub
 
-    ''' <summary>
-    ''' Shadows Object.GetType, so calls made through an Object or Pdu reference still return the
-    ''' runtime Type.
-    ''' </summary>
-    Public Shadows Function [GetType]() As GetTypeEnum
+    Public Function GetRequestType() As GetTypeEnum
         Return Me.field_request_type
     End Function
 
