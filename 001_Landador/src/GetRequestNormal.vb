@@ -33,13 +33,13 @@ Friend NotInheritable Class GetRequestNormal
 
         mAttributeDescriptor = New AttributeDescriptor(b)
 
-        Dim mData As Byte = b(0)
+        Dim accessFlag As Byte = b(0)
 
         b.RemoveAt(0)
 
         ' Any non-zero flag byte means a selector follows. Bytes always writes 1 for that case, so
         ' a flag of 2 re-encodes as 1.
-        If (mData <> 0) Then
+        If (accessFlag <> 0) Then
 
             mAccessSelection = New AccessSelector(b)
         End If

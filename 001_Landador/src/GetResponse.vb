@@ -24,17 +24,17 @@ Friend NotInheritable Class GetResponse
         Me.New()
 
         ' The PDU type byte is not read here, so b must start at the selector.
-        Dim Data As Byte = b(0)
+        Dim selector As Byte = b(0)
 
         b.RemoveAt(0)
 
         ' An unknown selector throws before any body is parsed. Its byte has already been removed
         ' from b.
-        If ([Enum].IsDefined(GetType(GetTypeEnum), Data) = False) Then
+        If ([Enum].IsDefined(GetType(GetTypeEnum), selector) = False) Then
 
-            Throw New PduException(StringResolver.ResolveString(-1299212492) + Data.ToString())
+            Throw New PduException(StringResolver.ResolveString(-1299212492) + selector.ToString())
         Else
-            Me.mGetType = CType(Data, GetTypeEnum)
+            Me.mGetType = CType(selector, GetTypeEnum)
 
             Select Case (Me.mGetType)
 
