@@ -162,10 +162,10 @@ Public Class DlmsCoreTests
         Dim first = CType(CType(Pdu.Decode(Hex("C4 02 41 00 00 00 00 01 00 06 01 02 06 00 00 00")), GetResponse).GetPayload(), GetResponseDataBlockPdu)
         Assert.False(first.DataBlock().GetLastBlock().Value)
         Assert.Equal(1UI, first.DataBlock().GetBlockNumber().Value)
-        joined.AddRange(first.DataBlock().GetBlockResult().GetRowData().Value)
+        joined.AddRange(first.DataBlock().GetBlockResult().GetRawData().Value)
         Dim last = CType(CType(Pdu.Decode(Hex("C4 02 41 01 00 00 00 02 00 06 01 06 00 00 00 02")), GetResponse).GetPayload(), GetResponseDataBlockPdu)
         Assert.True(last.DataBlock().GetLastBlock().Value)
-        joined.AddRange(last.DataBlock().GetBlockResult().GetRowData().Value)
+        joined.AddRange(last.DataBlock().GetBlockResult().GetRawData().Value)
         Dim full As New CData(joined)
         Assert.Equal(New Object() {1UI, 2UI}, CType(full.Value.GetValue(), Object()))
     End Sub

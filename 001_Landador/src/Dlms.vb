@@ -480,9 +480,9 @@ Friend NotInheritable Class AssociationClient
                                         Dim blockResponse As GetResponseDataBlockPdu = CType(gets.GetPayload(), GetResponseDataBlockPdu)
                                         ' Raw block data builds up across replies and is cleared
                                         ' when GetAttributes starts and after each value. If a block
-                                        ' carries an access result instead of raw data, GetRowData is
+                                        ' carries an access result instead of raw data, GetRawData is
                                         ' Nothing and the failure is reported through the catch.
-                                        mDataBlockGResult.AddRange(blockResponse.DataBlock().GetBlockResult().GetRowData().Value)
+                                        mDataBlockGResult.AddRange(blockResponse.DataBlock().GetBlockResult().GetRawData().Value)
                                         If blockResponse.DataBlock().GetLastBlock().Value Then
                                             If mAttributeDescriptorList.Count > 1 AndAlso Not mSingleBlock Then
                                                 ' A with-list reply: the joined bytes are its list of
@@ -868,7 +868,7 @@ Friend NotInheritable Class DataBlockGResultPdu
     Inherits SubPDU
 
     Public Enum DataBlockGResultType As Byte
-        RowData = 0
+        RawData = 0
         DataAccessResult = 1
     End Enum
 
@@ -891,7 +891,7 @@ Friend NotInheritable Class DataBlockGResultPdu
             mDataBlockGResult = CType(firstByte, DataBlockGResultType)
             ' Only the field for the chosen type is set; the other one stays Nothing.
             Select Case mDataBlockGResult
-                Case DataBlockGResultType.RowData
+                Case DataBlockGResultType.RawData
                     mOctetString = New OctetString(bytes)
                 Case DataBlockGResultType.DataAccessResult
                     mDataAccessResult = New DataAccessResult(bytes)
@@ -917,11 +917,11 @@ Friend NotInheritable Class DataBlockGResultPdu
         mDataAccessResult = value
     End Sub
 
-    Public Function GetRowData() As OctetString
+    Public Function GetRawData() As OctetString
         Return mOctetString
     End Function
 
-    Public Sub SetRowData(ByVal value As OctetString)
+    Public Sub SetRawData(ByVal value As OctetString)
         mOctetString = value
     End Sub
 
@@ -933,7 +933,7 @@ Friend NotInheritable Class DataBlockGResultPdu
                 ' result), followed by the matching field.
                 .Add(mDataBlockGResult)
                 Select Case mDataBlockGResult
-                    Case DataBlockGResultType.RowData
+                    Case DataBlockGResultType.RawData
                         .AddRange(mOctetString.Bytes)
                     Case DataBlockGResultType.DataAccessResult
                         .AddRange(mDataAccessResult.Bytes)
@@ -947,7 +947,7 @@ Friend NotInheritable Class DataBlockGResultPdu
         Dim sb As New System.Text.StringBuilder
         With sb
             Select Case mDataBlockGResult
-                Case DataBlockGResultType.RowData
+                Case DataBlockGResultType.RawData
                     .Append(mOctetString.ToString)
                 Case DataBlockGResultType.DataAccessResult
                     .Append(TextFormatter.ToText(StringResolver.ResolveString(-1299213209), mDataAccessResult.ToString))
