@@ -17,19 +17,19 @@ Public Class BerBitStr
         Dim value As Integer
         ' The length at the front counts the fill-bit byte as well, so one less gives the number
         ' of data bytes.
-        Dim bitLenght As Integer = TextFormatter.ReadLength(bytes) - 1
+        Dim numBytes As Integer = TextFormatter.ReadLength(bytes) - 1
         Dim numFillBits As Integer = bytes(0)
         bytes.RemoveAt(0)
         Dim bitstring As New System.Text.StringBuilder
 
         ' Also stops if the list runs out before the announced length.
-        While bitLenght > 0 AndAlso bytes.Count > 0
+        While numBytes > 0 AndAlso bytes.Count > 0
             value = bytes(0)
             bytes.RemoveAt(0)
-            bitLenght -= 1
+            numBytes -= 1
             Dim num As Integer
             ' Only the last data byte drops its unused low bits.
-            If bitLenght = 0 Then
+            If numBytes = 0 Then
                 num = 8 - numFillBits
             Else
                 num = 8
