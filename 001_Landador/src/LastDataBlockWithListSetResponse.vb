@@ -6,7 +6,7 @@ Friend NotInheritable Class LastDataBlockWithListSetResponse
 #Region "Setup"
 
     Private _invokeIdAndPriority As InvokeIdAndPriority
-    Private _listOfCosemAttributeDescriptorWithResult As DataAccessResultList
+    Private _resultList As DataAccessResultList
     Private _blockNumber As TypeUnsigned32
 
     Public Sub New()
@@ -22,7 +22,7 @@ Friend NotInheritable Class LastDataBlockWithListSetResponse
         Me.New()
 
         Me._invokeIdAndPriority = New InvokeIdAndPriority(bytes)
-        Me._listOfCosemAttributeDescriptorWithResult = New DataAccessResultList(bytes)
+        Me._resultList = New DataAccessResultList(bytes)
         Me._blockNumber = New TypeUnsigned32(bytes)
     End Sub
 
@@ -39,11 +39,11 @@ Friend NotInheritable Class LastDataBlockWithListSetResponse
     End Sub
 
     Public Function GetResultList() As DataAccessResultList
-        Return Me._listOfCosemAttributeDescriptorWithResult
+        Return Me._resultList
     End Function
 
     Public Sub SetResultList(ByVal value As DataAccessResultList)
-        Me._listOfCosemAttributeDescriptorWithResult = value
+        Me._resultList = value
     End Sub
 
     Public Function GetBlockNumber() As TypeUnsigned32
@@ -62,7 +62,7 @@ Friend NotInheritable Class LastDataBlockWithListSetResponse
             Dim byteList As New List(Of Byte)()
             With byteList
                 .AddRange(Me._invokeIdAndPriority.Bytes)
-                .AddRange(Me._listOfCosemAttributeDescriptorWithResult.ToBytes())
+                .AddRange(Me._resultList.ToBytes())
                 .AddRange(Me._blockNumber.Bytes)
             End With
 
@@ -79,7 +79,7 @@ Friend NotInheritable Class LastDataBlockWithListSetResponse
         With strBuilder
             .AppendLine(TextFormatter.ToText("InvokeIdAndPriority: ", Me._invokeIdAndPriority))
             .AppendLine("Result: ")
-            .AppendLine(TextFormatter.ToText(Me._listOfCosemAttributeDescriptorWithResult.ToString()))
+            .AppendLine(TextFormatter.ToText(Me._resultList.ToString()))
             .AppendLine(TextFormatter.ToText("BlockNumber: ", Me._blockNumber))
         End With
 

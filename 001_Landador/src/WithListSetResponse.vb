@@ -6,7 +6,7 @@ Friend NotInheritable Class WithListSetResponse
 #Region "Setup"
 
     Private _invokeIdAndPriority As InvokeIdAndPriority
-    Private _listOfCosemAttributeDescriptorWithResult As DataAccessResultList
+    Private _resultList As DataAccessResultList
 
     Public Sub New()
         MyBase.New(SubPduType.SetResponseWithList)
@@ -20,7 +20,7 @@ Friend NotInheritable Class WithListSetResponse
         Me.New()
 
         Me._invokeIdAndPriority = New InvokeIdAndPriority(bytes)
-        Me._listOfCosemAttributeDescriptorWithResult = New DataAccessResultList(bytes)
+        Me._resultList = New DataAccessResultList(bytes)
     End Sub
 
 #End Region
@@ -36,11 +36,11 @@ Friend NotInheritable Class WithListSetResponse
     End Sub
 
     Public Function GetResultList() As DataAccessResultList
-        Return Me._listOfCosemAttributeDescriptorWithResult
+        Return Me._resultList
     End Function
 
     Public Sub SetResultList(ByVal value As DataAccessResultList)
-        Me._listOfCosemAttributeDescriptorWithResult = value
+        Me._resultList = value
     End Sub
 
     Public Overrides ReadOnly Property Bytes() As List(Of Byte)
@@ -48,7 +48,7 @@ Friend NotInheritable Class WithListSetResponse
             Dim byteList As New List(Of Byte)()
             With byteList
                 .AddRange(Me._invokeIdAndPriority.Bytes)
-                .AddRange(Me._listOfCosemAttributeDescriptorWithResult.ToBytes())
+                .AddRange(Me._resultList.ToBytes())
             End With
             Return byteList
         End Get
@@ -64,7 +64,7 @@ Friend NotInheritable Class WithListSetResponse
         With strBuilder
             .AppendLine(TextFormatter.ToText("InvokeIdAndPriority: ", Me._invokeIdAndPriority))
             .AppendLine("Result: ")
-            .AppendLine(TextFormatter.ToText(Me._listOfCosemAttributeDescriptorWithResult.ToString()))
+            .AppendLine(TextFormatter.ToText(Me._resultList.ToString()))
         End With
         Return strBuilder.ToString()
     End Function
