@@ -114,13 +114,13 @@ Friend NotInheritable Class SingleWriteResponse
     Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
 
-        Dim loByte As Byte
-        loByte = bytes(0)
+        Dim typeByte As Byte
+        typeByte = bytes(0)
 
         bytes.RemoveAt(0)
 
-        If System.Enum.IsDefined(GetType(SingleWriteResponseType), loByte) Then
-            Me._singleWriteResponseType = DirectCast(loByte, SingleWriteResponseType)
+        If System.Enum.IsDefined(GetType(SingleWriteResponseType), typeByte) Then
+            Me._singleWriteResponseType = DirectCast(typeByte, SingleWriteResponseType)
             Select Case Me._singleWriteResponseType
                 Case SingleWriteResponseType.Success
                     Exit Select
@@ -130,7 +130,7 @@ Friend NotInheritable Class SingleWriteResponse
                     Exit Select
             End Select
         Else
-            Throw New PduException("Unsupported SingleWriteResponse Type: " & loByte.ToString())
+            Throw New PduException("Unsupported SingleWriteResponse Type: " & typeByte.ToString())
         End If
     End Sub
 
