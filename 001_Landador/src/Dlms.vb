@@ -288,7 +288,7 @@ Friend NotInheritable Class AssociationClient
         End If
     End Sub
 
-    Public Sub Associate(ByVal referencing As ReferencingType, ByVal conformityBlock As Conformance, ByVal logging As AuthenticationType, ByVal password As String)
+    Public Sub Associate(ByVal referencing As ReferencingType, ByVal conformityBlock As Conformance, ByVal authentication As AuthenticationType, ByVal password As String)
         ' The call is ignored without any message unless the client is Idle and the link reports
         ' NRM.
         If mState <> ClientState.Idle OrElse mTransport.GetState() <> Landador.Driver.Hdlc.HDLCProtocolState.NRM Then Return
@@ -302,7 +302,7 @@ Friend NotInheritable Class AssociationClient
             ' Only low security sends the password. It adds the mechanism identifier, the password
             ' value and a one-bit string whose first bit is set. Other authentication types send
             ' no password.
-            If logging = AuthenticationType.LOW_SECURITY Then
+            If authentication = AuthenticationType.LOW_SECURITY Then
                 .SetAuthenticationIdentifier(New AuthenticationIdentifier(AuthenticationType.LOW_SECURITY))
                 .SetCallingAuthenticationValue(New AuthenticationValue(password))
                 .SetSenderAcseRequirements(New SingleBitString)
