@@ -424,14 +424,14 @@ Friend NotInheritable Class TcpChannel
                 Dim MyResult As Int32
                 Dim bReceived As Boolean = False
                 Dim MaxLen As Int32
-                Dim FullAckToReceive As Boolean = False
+                Dim ReadUntilQuiet As Boolean = False
 
                 If mReadCharCount = Int32.MinValue Then
                     If mReadCheckFunctionCallback Is Nothing Then
                         '------------------------------------------------------
                         '   Non è impostata nemmeno la funzione di callback
                         '------------------------------------------------------
-                        FullAckToReceive = True
+                        ReadUntilQuiet = True
                     Else
                         Do
                             ' Checker results: -2 means the frame is complete, -1 means read until
@@ -444,7 +444,7 @@ Friend NotInheritable Class TcpChannel
                                     bReceived = True
 
                                 Case -1
-                                    FullAckToReceive = True
+                                    ReadUntilQuiet = True
 
                                 Case -3
                                     ' Each -3 restarts the timeout. The wait ends as soon as new
@@ -490,7 +490,7 @@ Friend NotInheritable Class TcpChannel
                 End If
 
                 If Not bReceived Then
-                    If FullAckToReceive Then
+                    If ReadUntilQuiet Then
                         '------------------------------------------------------
                         '   Non sono ricevuti un numero fisso di caratteri 
                         '   nè è impostata una funzione di callback.
