@@ -2,7 +2,7 @@ Imports System.Text
 Imports Landador.Driver.Cosem
 
 ''' <summary>
-''' Base of the short-name READ PDUs: the tag, the count (TextFormatter.ToText), then the items.
+''' Base of the short-name READ PDUs: the tag, the count (CountedList), then the items.
 ''' ToBytes and ToString are built on ItemBytes.
 ''' </summary>
 Friend MustInherit Class CountedListPdu(Of TItem)

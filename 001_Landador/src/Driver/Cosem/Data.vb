@@ -212,7 +212,7 @@ Namespace Driver.Cosem
 
     ''' <summary>
     ''' The A-XDR counted list of arrays, structures and the READ PDUs: the count
-    ''' (TextFormatter.ToText), then the items.
+    ''' (TextFormatter.ReadLength, EncodeLength), then the items.
     ''' </summary>
     Friend NotInheritable Class CountedList
         Private Sub New()
@@ -240,7 +240,7 @@ Namespace Driver.Cosem
     End Class
 
     ''' <summary>
-    ''' A-XDR array (tag 1): the element count (TextFormatter.ToText) followed by each element as
+    ''' A-XDR array (tag 1): the element count (CountedList) followed by each element as
     ''' Data, tag included.
     ''' </summary>
     Public Class SequenceArray

@@ -4,7 +4,7 @@ Imports System.Xml.Serialization
 Namespace Driver.Cosem
 
     ''' <summary>
-    ''' A-XDR octet-string (tag 9). Bytes is the length (TextFormatter.ToText) followed by the
+    ''' A-XDR octet-string (tag 9). Bytes is the length (TextFormatter.EncodeLength) followed by the
     ''' content. As a logical name it holds the six OBIS bytes A to F.
     ''' </summary>
     Public Class OctetString
