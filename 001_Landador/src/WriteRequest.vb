@@ -279,8 +279,7 @@ Friend Class ObjectListSorter
                 result = x.ValueString.CompareTo(y.ValueString)
         End Select
         If ascending Then Return result
-        ' This equals -result, which inverts the order. For example, 3 - 2 * 3 = -3.
-        Return result - 2 * result
+        Return -result
     End Function
 
 End Class
