@@ -6,7 +6,7 @@ Friend NotInheritable Class WithListSetResponse
 #Region "Setup"
 
     Private _invokeIdAndPriority As InvokeIdAndPriority
-    Private _listOfCosemAttributeDescriptorWithResult As DataAccessResultList
+    Private _resultList As DataAccessResultList
 
     Public Sub New()
         MyBase.New(SubPduType.SetResponseWithList)
@@ -20,7 +20,7 @@ Friend NotInheritable Class WithListSetResponse
         Me.New()
 
         Me._invokeIdAndPriority = New InvokeIdAndPriority(bytes)
-        Me._listOfCosemAttributeDescriptorWithResult = New DataAccessResultList(bytes)
+        Me._resultList = New DataAccessResultList(bytes)
     End Sub
 
 #End Region
@@ -36,11 +36,11 @@ Friend NotInheritable Class WithListSetResponse
     End Sub
 
     Public Function GetResultList() As DataAccessResultList
-        Return Me._listOfCosemAttributeDescriptorWithResult
+        Return Me._resultList
     End Function
 
     Public Sub SetResultList(ByVal value As DataAccessResultList)
-        Me._listOfCosemAttributeDescriptorWithResult = value
+        Me._resultList = value
     End Sub
 
     Public Overrides ReadOnly Property Bytes() As List(Of Byte)
@@ -48,7 +48,7 @@ Friend NotInheritable Class WithListSetResponse
             Dim byteList As New List(Of Byte)()
             With byteList
                 .AddRange(Me._invokeIdAndPriority.Bytes)
-                .AddRange(Me._listOfCosemAttributeDescriptorWithResult.ToBytes())
+                .AddRange(Me._resultList.ToBytes())
             End With
             Return byteList
         End Get
@@ -64,7 +64,7 @@ Friend NotInheritable Class WithListSetResponse
         With strBuilder
             .AppendLine(TextFormatter.ToText("InvokeIdAndPriority: ", Me._invokeIdAndPriority))
             .AppendLine("Result: ")
-            .AppendLine(TextFormatter.ToText(Me._listOfCosemAttributeDescriptorWithResult.ToString()))
+            .AppendLine(TextFormatter.ToText(Me._resultList.ToString()))
         End With
         Return strBuilder.ToString()
     End Function
@@ -114,13 +114,13 @@ Friend NotInheritable Class SingleWriteResponse
     Public Sub New(ByVal bytes As List(Of Byte))
         Me.New()
 
-        Dim loByte As Byte
-        loByte = bytes(0)
+        Dim typeByte As Byte
+        typeByte = bytes(0)
 
         bytes.RemoveAt(0)
 
-        If System.Enum.IsDefined(GetType(SingleWriteResponseType), loByte) Then
-            Me._singleWriteResponseType = DirectCast(loByte, SingleWriteResponseType)
+        If System.Enum.IsDefined(GetType(SingleWriteResponseType), typeByte) Then
+            Me._singleWriteResponseType = DirectCast(typeByte, SingleWriteResponseType)
             Select Case Me._singleWriteResponseType
                 Case SingleWriteResponseType.Success
                     Exit Select
@@ -130,7 +130,7 @@ Friend NotInheritable Class SingleWriteResponse
                     Exit Select
             End Select
         Else
-            Throw New PduException("Unsupported SingleWriteResponse Type: " & loByte.ToString())
+            Throw New PduException("Unsupported SingleWriteResponse Type: " & typeByte.ToString())
         End If
     End Sub
 
