@@ -21,7 +21,7 @@ Friend Class AccessRequest
 
     Public Sub New(Variable As Landador.Driver.Cosem.SubPDU)
         Me.New()
-        SubPdu(Variable)
+        SetSubPdu(Variable)
     End Sub
 
     Public Sub New(Bytes As List(Of Byte))
@@ -59,7 +59,7 @@ Friend Class AccessRequest
     ''' Keeps _kind and _subPdu in step. An unsupported type throws before either field changes.
     ''' Nothing matches no branch and fails in the Else branch, where GetType is called on it.
     ''' </summary>
-    Public Sub SubPdu(Variable As Landador.Driver.Cosem.SubPDU)
+    Public Sub SetSubPdu(Variable As Landador.Driver.Cosem.SubPDU)
         If TypeOf Variable Is Landador.Driver.Cosem.ObjectName Then
             Me._kind = SubPduKind.ObjectName
         ElseIf TypeOf Variable Is ParametrisedAccess Then

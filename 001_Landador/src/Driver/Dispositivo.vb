@@ -1070,7 +1070,7 @@ Public Class Dispositivo
         aPSeq.SetParameter(aPRange)
 
         ' Assegna i parametri alla richiesta 
-        aPRequest.SubPdu(aPSeq)
+        aPRequest.SetSubPdu(aPSeq)
 
         ' Assegna la richiesta dei dati con il profilo precedentemente selezionato
         aList.Add(aPRequest)

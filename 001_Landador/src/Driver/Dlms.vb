@@ -253,10 +253,10 @@ Namespace Driver.CosemIC
         Friend Overloads Overrides Function GetSubPDUs() As List(Of AccessRequest)
             Dim ris As New List(Of AccessRequest)
             Dim sPDU As New AccessRequest
-            sPDU.SubPdu(SN_Value)
+            sPDU.SetSubPdu(SN_Value)
             ris.Add(sPDU)
             sPDU = New AccessRequest
-            sPDU.SubPdu(SN_ScalerUnit)
+            sPDU.SetSubPdu(SN_ScalerUnit)
             ris.Add(sPDU)
             Return ris
         End Function
@@ -305,7 +305,7 @@ Namespace Driver.CosemIC
         Friend Overloads Overrides Function GetSubPDUs() As List(Of AccessRequest)
             Dim ris As New List(Of AccessRequest)
             Dim sp As New AccessRequest
-            sp.SubPdu(SN_SapAssignmentList)
+            sp.SetSubPdu(SN_SapAssignmentList)
             ris.Add(sp)
             Return ris
         End Function
