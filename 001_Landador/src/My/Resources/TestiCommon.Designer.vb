@@ -861,158 +861,127 @@ Namespace My.Resources
         End Property
 
         Friend Shared Function CmdWriteVarFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = CmdWriteVar
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, CmdWriteVar, arg0, arg1)
         End Function
 
         Friend Shared Function ConfNuovaFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ConfNuova
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ConfNuova, arg0, arg1)
         End Function
 
         Friend Shared Function ConnessioneDispositivoFormat(ByVal arg0 As Object, ByVal arg1 As Object, ByVal arg2 As Object) As String
-            Dim temp As String = ConnessioneDispositivo
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1, arg2})
+            Return String.Format(_resourceCulture, ConnessioneDispositivo, arg0, arg1, arg2)
         End Function
 
         Friend Shared Function ConnessioneLogFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ConnessioneLog
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ConnessioneLog, arg0, arg1)
         End Function
 
         Friend Shared Function ConnessioneTimeOutFormat(ByVal arg0 As Object, ByVal arg1 As Object, ByVal arg2 As Object) As String
-            Dim temp As String = ConnessioneTimeOut
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1, arg2})
+            Return String.Format(_resourceCulture, ConnessioneTimeOut, arg0, arg1, arg2)
         End Function
 
         Friend Shared Function ConnessioneTimeOut2Format(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ConnessioneTimeOut2
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ConnessioneTimeOut2, arg0, arg1)
         End Function
 
         Friend Shared Function ConnessioneWatchTimeFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ConnessioneWatchTime
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ConnessioneWatchTime, arg0)
         End Function
 
         Friend Shared Function ControlloLunghezzaFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ControlloLunghezza
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ControlloLunghezza, arg0)
         End Function
 
         Friend Shared Function DispositivoLogFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = DispositivoLog
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, DispositivoLog, arg0, arg1)
         End Function
 
         Friend Shared Function ErroreAWLFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ErroreAWL
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ErroreAWL, arg0, arg1)
         End Function
 
         Friend Shared Function ErroreConnessioneDBFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ErroreConnessioneDB
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ErroreConnessioneDB, arg0)
         End Function
 
         Friend Shared Function ErroreDeleteFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ErroreDelete
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ErroreDelete, arg0)
         End Function
 
         Friend Shared Function FileModbusFolderNotExistFormat(ByVal arg0 As Object) As String
-            Dim temp As String = FileModbusFolderNotExist
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, FileModbusFolderNotExist, arg0)
         End Function
 
         Friend Shared Function FileNonTrovatoFormat(ByVal arg0 As Object) As String
-            Dim temp As String = FileNonTrovato
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, FileNonTrovato, arg0)
         End Function
 
         Friend Shared Function ImportAddFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ImportAdd
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ImportAdd, arg0, arg1)
         End Function
 
         Friend Shared Function ImportazioneFileOKFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ImportazioneFileOK
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ImportazioneFileOK, arg0)
         End Function
 
         Friend Shared Function ImportModifyFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ImportModify
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ImportModify, arg0, arg1)
         End Function
 
         Friend Shared Function ImportRowFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ImportRow
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ImportRow, arg0)
         End Function
 
         Friend Shared Function InitPollingFormat(ByVal arg0 As Object) As String
-            Dim temp As String = InitPolling
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, InitPolling, arg0)
         End Function
 
         Friend Shared Function InitPolling2Format(ByVal arg0 As Object) As String
-            Dim temp As String = InitPolling2
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, InitPolling2, arg0)
         End Function
 
         Friend Shared Function m_tmrPresenzaVar_TimerFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = m_tmrPresenzaVar_Timer
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, m_tmrPresenzaVar_Timer, arg0, arg1)
         End Function
 
         Friend Shared Function OccupazioneConnessione_ElapsedFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = OccupazioneConnessione_Elapsed
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, OccupazioneConnessione_Elapsed, arg0, arg1)
         End Function
 
         Friend Shared Function OccupazioneConnessione_Elapsed2Format(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = OccupazioneConnessione_Elapsed2
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, OccupazioneConnessione_Elapsed2, arg0, arg1)
         End Function
 
         Friend Shared Function ProjectLoadFormat(ByVal arg0 As Object) As String
-            Dim temp As String = ProjectLoad
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, ProjectLoad, arg0)
         End Function
 
         Friend Shared Function ScritturaComandoFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ScritturaComando
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ScritturaComando, arg0, arg1)
         End Function
 
         Friend Shared Function ScritturaVariabileFormat(ByVal arg0 As Object, ByVal arg1 As Object) As String
-            Dim temp As String = ScritturaVariabile
-            Return String.Format(_resourceCulture, temp, New Object() {arg0, arg1})
+            Return String.Format(_resourceCulture, ScritturaVariabile, arg0, arg1)
         End Function
 
         Friend Shared Function StrLicFormat(ByVal arg0 As Object) As String
-            Dim temp As String = StrLic
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, StrLic, arg0)
         End Function
 
         Friend Shared Function StrOPCitemFormat(ByVal arg0 As Object) As String
-            Dim temp As String = StrOPCitem
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, StrOPCitem, arg0)
         End Function
 
         Friend Shared Function strPulsFormat(ByVal arg0 As Object) As String
-            Dim temp As String = strPuls
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, strPuls, arg0)
         End Function
 
         Friend Shared Function VariabileEsistenteFormat(ByVal arg0 As Object) As String
-            Dim temp As String = VariabileEsistente
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, VariabileEsistente, arg0)
         End Function
 
         Friend Shared Function VariabileNonCompatibileFormat(ByVal arg0 As Object) As String
-            Dim temp As String = VariabileNonCompatibile
-            Return String.Format(_resourceCulture, temp, New Object() {arg0})
+            Return String.Format(_resourceCulture, VariabileNonCompatibile, arg0)
         End Function
     End Class
 End Namespace
