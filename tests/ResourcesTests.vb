@@ -135,7 +135,7 @@ Public Class ResourcesTests
         Dim loader As New ResourceDataLoader
         Dim mappa As New Hashtable
         For i As Integer = 0 To loader.TipoConnessioneManager.Count - 1
-            mappa.Add(CType(loader.TipoConnessioneManager.Item(i).TipoConnessione, TipiConnessione), loader.TipoConnessioneManager.Item(i).TipoConnessioneDescrizione)
+            mappa.Add(loader.TipoConnessioneManager.Item(i).TipoConnessione, loader.TipoConnessioneManager.Item(i).TipoConnessioneDescrizione)
         Next
         Assert.True(mappa.ContainsKey(TipiConnessione.TCP))
         Assert.True(mappa.ContainsKey(TipiConnessione.Seriale))
